@@ -1,0 +1,4 @@
+Partial Class Form5
+    Inherits System.Windows.Forms.Form
+
+End Class

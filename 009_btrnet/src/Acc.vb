@@ -1106,12 +1106,12 @@ Public Class Acc
 
     Public Function Abort_trans() As Short
         Dim result As Short
-        result = BTRCALL(OC.ABORTTRANS, String.Empty, VariantType.Null, 0, String.Empty, 0, 0)
+        result = BTRCALL(OC.ABORTTRANS, String.Empty, IntPtr.Zero, 0, String.Empty, 0, 0)
         Return result
     End Function
     Public Function Begin_trans() As Short
         Dim result As Short
-        result = BTRCALL(OC.BEGINTRANS, String.Empty, VariantType.Null, 0, String.Empty, 0, 0)
+        result = BTRCALL(OC.BEGINTRANS, String.Empty, IntPtr.Zero, 0, String.Empty, 0, 0)
         Return result
     End Function
     Public Function Close(ByVal tbl_name As String) As Short
@@ -1129,7 +1129,7 @@ Public Class Acc
         db_tmp = Space(128)
 
         db_tmp = PB(tbl_name)
-        result = BTRCALL(OC.CLOSE, db_tmp, VariantType.Null, db_lng, cursor, kb_lng, key_number)
+        result = BTRCALL(OC.CLOSE, db_tmp, IntPtr.Zero, db_lng, cursor, kb_lng, key_number)
 
         ' Only the open-state entries are removed. The layouts in DB_struct and KB_struct stay for
         ' a later Open.
@@ -1150,7 +1150,7 @@ Public Class Acc
                 ' Deletes the record the position block currently stands on, so a read must come
                 ' first. It retries while the status is 85 and returns 0 through the function's
                 ' default on success.
-                result = BTRCALL(OC.DELETE, PB(tbl_name), VariantType.Null, 0, String.Empty, 0, 0)
+                result = BTRCALL(OC.DELETE, CStr(PB(tbl_name)), IntPtr.Zero, 0, String.Empty, 0, 0)
 
                 If result = 0 Then
 
@@ -1166,7 +1166,7 @@ Public Class Acc
     End Function
     Public Function End_trans() As Short
         Dim result As Short
-        result = BTRCALL(OC.ENDTRANS, String.Empty, VariantType.Null, 0, String.Empty, 0, 0)
+        result = BTRCALL(OC.ENDTRANS, String.Empty, IntPtr.Zero, 0, String.Empty, 0, 0)
         Return result
     End Function
     Public Function Get_equal(ByRef key_buffer As Hashtable, ByVal key_number As Short, ByRef dst As Hashtable) As Short
@@ -1588,11 +1588,11 @@ Public Class Acc
                                 tmp_var = BTRCALL(op_code, db_tmp, tmp_pointer, data_len, key_value, key_lng, key_nr)
                                 Marshal.FreeHGlobal(tmp_pointer)
                             Else
-                                tmp_var = BTRCALL(op_code, db_tmp, VariantType.Null, data_len, key_value, key_lng, key_nr)
+                                tmp_var = BTRCALL(op_code, db_tmp, IntPtr.Zero, data_len, key_value, key_lng, key_nr)
                             End If
 
                         Case Else
-                            tmp_var = BTRCALL(op_code, db_tmp, VariantType.Null, data_len, key_value, key_lng, key_nr)
+                            tmp_var = BTRCALL(op_code, db_tmp, IntPtr.Zero, data_len, key_value, key_lng, key_nr)
                     End Select
 
                     Select Case tmp_var
@@ -1677,7 +1677,7 @@ Public Class Acc
                                 tbl_key_value = path
                                 XFILE_key_nr = KS.k0
 
-                                open_code = BTRCALL(XFILE_opetaion, db_tmp, VariantType.Null, XFILE_len, tbl_key_value, XFILE_key_buff_len, XFILE_key_nr)
+                                open_code = BTRCALL(XFILE_opetaion, db_tmp, IntPtr.Zero, XFILE_len, tbl_key_value, XFILE_key_buff_len, XFILE_key_nr)
 
                                 If open_code = 0 Then
                                     PB.Add(RTrim(tmp_str_xfile.name), db_tmp)
@@ -1966,7 +1966,7 @@ Public Class Acc
     Public Function Reset() As Short
         Dim result As Short = 0
 
-        result = BTRCALL(OC.RESET, String.Empty, VariantType.Null, 0, String.Empty, 0, 0)
+        result = BTRCALL(OC.RESET, String.Empty, IntPtr.Zero, 0, String.Empty, 0, 0)
         Reset = result
     End Function
     Public Function Send_to_form(ByVal tbl_name As String, ByVal oc As Short, ByVal key_buffer As Hashtable, ByVal key_nr As Short, ByRef form As Object) As Short

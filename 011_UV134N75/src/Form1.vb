@@ -82,7 +82,6 @@ Partial Public Class Form1
     ''' This is Double, so a factor can carry a fraction. Sums of many Doubles can drift in their
     ''' last digits.
     ''' </summary>
-    Public univers_calc_factor() As Double
     Public udc As Int32
     Public univers_calc_data_max_tables As Short
     Public ud_calc_nr As Byte

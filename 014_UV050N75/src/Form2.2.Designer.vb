@@ -1,5 +1,21 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
 Partial Class Form2
     Inherits System.Windows.Forms.Form
+
+    Public Sub New()
+        MyBase.New()
+        InitializeComponent()
+    End Sub
+
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        If disposing AndAlso components IsNot Nothing Then
+            components.Dispose()
+        End If
+        MyBase.Dispose(disposing)
+    End Sub
+
+    Private components As System.ComponentModel.IContainer
 
     Friend WithEvents Label1 As System.Windows.Forms.Label
     Friend WithEvents Button_Run As System.Windows.Forms.Button
@@ -52,4 +68,30 @@ Partial Class Form2
     Friend WithEvents cb_cn5 As System.Windows.Forms.CheckBox
     Friend WithEvents cb_cn4 As System.Windows.Forms.CheckBox
     Friend WithEvents cb_cn3 As System.Windows.Forms.CheckBox
+    Friend WithEvents cb_cn2 As System.Windows.Forms.CheckBox
+    Friend WithEvents cb_cn1 As System.Windows.Forms.CheckBox
+    Friend WithEvents rb_cn_select As System.Windows.Forms.RadioButton
+    Friend WithEvents rb_cn_all As System.Windows.Forms.RadioButton
+    Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
+    Friend WithEvents rb_rw_read_write As System.Windows.Forms.RadioButton
+    Friend WithEvents rb_rw_read_only As System.Windows.Forms.RadioButton
+    Friend WithEvents Label7 As System.Windows.Forms.Label
+    Friend WithEvents Label8 As System.Windows.Forms.Label
+    Friend WithEvents Label9 As System.Windows.Forms.Label
+    Friend WithEvents Label11 As System.Windows.Forms.Label
+    Friend WithEvents Label12 As System.Windows.Forms.Label
+    Friend WithEvents Label13 As System.Windows.Forms.Label
+    Friend WithEvents HelpProvider1 As System.Windows.Forms.HelpProvider
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents gb_sample_rate As System.Windows.Forms.GroupBox
+    Friend WithEvents lbl_sample_rate_2_32767 As System.Windows.Forms.Label
+    Friend WithEvents txt_sample_rate_2_32767 As System.Windows.Forms.TextBox
+    Friend WithEvents rb_sample_rate_2_32767 As System.Windows.Forms.RadioButton
+    Friend WithEvents rb_sample_rate_all As System.Windows.Forms.RadioButton
+    Friend WithEvents gb_chain_to_table As System.Windows.Forms.GroupBox
+    Friend WithEvents lbl_chain_to_table_entry As System.Windows.Forms.Label
+    Friend WithEvents rb_chain_to_table_chain As System.Windows.Forms.RadioButton
+    Friend WithEvents rb_chain_to_table_none As System.Windows.Forms.RadioButton
+    Friend WithEvents cbo_selfil_access_key As System.Windows.Forms.ComboBox
+    Friend WithEvents gb_srch As System.Windows.Forms.GroupBox
 End Class

@@ -42,6 +42,10 @@ Partial Public Class Form1
     ''' </summary>
     Dim univers_data_max_compiled As Short = 999
     Dim univers_data(999) As String
+    ''' <summary>
+    ''' This is Double, so a factor can carry a fraction. Sums of many Doubles can drift in their
+    ''' last digits.
+    ''' </summary>
     Dim univers_calc_data(200) As String: Dim univers_calc_factor(200) As Double
     ''' <summary>
     ''' Kept equal to the upper bound of univers_addition_data.

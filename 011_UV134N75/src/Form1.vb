@@ -78,10 +78,6 @@ Partial Public Class Form1
     Public ud_data As String
 
     '** table 4, the univers report calculations
-    ''' <summary>
-    ''' This is Double, so a factor can carry a fraction. Sums of many Doubles can drift in their
-    ''' last digits.
-    ''' </summary>
     Public udc As Int32
     Public univers_calc_data_max_tables As Short
     Public ud_calc_nr As Byte

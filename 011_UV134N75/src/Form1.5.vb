@@ -167,6 +167,7 @@ Partial Public Class Form1
                 End If
             End If
 
+            user_abort = False
             ProgressBar1.Visible = True
             Button_Start.Enabled = False
 
@@ -385,11 +386,12 @@ finish_up:
             next_command_line = univers_data(current_command_seq_nr + 1)
 
             ' Character 7 holds the command letter; characters 3-4 hold the row and 5-6 the
-            ' column. An invalid letter returns without advancing current_command_seq_nr.
+            ' column. An invalid letter is reported and skipped.
             If InStr("ACDEFNSTVZ", Mid$(current_command_line, 7, 1)) <= 0 Then
                 disp_error_msg_txt = "Invalid Command."
                 disp_error_msg_variable = Mid$(current_command_line, 7, 1)
                 Display_Error_Msg()
+                current_command_seq_nr += 1
                 Exit Sub
             End If
 

@@ -139,6 +139,8 @@ no_dimension:
         Dim format_calc As String
         Try
             which_calc = CInt(Mid(current_command_line, 15, 3))
+            udc = which_calc
+            Update_UD_Calc_Items_From_Table()
             format_calc = Prep_Format(RTrim(ud_calc_format))
             print_data_field = RSet(RTrim(Format(univers_calc_factor(which_calc), format_calc)), Len(format_calc))
             line = line + print_data_field

@@ -357,9 +357,7 @@ Partial Public Class Form1
             ' not read.
             ud_opt_page_in_corner = Asc(Mid(univers_index_line(ul), 40, 1))
             ud_opt_cpi = Asc(Mid(univers_index_line(ul), 43, 1))
-            ' Unlike its neighbours, this character is converted as a digit, not by its code,
-            ' so a non-digit raises an exception.
-            ud_opt_lpi = Mid(univers_index_line(ul), 44, 1)
+            ud_opt_lpi = Asc(Mid(univers_index_line(ul), 44, 1))
             ' The returned text is converted implicitly to Single, so text that is not a
             ' number raises an exception.
             ud_opt_ipp = rtn.WipeOut(Mid(univers_index_line(ul), 45, 4))

@@ -61,6 +61,19 @@ Partial Public Class Form1
     End Sub
 
 
+    ''' <summary>
+    ''' Each print run, the preview's own Print button included, starts at the first card, segment
+    ''' and page.
+    ''' </summary>
+    Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As PrintEventArgs) Handles PrintDocument1.BeginPrint
+        print_nf_card = 0
+        print_nf_item = 0
+        print_nl_segment = 0
+        print_nl_level = 0
+        print_page_count = 1
+        what_page_am_i_on = 1
+    End Sub
+
     Private Sub Button_Print_Detail_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Print_Detail.Click
 
         Try

@@ -32,7 +32,7 @@ Public Class Form4
             Dim empty_row As Integer
             empty_row = 98
             Dim flag As Boolean = False
-            While flag = False
+            While flag = False And empty_row >= 0
                 ' This scans down from row 98 to the last defined category, and the new category
                 ' goes in the next row. Example: with rows 0 to 4 in use, empty_row ends at 4 and
                 ' the new row 5 is listed as number 6, because the list is numbered from 1.
@@ -316,6 +316,7 @@ Public Class Form4
             Button_Insert_Level.Visible = True
             Button_Repeat_Level.Visible = True
             Button_Repeat_Level.Enabled = False
+            Button_Delete_Level.Visible = True
             Button_Done_Level.Visible = True
             txt_level_name.Visible = True
             txt_level_name.Text = Nothing

@@ -191,9 +191,9 @@ Public Class Form1
         Try
             Dim my_raccess_key As Byte 'raccess_key represents well_read_security
             If rtn.security_is_on Then
-                ' Only the low 4 bits of user_rw are compared. The -1 offsets turn 1-based indices
-                ' into array indices.
-                If rtn.user_rw Mod 16 >= rtn.sys_par_100(-1 + 23, -1 + 3) Then
+                ' Only the low 4 bits of user_rw are compared. Determine_Security fills
+                ' sys_par_100 1-based, so row 23, column 4 is the selfil right.
+                If rtn.user_rw Mod 16 >= rtn.sys_par_100(23, 4) Then
                     my_raccess_key = 1 'can write to Filtered Display Ser Format
                 Else
                     my_raccess_key = 0 'cannot read from Filtered Display Ser Format

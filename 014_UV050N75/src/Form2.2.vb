@@ -5,13 +5,13 @@ Partial Public Class Form2
     Friend WithEvents txt_chain_to_table_entry As System.Windows.Forms.TextBox
     Friend WithEvents lb_chain As System.Windows.Forms.ListBox
 
-    Private Sub lb_chain_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub lb_chain_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles lb_chain.MouseDown
         If e.Button = Windows.Forms.MouseButtons.Right Then
             lb_chain.SelectedItem = Nothing
         End If
     End Sub
 
-    Private Sub lb_chain_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lb_chain_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles lb_chain.SelectedIndexChanged
         ' A right-click clear leaves index -1, so the field keeps its text.
         If lb_chain.SelectedIndex >= 0 Then
             ' Mid returns entries shorter than three characters whole, without error.

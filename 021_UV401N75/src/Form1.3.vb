@@ -52,7 +52,7 @@ SUMMARY_NEW_PAGE:
 
             'NOW PRINT OUT AS MANY DETAIL LINES AS WILL FIT ON THE PAGE: NumberOfLinesToPrint TELLS US HOW MANY LINES CAN BE FIT ON THE PAGE
             While current_line < (NumberOfLinesToPrint - 3)
-                If univers_index_line(ul) <> Nothing Then
+                If Mid(univers_index_line(ul), 395, 30) <> StrDup(30, Chr(0)) Then
                     ' TAKES 30 CHARACTERS STARTING AT POSITION 395 OF THE ENTRY.
                     line = " " & (Format(ul, "000").ToString) & "  " & rtn.WipeOut(Mid(univers_index_line(ul), 395, 30)) & "  "
                     CurrentLine = right_margin + (current_line * printFont.GetHeight(e.Graphics))

@@ -443,7 +443,7 @@ Partial Public Class Form1
 
             For ul = 1 To 15
 
-                If univers_index_line(ul) = Nothing Then    ' table number not defined
+                If Mid(univers_index_line(ul), 395, 30) = StrDup(30, Chr(0)) Then    ' table number not defined
                 Else
                     ' The description is taken from characters 395 to 424 of the record. The
                     ' leading space and three-digit number are what the delete handler reads back

@@ -98,7 +98,7 @@ Partial Public Class Form4      'this file contains most of the General Subs and
             If Form1.u011_sample_rate < 2 Then rb_sample_rate_all.Checked = True : txt_sample_rate_2_32767.Text = Nothing Else rb_sample_rate_2_32767.Checked = True : txt_sample_rate_2_32767.Text = Form1.u011_sample_rate
             ' A chain value of -1 means no chaining. A line of 305 NULs then stands in for the
             ' chained selfil.
-            If Form1.u011_chain_selfil = -1 Then rb_chain_to_table_none.Checked = True : txt_chain_to_table_entry.Text = Nothing : temp_chain_selfil_line = StrDup(305, Chr(0)) Else rb_chain_to_table_chain.Checked = True : txt_chain_to_table_entry.Text = Form1.u011_chain_selfil : temp_chain_selfil_line = selfil_line(Form1.u011_chain_selfil)
+            If Form1.u011_chain_selfil = -1 Then rb_chain_to_table_none.Checked = True : txt_chain_to_table_entry.Text = Nothing : temp_chain_selfil_line = StrDup(305, Chr(0)) Else rb_chain_to_table_chain.Checked = True : txt_chain_to_table_entry.Text = Form1.u011_chain_selfil : temp_chain_selfil_line = Form1.selfil_line(Form1.u011_chain_selfil)
             ' The Mid statement overwrites in place and never changes the line's length. It writes
             ' at most 30 characters, so a shorter value leaves the old characters after it
             ' untouched. Low value is 45-74, high value 75-104, find count 301-302 and key number

@@ -229,7 +229,7 @@ Partial Public Class Form4
                         cbo_srch_item_nr2.Items.Add(Format(I, "##0") & " " & Form1.nf_name(Mid$(cbo_srch_card_type2.SelectedItem, 1, 1) - 1, I - 1))
                     Next I
                     cbo_srch_item_nr2.EndUpdate()
-                    cbo_srch_item_nr2.SelectedIndex = Form2.ud_horizontal_card_type - 1
+                    cbo_srch_item_nr2.SelectedIndex = Form2.ud_horizontal_item_nr - 1
                 End If
             End If
             If which_one = 3 Then

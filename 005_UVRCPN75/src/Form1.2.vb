@@ -11,7 +11,6 @@ Partial Public Class Form1
 
     '--- Variable to allow decoupling of data export and data transmission
 
-    Dim total_write As Integer '10/26/05 Added for UVRCPN75
 
     Public Sub Process_Get()
         Try
@@ -219,7 +218,7 @@ Partial Public Class Form1
                 If processed_quit Then
                     Exit Sub
                 End If
-                Do Until current_record > data_max
+                Do Until current_record >= data_max
                     ' An empty next slot marks the end of the kept lines.
                     If data_collection(current_record + 1) = Nothing Then Exit Do
                     ' Columns 1–9 are the type and code fields written by Export_Write.
@@ -249,8 +248,8 @@ Partial Public Class Form1
 
             ProgressBar1.Value = 0
 
-            current_account_number = Mid(data_collection(1), 1, 9)
-            start_process = 1
+            current_account_number = Mid(data_collection(0), 1, 9)
+            start_process = 0
             processed_one_block = False
             ' Each block is a run of lines with equal columns 1–9, and the lines inside it are
             ' bubble sorted by the owner in columns 50–69. Lines never move between blocks;
@@ -455,7 +454,7 @@ Partial Public Class Form1
                 Else
                     export_type = "ALND"
                     export_code = export_raw_data(2, 92 + yrnbr)
-                    If Len(export_code) = 1 Then export_code = "L" & export_code
+                    If Len(export_code) = 1 Then export_code = "S" & export_code
                     export_qty = "1.0"
                     export_value = export_raw_data(2, 124 + yrnbr)
                     Call Export_Write()
@@ -467,7 +466,7 @@ Partial Public Class Form1
                 Else
                     export_type = "ALND"
                     export_code = export_raw_data(2, 12 + yrnbr)
-                    If Len(export_code) = 1 Then export_code = "S" & export_code
+                    If Len(export_code) = 1 Then export_code = "L" & export_code
                     export_qty = "1.0"
                     export_value = export_raw_data(2, 30 + yrnbr)
                     Call Export_Write()

@@ -25,9 +25,8 @@ Partial Public Class Form1
 
                 If data_sub = 0 Then
 
-                    ' Records are read from index 3 upward. Within a record, chars 1-9 are the
+                    ' Records are read from index 0 upward. Within a record, chars 1-9 are the
                     ' group code, 70-79 the count and 80-91 the value.
-                    data_sub = 3
                     current_code = Mid(data_collection(data_sub), 1, 9)
                     tot_current_count = 0
                     tot_current_qty = 0

@@ -39,10 +39,9 @@ SumDtl:
                 ' 57.
                 Dim gap As Single
 
-                ' data_sub = 0 marks a fresh run. Records start at index 2 and the first class
+                ' data_sub = 0 marks a fresh run. Records start at index 0 and the first class
                 ' code is the first 9 characters.
                 If data_sub = 0 Then
-                    data_sub = 2
                     current_code = Mid$(data_collection(data_sub), 1, 9)
                     tot_current_count = 0
                     tot_current_qty = 0

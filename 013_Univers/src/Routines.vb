@@ -1072,13 +1072,13 @@ Handle_Series_Cards:
                 BKeyNum = b_which_key - 1
                 b_found_count = 0
                 ' The STAT call fills DBuf(1) with file statistics. Bytes 7 to 9 give the record
-                ' count, weighted 1, 256 and 4096, so bytes 10 02 01 (hex) give 16 + 512 + 4096 =
-                ' 4624.
+                ' count, weighted 1, 256 and 65536, so bytes 10 02 01 (hex) give 16 + 512 + 65536 =
+                ' 66064.
                 BOper = btrnet.Cnst.OC.STAT
                 Btrieve_Call(BOper, BTable, BLen, BKey, BKeyLen, BKeyNum)
                 b_max_base_rcds = Asc(Mid(DBuf(1), 7, 1))
                 b_max_base_rcds = b_max_base_rcds + (Asc(Mid(DBuf(1), 8, 1)) * 256)
-                b_max_base_rcds = b_max_base_rcds + (Asc(Mid(DBuf(1), 9, 1)) * 4096)
+                b_max_base_rcds = b_max_base_rcds + (Asc(Mid(DBuf(1), 9, 1)) * 65536)
                 ' Zero means no limit, so the limit becomes the file's record count. The argument
                 ' is ByRef, so the caller's value changes as well.
                 If u011_find_nr = 0 Then
@@ -1275,7 +1275,7 @@ normal_scan_exit:
             ' Btrieve operations 2, 3 and 4 (insert, update, delete) send the record held in
             ' DBuf(b_which_table), so that string must already hold the full record.
             If BOper = 3 Or BOper = 2 Or BOper = 4 Then
-                bfcb_temp = Marshal.StringToHGlobalAnsi(DBuf(b_which_table))
+                bfcb_temp = Btrieve.Engine.StringToHGlobal(DBuf(b_which_table))
             End If
             BStat = Gl_DB.BTRCALL(BOper, Gl_DB.PB(BTable), bfcb_temp, BLen, BKey, BKeyLen, BKeyNum)
 
@@ -1287,7 +1287,7 @@ normal_scan_exit:
                     ' operation it is replaced by BLen characters taken from the buffer.
                     If BOper = 3 Or BOper = 2 Then
                     Else
-                        DBuf(b_which_table) = Marshal.PtrToStringAnsi(bfcb_temp, BLen)
+                        DBuf(b_which_table) = Btrieve.Engine.PtrToString(bfcb_temp, BLen)
                     End If
                 Case 9
                 Case 8
@@ -1666,7 +1666,7 @@ normal_scan_exit:
 
                 b_max_base_rcds = Asc(Mid(DBuf(1), 7, 1))
                 b_max_base_rcds = b_max_base_rcds + (Asc(Mid(DBuf(1), 8, 1)) * 256)
-                b_max_base_rcds = b_max_base_rcds + (Asc(Mid(DBuf(1), 9, 1)) * 4096)
+                b_max_base_rcds = b_max_base_rcds + (Asc(Mid(DBuf(1), 9, 1)) * 65536)
             End If
 
             BOper = op_code
@@ -1773,7 +1773,7 @@ normal_scan_exit:
 
                 b_max_base_rcds = Asc(Mid(DBuf(1), 7, 1))
                 b_max_base_rcds = b_max_base_rcds + (Asc(Mid(DBuf(1), 8, 1)) * 256)
-                b_max_base_rcds = b_max_base_rcds + (Asc(Mid(DBuf(1), 9, 1)) * 4096)
+                b_max_base_rcds = b_max_base_rcds + (Asc(Mid(DBuf(1), 9, 1)) * 65536)
             End If
 
             BOper = op_code
@@ -1870,7 +1870,7 @@ normal_scan_exit:
 
                 b_max_base_rcds = Asc(Mid(DBuf(1), 7, 1))
                 b_max_base_rcds = b_max_base_rcds + (Asc(Mid(DBuf(1), 8, 1)) * 256)
-                b_max_base_rcds = b_max_base_rcds + (Asc(Mid(DBuf(1), 9, 1)) * 4096)
+                b_max_base_rcds = b_max_base_rcds + (Asc(Mid(DBuf(1), 9, 1)) * 65536)
             End If
 
             BOper = op_code
@@ -1972,7 +1972,7 @@ normal_scan_exit:
 
                 b_max_base_rcds = Asc(Mid(DBuf(1), 7, 1))
                 b_max_base_rcds = b_max_base_rcds + (Asc(Mid(DBuf(1), 8, 1)) * 256)
-                b_max_base_rcds = b_max_base_rcds + (Asc(Mid(DBuf(1), 9, 1)) * 4096)
+                b_max_base_rcds = b_max_base_rcds + (Asc(Mid(DBuf(1), 9, 1)) * 65536)
             End If
 
             BOper = op_code

@@ -15,6 +15,7 @@ Partial Public Class Form1
 	''' </summary>
 	Sub Print_Parm_Detail(ByRef e, ByRef yPos, ByRef count, ByRef leftMargin, ByRef topMargin, ByRef blackPen)
 
+		Dim s As String = ""
 		Try
 
 			' A card type of 0 means no field is assigned, so only the label prints. Card type and

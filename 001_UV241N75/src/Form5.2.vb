@@ -194,11 +194,11 @@ Partial Public Class Form5
 
                 nbhd_card = Asc(Mid$(Form2.univers_data(4), 4, 1))
                 nbhd_item = Asc(Mid$(Form2.univers_data(4), 10, 1))
-                nbhd_len = Form1.nf_size(nbhd_card - 1, nbhd_item - 1)
-
-                If nbhd_card > 0 Then nbhd_string = nbhd_string & Mid$(Form1.rtn.DBuf(nbhd_card), Form1.nf_pos(nbhd_card - 1, nbhd_item - 1), Form1.nf_size(nbhd_card - 1, nbhd_item - 1))
-
-                Write_Nbhd()
+                If nbhd_card > 0 Then
+                    nbhd_len = Form1.nf_size(nbhd_card - 1, nbhd_item - 1)
+                    nbhd_string = nbhd_string & Mid$(Form1.rtn.DBuf(nbhd_card), Form1.nf_pos(nbhd_card - 1, nbhd_item - 1), Form1.nf_size(nbhd_card - 1, nbhd_item - 1))
+                    Write_Nbhd()
+                End If
 
             End While      'end of main reading loop ***********
             '///////////////////////////////////////////////////////////////////////
@@ -233,7 +233,7 @@ Partial Public Class Form5
             If gen_rcd_count > 8191 Then Exit Sub
 
             'NOTE: Process_NDX MUST occur AFTER the neighbor record is filled with data.
-            Process_NDX()
+            If first_time_nbhd_write = True Then Process_NDX()
 
             MsgBox("Finished Generate")
 

@@ -182,7 +182,7 @@ Partial Public Class Form5
 
     End Sub
 
-    Private Sub Button_Start_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs)
+    Private Sub Button_Start_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_Start.MouseDown
 
         Try
 
@@ -201,7 +201,7 @@ Partial Public Class Form5
 
     End Sub
 
-    Private Sub Button_Start_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button_Start_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Start.Click
 
         Try
 
@@ -215,7 +215,7 @@ Partial Public Class Form5
 
     End Sub
 
-    Private Sub Button_Quit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button_Quit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Quit.Click
 
         Try
 

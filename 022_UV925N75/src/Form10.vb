@@ -758,7 +758,9 @@ lbl_Fatal3:
 
         Try
 
-            GetPPNbr = 0
+            ' The three PPN characters are high byte first: reversed and padded with Chr(0) they
+            ' are the four-byte integer.
+            GetPPNbr = Form1.rtn.Convert_String_to_True_Integer(Mid(which_PPN, 3, 1) & Mid(which_PPN, 2, 1) & Mid(which_PPN, 1, 1) & Chr(0))
 
         Catch ex As Exception
             MsgBox("GetPPNStr Function failed: " & ex.ToString)

@@ -402,7 +402,9 @@ Partial Public Class Form8
     Function GetPPNbr(ByVal which_PPN) As Object
         Try
 
-            GetPPNbr = 0
+            ' The three PPN characters are high byte first: reversed and padded with Chr(0) they
+            ' are the four-byte integer.
+            GetPPNbr = Form1.rtn.Convert_String_to_True_Integer(Mid(which_PPN, 3, 1) & Mid(which_PPN, 2, 1) & Mid(which_PPN, 1, 1) & Chr(0))
 
         Catch ex As Exception
             MsgBox("GetPPNStr Function failed: " + ex.ToString)

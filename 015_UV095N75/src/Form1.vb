@@ -1565,7 +1565,7 @@ Public Class Form1
     Dim fl As Int16
     Dim card_idx As Integer
     Try
-      factor_file_id = "u020na70.usr"
+      factor_file_id = rtn.m020ndx1 & rtn.z_ver & rtn.z_user
       If data_path.EndsWith("\") Then
         factor_pathfile = data_path & factor_file_id
       Else
@@ -1579,7 +1579,7 @@ Public Class Form1
         Exit Sub
       End If
 
-      names_file_id = "u020nf70.usr"
+      names_file_id = rtn.m020ndx2 & rtn.z_ver & rtn.z_user
       If data_path.EndsWith("\") Then
         names_pathfile = data_path & names_file_id
       Else

@@ -93,7 +93,7 @@ Partial Public Class Form2a
         ' returns 0 when there is no null, and then the whole value is used.
         due_to_null = InStr(Form1.selfil_srch_string(0), ChrW(0))
         If due_to_null Then
-            old_string = Left(Form1.selfil_srch_string(0), due_to_null - 1)
+            old_string = Strings.Left(Form1.selfil_srch_string(0), due_to_null - 1)
         Else
             old_string = Form1.selfil_srch_string(0)
         End If
@@ -138,7 +138,7 @@ Partial Public Class Form2a
         Dim due_to_null As Integer
         due_to_null = InStr(Form1.selfil_srch_string(1), ChrW(0))
         If due_to_null Then
-            old_string = Left(Form1.selfil_srch_string(1), due_to_null - 1)
+            old_string = Strings.Left(Form1.selfil_srch_string(1), due_to_null - 1)
         Else
             old_string = Form1.selfil_srch_string(1)
         End If
@@ -185,7 +185,7 @@ Partial Public Class Form2a
         Dim due_to_null As Integer
         due_to_null = InStr(Form1.selfil_srch_string(2), ChrW(0))
         If due_to_null Then
-            old_string = Left(Form1.selfil_srch_string(2), due_to_null - 1)
+            old_string = Strings.Left(Form1.selfil_srch_string(2), due_to_null - 1)
         Else
             old_string = Form1.selfil_srch_string(2)
         End If
@@ -228,7 +228,7 @@ Partial Public Class Form2a
         Dim due_to_null As Integer
         due_to_null = InStr(Form1.selfil_srch_string(3), ChrW(0))
         If due_to_null Then
-            old_string = Left(Form1.selfil_srch_string(3), due_to_null - 1)
+            old_string = Strings.Left(Form1.selfil_srch_string(3), due_to_null - 1)
         Else
             old_string = Form1.selfil_srch_string(3)
         End If
@@ -270,7 +270,7 @@ Partial Public Class Form2a
         Dim due_to_null As Integer
         due_to_null = InStr(Form1.selfil_srch_string(4), ChrW(0))
         If due_to_null Then
-            old_string = Left(Form1.selfil_srch_string(4), due_to_null - 1)
+            old_string = Strings.Left(Form1.selfil_srch_string(4), due_to_null - 1)
         Else
             old_string = Form1.selfil_srch_string(4)
         End If

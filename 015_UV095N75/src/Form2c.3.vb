@@ -35,89 +35,89 @@ Partial Public Class Form2c
                 End If
             End If
             If which_one = 2 Then
-                Form1.selfil_srch_condition(0) = Asc(Mid$(temp_selfil_line, (which_one - 1) * 33 + 138, 1))
-                If Form1.selfil_srch_condition(0) = 1 Then
+                Form1.selfil_srch_condition(1) = Asc(Mid$(temp_selfil_line, (which_one - 1) * 33 + 138, 1))
+                If Form1.selfil_srch_condition(1) = 1 Then
                     cbo_srch_condition2.SelectedIndex = 0
                 End If
-                If Form1.selfil_srch_condition(0) = 2 Then
+                If Form1.selfil_srch_condition(1) = 2 Then
                     cbo_srch_condition2.SelectedIndex = 1
                 End If
-                If Form1.selfil_srch_condition(0) = 3 Then
+                If Form1.selfil_srch_condition(1) = 3 Then
                     cbo_srch_condition2.SelectedIndex = 2
                 End If
-                If Form1.selfil_srch_condition(0) = 4 Then
+                If Form1.selfil_srch_condition(1) = 4 Then
                     cbo_srch_condition2.SelectedIndex = 3
                 End If
-                If Form1.selfil_srch_condition(0) = 5 Then
+                If Form1.selfil_srch_condition(1) = 5 Then
                     cbo_srch_condition2.SelectedIndex = 4
                 End If
-                If Form1.selfil_srch_condition(0) = 6 Then
+                If Form1.selfil_srch_condition(1) = 6 Then
                     cbo_srch_condition2.SelectedIndex = 5
                 End If
             End If
 
             If which_one = 3 Then
-                Form1.selfil_srch_condition(0) = Asc(Mid$(temp_selfil_line, (which_one - 1) * 33 + 138, 1))
-                If Form1.selfil_srch_condition(0) = 1 Then
+                Form1.selfil_srch_condition(2) = Asc(Mid$(temp_selfil_line, (which_one - 1) * 33 + 138, 1))
+                If Form1.selfil_srch_condition(2) = 1 Then
                     cbo_srch_condition3.SelectedIndex = 0
                 End If
-                If Form1.selfil_srch_condition(0) = 2 Then
+                If Form1.selfil_srch_condition(2) = 2 Then
                     cbo_srch_condition3.SelectedIndex = 1
                 End If
-                If Form1.selfil_srch_condition(0) = 3 Then
+                If Form1.selfil_srch_condition(2) = 3 Then
                     cbo_srch_condition3.SelectedIndex = 2
                 End If
-                If Form1.selfil_srch_condition(0) = 4 Then
+                If Form1.selfil_srch_condition(2) = 4 Then
                     cbo_srch_condition3.SelectedIndex = 3
                 End If
-                If Form1.selfil_srch_condition(0) = 5 Then
+                If Form1.selfil_srch_condition(2) = 5 Then
                     cbo_srch_condition3.SelectedIndex = 4
                 End If
-                If Form1.selfil_srch_condition(0) = 6 Then
+                If Form1.selfil_srch_condition(2) = 6 Then
                     cbo_srch_condition3.SelectedIndex = 5
                 End If
             End If
 
             If which_one = 4 Then
-                Form1.selfil_srch_condition(0) = Asc(Mid$(temp_selfil_line, (which_one - 1) * 33 + 138, 1))
-                If Form1.selfil_srch_condition(0) = 1 Then
+                Form1.selfil_srch_condition(3) = Asc(Mid$(temp_selfil_line, (which_one - 1) * 33 + 138, 1))
+                If Form1.selfil_srch_condition(3) = 1 Then
                     cbo_srch_condition4.SelectedIndex = 0
                 End If
-                If Form1.selfil_srch_condition(0) = 2 Then
+                If Form1.selfil_srch_condition(3) = 2 Then
                     cbo_srch_condition4.SelectedIndex = 1
                 End If
-                If Form1.selfil_srch_condition(0) = 3 Then
+                If Form1.selfil_srch_condition(3) = 3 Then
                     cbo_srch_condition4.SelectedIndex = 2
                 End If
-                If Form1.selfil_srch_condition(0) = 4 Then
+                If Form1.selfil_srch_condition(3) = 4 Then
                     cbo_srch_condition4.SelectedIndex = 3
                 End If
-                If Form1.selfil_srch_condition(0) = 5 Then
+                If Form1.selfil_srch_condition(3) = 5 Then
                     cbo_srch_condition4.SelectedIndex = 4
                 End If
-                If Form1.selfil_srch_condition(0) = 6 Then
+                If Form1.selfil_srch_condition(3) = 6 Then
                     cbo_srch_condition4.SelectedIndex = 5
                 End If
             End If
 
             If which_one = 5 Then
-                Form1.selfil_srch_condition(0) = Asc(Mid$(temp_selfil_line, (which_one - 1) * 33 + 138, 1))
-                If Form1.selfil_srch_condition(0) = 1 Then
+                Form1.selfil_srch_condition(4) = Asc(Mid$(temp_selfil_line, (which_one - 1) * 33 + 138, 1))
+                If Form1.selfil_srch_condition(4) = 1 Then
                     cbo_srch_condition5.SelectedIndex = 0
                 End If
-                If Form1.selfil_srch_condition(0) = 2 Then
+                If Form1.selfil_srch_condition(4) = 2 Then
                     cbo_srch_condition5.SelectedIndex = 1
                 End If
-                If Form1.selfil_srch_condition(0) = 3 Then
+                If Form1.selfil_srch_condition(4) = 3 Then
                     cbo_srch_condition5.SelectedIndex = 2
                 End If
-                If Form1.selfil_srch_condition(0) = 4 Then
+                If Form1.selfil_srch_condition(4) = 4 Then
                     cbo_srch_condition5.SelectedIndex = 3
                 End If
-                If Form1.selfil_srch_condition(0) = 5 Then
+                If Form1.selfil_srch_condition(4) = 5 Then
                     cbo_srch_condition5.SelectedIndex = 4
                 End If
-                If Form1.selfil_srch_condition(0) = 6 Then
+                If Form1.selfil_srch_condition(4) = 6 Then
                     cbo_srch_condition5.SelectedIndex = 5
                 End If
             End If
@@ -248,14 +248,14 @@ Partial Public Class Form2c
         End Try
     End Sub
 
-    Private Sub rb_sn_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rb_sn_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rb_sn_all.CheckedChanged
         ' Only records that the group changed. Nothing is written here.
         something_changed_in_gb_sn = True
         If rb_sn_all.Checked Then
         End If
     End Sub
 
-    Private Sub rb_cn_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub rb_cn_all_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rb_cn_all.CheckedChanged
         something_changed_in_gb_cn = True
     End Sub
 
@@ -314,7 +314,7 @@ Partial Public Class Form2c
     ''' <summary>
     ''' Re-checking raises CheckedChanged again with Checked True, so the message appears only once.
     ''' </summary>
-    Private Sub cb_ct1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cb_ct1_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cb_ct1.CheckedChanged
         If cb_ct1.Checked = False Then
             MsgBox("Card type 1 must always be checked")
             cb_ct1.Checked = True
@@ -325,7 +325,7 @@ Partial Public Class Form2c
     ''' Clears the flag on entry so that Leave writes only changes made during this visit to the
     ''' group.
     ''' </summary>
-    Private Sub gb_ct_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub gb_ct_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles gb_ct.Enter
         something_changed_in_gb_ct = False
     End Sub
 
@@ -333,7 +333,7 @@ Partial Public Class Form2c
     ''' Rewrites the card types only when a box in the group was changed since it was entered. Bytes
     ''' 1 to 104 and 110 to 305 are copied unchanged around the card type values.
     ''' </summary>
-    Private Sub gb_ct_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub gb_ct_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles gb_ct.Leave
         Dim temp_file As String
         Dim sinfile As String
         If something_changed_in_gb_ct = False Then Exit Sub
@@ -399,7 +399,7 @@ Partial Public Class Form2c
         End If
     End Sub
 
-    Private Sub cb_ct2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cb_ct2_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cb_ct2.CheckedChanged
         'adds to how_many_chk, Enter event first, then checkchanged event
         Dim how_man = how_many_chk()
         ' Setting Checked to False below raises CheckedChanged again for this box. That nested
@@ -416,7 +416,7 @@ Partial Public Class Form2c
         End If
     End Sub
 
-    Private Sub cb_ct3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cb_ct3_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cb_ct3.CheckedChanged
         'adds to how_many_chk, Enter event first, then checkchanged event
         Dim how_man = how_many_chk()
         If how_man > 5 Then
@@ -430,7 +430,7 @@ Partial Public Class Form2c
         End If
     End Sub
 
-    Private Sub cb_ct4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cb_ct4_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cb_ct4.CheckedChanged
         'adds to how_many_chk, Enter event first, then checkchanged event
         Dim how_man = how_many_chk()
         If how_man > 5 Then
@@ -444,7 +444,7 @@ Partial Public Class Form2c
         End If
     End Sub
 
-    Private Sub cb_ct5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cb_ct5_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cb_ct5.CheckedChanged
         'adds to how_many_chk, Enter event first, then checkchanged event
         Dim how_man = how_many_chk()
         If how_man > 5 Then
@@ -458,7 +458,7 @@ Partial Public Class Form2c
         End If
     End Sub
 
-    Private Sub cb_ct6_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cb_ct6_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cb_ct6.CheckedChanged
         'adds to how_many_chk, Enter event first, then checkchanged event
         Dim how_man = how_many_chk()
         If how_man > 5 Then
@@ -472,7 +472,7 @@ Partial Public Class Form2c
         End If
     End Sub
 
-    Private Sub cb_ct7_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cb_ct7_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cb_ct7.CheckedChanged
         'adds to how_many_chk, Enter event first, then checkchanged event
         Dim how_man = how_many_chk()
         If how_man > 5 Then
@@ -486,7 +486,7 @@ Partial Public Class Form2c
         End If
     End Sub
 
-    Private Sub cb_ct8_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cb_ct8_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cb_ct8.CheckedChanged
         'adds to how_many_chk, Enter event first, then checkchanged event
         Dim how_man = how_many_chk()
         If how_man > 5 Then
@@ -500,7 +500,7 @@ Partial Public Class Form2c
         End If
     End Sub
 
-    Private Sub cb_ct9_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cb_ct9_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cb_ct9.CheckedChanged
         'adds to how_many_chk, Enter event first, then checkchanged event
         Dim how_man = how_many_chk()
         If how_man > 5 Then
@@ -546,7 +546,7 @@ Partial Public Class Form2c
         End If
     End Function
 
-    Private Sub GroupBox1_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub GroupBox1_Enter(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles GroupBox1.Enter
 
     End Sub
 End Class

@@ -5,7 +5,7 @@ Partial Public Class Form2c
     ''' Stores filter 3's condition, derives its AND/OR bit from it, and splices both into
     ''' temp_selfil_line.
     ''' </summary>
-    Private Sub cbo_srch_condition3_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbo_srch_condition3_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbo_srch_condition3.SelectedValueChanged
         something_changed = True
         cbo_srch_condition3.BackColor = Color.White
         ' The flag and colour are set before this check, so clearing the selection marks a change
@@ -55,7 +55,7 @@ Partial Public Class Form2c
     ''' <summary>
     ''' Same as filter 3, for filter 4.
     ''' </summary>
-    Private Sub cbo_srch_condition4_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbo_srch_condition4_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbo_srch_condition4.SelectedValueChanged
         something_changed = True
         cbo_srch_condition4.BackColor = Color.White
         If cbo_srch_condition4.SelectedItem = Nothing Then Exit Sub
@@ -91,7 +91,7 @@ Partial Public Class Form2c
     ''' <summary>
     ''' Same as filter 3, for filter 5.
     ''' </summary>
-    Private Sub cbo_srch_condition5_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub cbo_srch_condition5_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cbo_srch_condition5.SelectedValueChanged
         something_changed = True
         cbo_srch_condition5.BackColor = Color.White
         If cbo_srch_condition5.SelectedItem = Nothing Then Exit Sub
@@ -127,7 +127,7 @@ Partial Public Class Form2c
     ''' <summary>
     ''' Sets or clears filter 1's OR bit and splices only that relation position.
     ''' </summary>
-    Private Sub lb_srch_relation1_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lb_srch_relation1_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lb_srch_relation1.SelectedValueChanged
         something_changed = True
         lb_srch_relation1.BackColor = Color.White
 
@@ -156,7 +156,7 @@ Partial Public Class Form2c
 
     End Sub
 
-    Private Sub lb_srch_relation2_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lb_srch_relation2_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lb_srch_relation2.SelectedValueChanged
         something_changed = True
         lb_srch_relation2.BackColor = Color.White
 
@@ -183,7 +183,7 @@ Partial Public Class Form2c
 
     End Sub
 
-    Private Sub lb_srch_relation3_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lb_srch_relation3_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lb_srch_relation3.SelectedValueChanged
         something_changed = True
         lb_srch_relation3.BackColor = Color.White
 
@@ -210,7 +210,7 @@ Partial Public Class Form2c
 
     End Sub
 
-    Private Sub lb_srch_relation4_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lb_srch_relation4_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lb_srch_relation4.SelectedValueChanged
         something_changed = True
         lb_srch_relation4.BackColor = Color.White
 
@@ -237,7 +237,7 @@ Partial Public Class Form2c
 
     End Sub
 
-    Private Sub lb_srch_relation5_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lb_srch_relation5_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lb_srch_relation5.SelectedValueChanged
         something_changed = True
         lb_srch_relation5.BackColor = Color.White
 
@@ -268,14 +268,14 @@ Partial Public Class Form2c
     ''' Stores filter 1's search text when focus leaves the box, but only if it differs from the
     ''' stored value.
     ''' </summary>
-    Private Sub txt_srch_string1_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txt_srch_string1_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_srch_string1.Leave
         txt_srch_string1.BackColor = Color.White
 
         Dim temp_file_string As String
         ' The stored text may carry Chr(0) padding; only the part before the first Chr(0) is
         ' compared. Leaving without a real edit exits before something_changed is set.
         If InStr(Form1.selfil_srch_string(0), Chr(0)) <> 0 Then
-            temp_file_string = Left(Form1.selfil_srch_string(0), InStr(Form1.selfil_srch_string(0), Chr(0)) - 1)
+            temp_file_string = Strings.Left(Form1.selfil_srch_string(0), InStr(Form1.selfil_srch_string(0), Chr(0)) - 1)
         Else
             temp_file_string = Form1.selfil_srch_string(0)
         End If
@@ -304,12 +304,12 @@ Partial Public Class Form2c
 
     End Sub
 
-    Private Sub txt_srch_string2_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txt_srch_string2_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_srch_string2.Leave
         txt_srch_string2.BackColor = Color.White
 
         Dim temp_file_string As String
         If InStr(Form1.selfil_srch_string(1), Chr(0)) <> 0 Then
-            temp_file_string = Left(Form1.selfil_srch_string(1), InStr(Form1.selfil_srch_string(1), Chr(0)) - 1)
+            temp_file_string = Strings.Left(Form1.selfil_srch_string(1), InStr(Form1.selfil_srch_string(1), Chr(0)) - 1)
         Else
             temp_file_string = Form1.selfil_srch_string(1)
         End If
@@ -337,12 +337,12 @@ Partial Public Class Form2c
 
     End Sub
 
-    Private Sub txt_srch_string3_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txt_srch_string3_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_srch_string3.Leave
         txt_srch_string3.BackColor = Color.White
 
         Dim temp_file_string As String
         If InStr(Form1.selfil_srch_string(2), Chr(0)) <> 0 Then
-            temp_file_string = Left(Form1.selfil_srch_string(2), InStr(Form1.selfil_srch_string(2), Chr(0)) - 1)
+            temp_file_string = Strings.Left(Form1.selfil_srch_string(2), InStr(Form1.selfil_srch_string(2), Chr(0)) - 1)
         Else
             temp_file_string = Form1.selfil_srch_string(2)
         End If
@@ -370,12 +370,12 @@ Partial Public Class Form2c
 
     End Sub
 
-    Private Sub txt_srch_string4_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txt_srch_string4_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_srch_string4.Leave
         txt_srch_string4.BackColor = Color.White
 
         Dim temp_file_string As String
         If InStr(Form1.selfil_srch_string(3), Chr(0)) <> 0 Then
-            temp_file_string = Left(Form1.selfil_srch_string(3), InStr(Form1.selfil_srch_string(3), Chr(0)) - 1)
+            temp_file_string = Strings.Left(Form1.selfil_srch_string(3), InStr(Form1.selfil_srch_string(3), Chr(0)) - 1)
         Else
             temp_file_string = Form1.selfil_srch_string(3)
         End If

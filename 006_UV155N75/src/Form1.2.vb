@@ -40,19 +40,19 @@ Partial Public Class Form1
     ''' <summary>
     ''' The level arrays are 99 by 99, indexed by segment and then by level.
     ''' </summary>
-    Dim nc_card_name(8) As String, nc_max_card_factors(8) As Byte, nl_value(98, 98) As Short, nl_name(98, 98) As String
+    Friend nc_card_name(8) As String, nc_max_card_factors(8) As Byte, nl_value(98, 98) As Short, nl_name(98, 98) As String
     Dim coff() As String
     Dim cmdline(1) As Object
     Dim rsp As String
-    Dim rtn As New Routines
-    Dim nf_pos(8, 255) As Short, nf_level_seg(8, 255) As Short, nf_cat_levels(8, 255) As Byte, nf_name(8, 255) As String, nf_format(8, 255) As Byte, nf_size(8, 255) As Byte, nf_type(8, 255) As Byte
-    Dim nr_format(255) As String
-    Dim univers_index_line(999) As String
-    Dim using_card(10) As Boolean
+    Friend rtn As New Routines
+    Friend nf_pos(8, 255) As Short, nf_level_seg(8, 255) As Short, nf_cat_levels(8, 255) As Byte, nf_name(8, 255) As String, nf_format(8, 255) As Byte, nf_size(8, 255) As Byte, nf_type(8, 255) As Byte
+    Friend nr_format(255) As String
+    Friend univers_index_line(999) As String
+    Friend using_card(10) As Boolean
     Dim print_page_count_2 As Integer = 1
     Dim line_no As Integer
     Dim display_program_name As String = "Static Index"
-    Dim selfil_line(999) As String
+    Friend selfil_line(999) As String
     Dim selfil_file_size As Integer      'number of entries in an index file
     Dim selfil_max_sets As Integer       'max number of datasets in file
     Dim selfil_max_cards As Integer      'max number of cardsets within a dataset within a file
@@ -62,11 +62,11 @@ Partial Public Class Form1
     Dim selfil_set_nr(12) As Byte        'contains the relative set numbers of the last card read
     Dim selfil_card_nr(12) As Byte       'contains alpha card sequence within a set
     Dim selfil_for_file As Byte          'UV files for which this index is valid
-    Dim selfil_srch_card_type(4) As Byte 'contains card types associated with item names
-    Dim selfil_srch_item_nr(4) As Byte   'contains factor/header/logical numbers
-    Dim selfil_srch_condition(4) As Byte 'contains conditions which must be met
-    Dim selfil_srch_relation(4) As Byte  'contains relationships between search conditions
-    Dim selfil_srch_string(4) As String  'contains the values of the selection data
+    Friend selfil_srch_card_type(4) As Byte 'contains card types associated with item names
+    Friend selfil_srch_item_nr(4) As Byte   'contains factor/header/logical numbers
+    Friend selfil_srch_condition(4) As Byte 'contains conditions which must be met
+    Friend selfil_srch_relation(4) As Byte  'contains relationships between search conditions
+    Friend selfil_srch_string(4) As String  'contains the values of the selection data
     Dim selfil_number_of_searchs As Byte 'number of selection statements
     Dim selfil_number_of_lines As Integer
     Dim selfil_progname As String
@@ -197,7 +197,7 @@ Partial Public Class Form1
                 FilePut(1, univers_index_index_lock)
                 univers_index_max_tables = 0
                 FilePut(1, univers_index_max_tables)
-                univers_index_first_buffer = StrDup(43, Chr(0))
+                univers_index_first_buffer = StrDup(417, Chr(0))
                 FilePut(1, univers_index_first_buffer, , False)
                 FileClose(1)
             End If

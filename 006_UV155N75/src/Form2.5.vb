@@ -243,10 +243,7 @@ Partial Public Class Form2
         End Try
     End Sub
 
-    ''' <summary>
-    ''' This handler has no Handles clause, so it runs only if it is attached with AddHandler.
-    ''' </summary>
-    Private Sub num_static_set_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub num_static_set_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles num_static_set.Leave
         Try
             ' Leaving the control without changing its value does not mark the filter as changed.
             ' The Decimal value is stored in a Byte, so the control's range must stay within 0 to

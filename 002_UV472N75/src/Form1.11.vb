@@ -41,7 +41,7 @@ Partial Public Class Form1
 				
 				' Each record is 5 bytes: a 4-byte Single score, then a 1-byte ordered flag.
 				' Positions are 1-based, so record 3 starts at byte 11.
-				FileSeek(16, ((k - 1) * 5) + 1)
+				Seek(16, ((k - 1) * 5) + 1)
 				FileGet(16, _VitalityScore)
 				FileGet(16, OrderedAssessment)
 				
@@ -57,7 +57,7 @@ Partial Public Class Form1
 				If k < SalesInStudy Then
 					' This reads the score of record k+1. Equal scores move the rank up half a
 					' step.
-					FileSeek(16, ((k) * 5) + 1)
+					Seek(16, ((k) * 5) + 1)
 					FileGet(16, PrevAssessment)
 					If _VitalityScore = PrevAssessment Then
 						Rank = Rank + 0.5
@@ -121,7 +121,7 @@ Partial Public Class Form1
 		
 	End Sub
 	
-	Sub Stats(ByVal NumArray() As Single, ByVal Mean As Single, ByVal Median As Single, ByVal StanDev As Single, ByVal Min As Single, ByVal Max As Single)
+	Sub Stats(ByVal NumArray() As Single, ByRef Mean As Single, ByRef Median As Single, ByRef StanDev As Single, ByRef Min As Single, ByRef Max As Single)
 		
 		Dim i As Integer
 		Dim j As Integer

@@ -227,9 +227,9 @@ Partial Public Class Form1
 
             ' The caption shows the 3-digit selection number, then the first 40 characters of its
             ' line in proper case.
-            Me.gb_selfil_selection.Text = "Selfil Selection = " + Format((u011_current_selfil), "000 " + StrConv(Microsoft.VisualBasic.Mid(selfil_line(u011_current_selfil), 1, 40), VbStrConv.ProperCase))
+            Me.gb_selfil_selection.Text = "Selfil Selection = " + Format((u011_current_selfil), "000") + " " + StrConv(Microsoft.VisualBasic.Mid(selfil_line(u011_current_selfil), 1, 40), VbStrConv.ProperCase)
 
-            Me.gb_sales_ratio_report_selection.Text = "Sales Ratio Report Selection = " + Format((u011_sales_ratio_report), "000 " + StrConv(Microsoft.VisualBasic.Mid(sales_ratio_line(u011_sales_ratio_report), 1, 40), VbStrConv.ProperCase))
+            Me.gb_sales_ratio_report_selection.Text = "Sales Ratio Report Selection = " + Format((u011_sales_ratio_report), "000") + " " + StrConv(Microsoft.VisualBasic.Mid(sales_ratio_line(u011_sales_ratio_report), 1, 40), VbStrConv.ProperCase)
 
         Catch ex As Exception
             MsgBox("Form1_Load rtn failed: " + ex.ToString)

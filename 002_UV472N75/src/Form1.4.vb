@@ -372,7 +372,7 @@ Partial Public Class Form1
         Dim print_stg As String
         Dim packed_name As String
         Dim packed_value_string As String
-        Dim sbk_item_value(10) As String
+        Dim sbk_item_value(10, 1) As String
         Dim print_string As String
         line = Nothing
         Try
@@ -443,7 +443,7 @@ Partial Public Class Form1
 
                         Call Format_Break_Fields(sbk_item_value)
                         For hws = 1 To 10
-                            FilePut(13, sbk_item_value(hws), , False)
+                            FilePut(13, sbk_item_value(hws, 1), , False)
                         Next
 
                         'Below is Chi sqr file stuff

@@ -1,0 +1,75 @@
+''' <summary>
+''' Univers.Routines' Btrieve routines on the stand-in, with the data of tests/009_btrnet/data:
+''' U020NC70.USR names table 1 BASE (64-byte records: 3-byte number, NAME 10, CLASS 1; key 0 the
+''' number, key 1 the name) and CD02..CD09 (empty). BASE rows: ALLEN R, BAKER R, BELL C, COOK R,
+''' DAY R.
+''' </summary>
+Public Class U013_BtrieveRoutinesTests
+
+    Private Shared Function NewRoutines(ByVal dir As String) As Univers.Routines
+        Dim rtn As New Univers.Routines
+        rtn.z_data_path = dir
+        rtn.z_lsn = "1"
+        Return rtn
+    End Function
+
+    ''' <summary>Runs SelFil to its end and returns the names of the records it hands back.</summary>
+    Private Shared Function Run_Selfil(ByVal rtn As Univers.Routines, ByVal low As String, ByVal high As String, ByRef max_rcds As Object, Optional ByVal update_class_of As String = Nothing) As String()
+        ' The line: card 1 only (byte 105), no related cards (byte 123), one criterion at byte 136:
+        ' table 1, field 1, "=" (code 1), flags 0, value "R".
+        Dim line As Object = StrDup(320, Chr(0))
+        Mid(line, 105, 1) = Chr(1)
+        Mid(line, 123, 1) = Chr(1)
+        Mid(line, 136, 5) = Chr(1) & Chr(1) & Chr(1) & Chr(0) & "R"
+        Dim chain As Object = StrDup(320, Chr(0))
+        Dim nf_type(8, 254) As Integer, nf_pos(8, 254) As Integer, nf_size(8, 254) As Integer
+        nf_type(0, 0) = 1 : nf_pos(0, 0) = 14 : nf_size(0, 0) = 1
+        Dim t As Object = nf_type, p As Object = nf_pos, z As Object = nf_size
+        Dim abort As Object = 0, er As Object = 0, msg As Object = "", eof As Object = 0, eoc As Object = 0
+        Dim key_nr As Object = 2, lo As Object = low, hi As Object = high, find As Object = 0, rate As Object = 1, processed As Object = 0
+        Dim names As New List(Of String)
+        Do
+            rtn.SelFil(abort, er, msg, eof, eoc, line, chain, key_nr, lo, hi, find, rate, max_rcds, processed, z, p, t)
+            If eof = -1 OrElse abort = -1 OrElse names.Count > 9 Then Exit Do
+            names.Add(Trim(Mid(rtn.DBuf(1), 4, 10)))
+            If names.Last() = update_class_of Then
+                Mid(rtn.DBuf(1), 14, 1) = "X"
+                rtn.Btrieve_Update(abort, eof, key_nr, lo, line, 1, False)
+            End If
+        Loop
+        Assert.Equal(0, CInt(abort))
+        Return names.ToArray()
+    End Function
+
+    <Fact>
+    Public Sub SelFil_returns_the_records_in_range_that_pass_and_Btrieve_Update_writes_one_back()
+        Ui.Run(Sub()
+                   Dim dir = BtrTestData.NewFolder()
+                   Dim rtn = NewRoutines(dir)
+                   Dim shown = Ui.Messages.Count
+                   Dim max_rcds As Object = 0
+                   ' ALLEN is below the range, BELL fails the criterion, DAY is past "CZ".
+                   Assert.Equal({"BAKER", "COOK"}, Run_Selfil(rtn, "B", "CZ", max_rcds, "BAKER"))
+                   Assert.Equal(5, CInt(max_rcds))
+                   Assert.Contains("BAKER     X", File.ReadAllText(dir & "base.btr"))
+                   ' A range past the last record ends at the end of the file; BAKER no longer passes.
+                   Assert.Equal({"COOK", "DAY"}, Run_Selfil(rtn, "B", "~", max_rcds))
+                   Assert.Equal(shown, Ui.Messages.Count)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Btrieve_Stat_gives_each_tables_record_count()
+        Ui.Run(Sub()
+                   Dim rtn = NewRoutines(BtrTestData.NewFolder())
+                   rtn.Btrieve_Stat()
+                   Assert.Equal(0S, rtn.BStat)
+                   ' Record length at byte 1, record count (4 bytes, low first) at byte 7.
+                   Assert.Equal(64, Asc(Mid(rtn.DBuf(1), 1, 1)))
+                   Assert.Equal(5, Asc(Mid(rtn.DBuf(1), 7, 1)))
+                   Assert.Equal(0, Asc(Mid(rtn.DBuf(2), 7, 1)))
+                   rtn.Btrieve_Stat_Close()
+                   Assert.Equal(0S, rtn.BStat)
+               End Sub)
+    End Sub
+End Class

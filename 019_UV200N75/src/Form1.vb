@@ -873,6 +873,7 @@ Public Class Form1
                         MsgBox("You have exceeded max nr of Labels allowed. (" & My.Forms.Form3.udl_max_compiled & ")" & Chr(13) & _
                             RSet(Format(My.Forms.Form3.ud, "###0"), 4) & " " & My.Forms.Form3.univers_data(My.Forms.Form3.ud) & _
                             Chr(13) & "Stop and change your valgen code.", MsgBoxStyle.Critical)
+                        FileClose(1)
                         Exit Sub
                     End If
                 End If
@@ -883,6 +884,7 @@ Public Class Form1
                         MsgBox("You have exceeded max nr of Include Tables allowed. (" & My.Forms.Form3.udi_max_compiled & ")" & Chr(13) & _
                             RSet(Format(My.Forms.Form3.ud, "###0"), 4) & " " & My.Forms.Form3.univers_data(My.Forms.Form3.ud) & _
                             Chr(13) & "Stop and change your valgen code.", MsgBoxStyle.Critical)
+                        FileClose(1)
                         Exit Sub
                     End If
                 End If
@@ -891,6 +893,7 @@ Public Class Form1
                     MsgBox("You have exceeded max nr of source lines allowed. (" & My.Forms.Form3.univers_data_max_compiled & ")" & Chr(13) & _
                         RSet(Format(My.Forms.Form3.ud, "###0"), 4) & " " & My.Forms.Form3.univers_data(My.Forms.Form3.ud) & _
                         Chr(13) & "Stop and change your valgen code.", MsgBoxStyle.Critical)
+                    FileClose(1)
                     Exit Sub
                 End If
             Loop

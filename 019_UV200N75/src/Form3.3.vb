@@ -19,16 +19,16 @@ Partial Public Class Form3
     ''' VB array bounds are upper indexes, so (6000) gives 6001 entries, 0 to 6000. Keep this count
     ''' and the bound the same.
     ''' </summary>
-    Dim univers_data_max_compiled As Integer = 6000
-    Dim univers_data(6000) As String
-    Dim univers_data_label(400) As String               'labels = 400;      
-    Dim udl_max_compiled As Integer = 400
+    Friend univers_data_max_compiled As Integer = 6000
+    Friend univers_data(6000) As String
+    Friend univers_data_label(400) As String               'labels = 400;      
+    Friend udl_max_compiled As Integer = 400
     ''' <summary>
     ''' (999) gives the 1000 entries of data_max_ms.
     ''' </summary>
-    Dim univers_data_ms(999) As Object                  'data_max_ms=1000;
-    Dim univers_data_include(100) As String             'includes = 100;      
-    Dim udi_max_compiled As Integer = 100
+    Friend univers_data_ms(999) As Object                  'data_max_ms=1000;
+    Friend univers_data_include(100) As String             'includes = 100;      
+    Friend udi_max_compiled As Integer = 100
 
     ''' <summary>
     ''' Upper bound 6 gives the 7 argument slots, 0 to 6.

@@ -289,6 +289,8 @@ Partial Public Class Form3
                 disp_error_msg_txt = "Invalid Command."
                 disp_error_msg_variable = Mid(current_command_line, 1, 1)
                 Display_Error_Msg()
+                current_command_seq_nr += 1
+                Exit Sub
             End If
 
             'Update debug code listbox
@@ -377,8 +379,7 @@ Partial Public Class Form3
                     disp_error_msg_txt = "Invalid Command."
                     disp_error_msg_variable = Mid(current_command_line, 1, 1)
                     Display_Error_Msg()
-                    ' An unknown command leaves current_command_seq_nr unchanged, so the next call
-                    ' lands on the same line again.
+                    current_command_seq_nr += 1
                     Exit Sub
             End Select
 

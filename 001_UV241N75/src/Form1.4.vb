@@ -127,7 +127,7 @@ Partial Public Class Form1
                                 ' each reduced by 1. Card 0 gets 39 blanks so the later columns
                                 ' stay aligned.
                                 screen_factor_string = nf_name(ud_card_type - 1, ud_item_nr - 1)
-                                ud_nf = Asc(nf_format(ud_card_type - 1, ud_item_nr - 1))
+                                ud_nf = nf_format(ud_card_type - 1, ud_item_nr - 1)
                                 screen_factor_string = screen_factor_string & " " & Mid(nr_format(ud_nf), 1, 18)
                             Else
                                 screen_factor_string = Space(39)

@@ -305,9 +305,7 @@ Partial Public Class Form5
                         If nr_idx > 0 Then
 
                             ud_data_format = Form1.nf_name(nr_idx - 1, nf_idx - 1)
-                            ' Asc takes the character code of the first character of the format
-                            ' entry, not its digit value, and that code selects the nr_format row.
-                            nr_format_idx = Asc(CStr(Form1.nf_format(nr_idx - 1, nf_idx - 1)))
+                            nr_format_idx = Form1.nf_format(nr_idx - 1, nf_idx - 1)
                             ud_data_format = ud_data_format & " " & Mid(Form1.nr_format(nr_format_idx), 1, 18)
 
                         Else

@@ -72,9 +72,9 @@ Partial Public Class Form1
                         nc_nr = Asc(Mid(Form2.ud_data_pre_format(Form2.ud), 2, 1))
                         If nf_nr > 0 Then
                             temp_ud_item_name = nf_name(nf_nr - 1, nc_nr - 1)
-                            ' nf_format holds a character whose code indexes nr_format. The first
+                            ' nf_format holds the format number that indexes nr_format. The first
                             ' 18 characters of that entry follow the item name.
-                            nr_nr = Asc(nf_format(nf_nr - 1, nc_nr - 1))
+                            nr_nr = nf_format(nf_nr - 1, nc_nr - 1)
                             temp_ud_item_name = temp_ud_item_name & " " & Mid(nr_format(nr_nr), 1, 18)
                         Else
                             temp_ud_item_name = Space(39)
@@ -132,7 +132,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub ListBox1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ListBox1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.Click
         ' Clearing the selection on every click keeps the list display-only.
         ListBox1.SelectedItem = Nothing
     End Sub
@@ -176,7 +176,7 @@ Partial Public Class Form1
         End Try
     End Sub
 
-    Private Sub ListBox3_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ListBox3_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox3.Click
         ListBox3.SelectedItem = Nothing
     End Sub
 

@@ -60,11 +60,7 @@ Partial Public Class Form3
             End If
 
             If Val(PARM(6)) > 0 And Val(PARM(13)) > 0 Then
-                If MARKET(1) <> 0 Then
-                    MARKET(2) = WGT_ESTIM
-                Else
-                    MARKET(1) = WGT_ESTIM
-                End If
+                MARKET(C) = WGT_ESTIM
                 C = C + 1
             End If
 

@@ -235,7 +235,7 @@ Partial Public Class Form3
             Offset = 25
             ' A PARM(18) ending in "2)" turns on the total adjustments, the
             ' ratio-with-estimate row and the statistics block.
-            If Right(PARM(18), 2) = "2)" Then
+            If Strings.Right(PARM(18), 2) = "2)" Then
 
                 line = LSet(" Total Adjustments: ", 36)
                 For x = 1 To 5
@@ -318,9 +318,9 @@ Partial Public Class Form3
 
 104:            RatioEstStats()
 
-105:            If Right(PARM(18), 2) = "2)" Then
+105:            If Strings.Right(PARM(18), 2) = "2)" Then
                 'print ratio X 2+
-                line = LSet(" Ratio with " & Left(PARM(24), 3) & " Estimate:", 42)
+                line = LSet(" Ratio with " & Strings.Left(PARM(24), 3) & " Estimate:", 42)
                 For x = 1 To 5
                     If S_DIST(x) <= MaxDist And x <= NO_COMP Then
                         line = line & RSet(Format(RatioEst(x), "0.00000"), 18)
@@ -387,7 +387,7 @@ Partial Public Class Form3
 
             'Print the average adjusted sales price
             'Print std.dev. and c.o.v.
-            If Right(PARM(18), 2) = "2)" Then
+            If Strings.Right(PARM(18), 2) = "2)" Then
 
                 ' Padding to 50 characters starts "Std. Deviation:" at the same column on both
                 ' statistics lines.
@@ -413,7 +413,7 @@ Partial Public Class Form3
 
                 'Print the average Ratio of the estimate to the average adjusted Sale price
                 'Print the std.dev. of the ratio
-108:                line = LSet(" Average " & Left(PARM(24), 3) & " ratio to A.S.P.:        " & Format(AvgRatioEst, "##0.00000"), 50)
+108:                line = LSet(" Average " & Strings.Left(PARM(24), 3) & " ratio to A.S.P.:        " & Format(AvgRatioEst, "##0.00000"), 50)
                 line = line & "Std. Deviation:"
                 If RatioStdDev > 9999 Then
                     line = line & LSet(RSet(Format(RatioStdDev, "######0.00"), 10), 15)

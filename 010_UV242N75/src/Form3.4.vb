@@ -33,6 +33,7 @@ Partial Public Class Form3
             If CLUST_FLG <> 0 Then
                 CUR_CLUST = 0
                 For n = 1 To TOT_CLUST
+                    Get_Nbhd_Group(n)
                     If FFP(4) = NbhdGrp(0) Then
                         CUR_CLUST = n
                         Exit For
@@ -113,6 +114,7 @@ Partial Public Class Form3
                             Cmd_Display()
                         End If
 
+                        Get_Nbhd_Group(CUR_CLUST)
                         CL_START = Val(CL_NDX)
                         CL_ITER = Val(CL_NO)
 650:
@@ -125,6 +127,12 @@ Partial Public Class Form3
                             ACTIV_FLG = Not ACTIV_FLG
                             row_value = SAV_CSR
                             col_value = SAV_COL
+                            VB.FileSystem.Seek(14, file14_rcd_len * (CL_START + N2 - 2) + nbhd_rcd_lgth + 1)
+                            Key = Space(4)
+                            VB.FileSystem.FileGet(14, Key)
+                            SALE_REC = Form1.rtn.Convert_String_to_True_Integer(Key)
+                            VB.FileSystem.Seek(15, file15_rcd_len * (Val(SALE_REC) - 1) + 1)
+                            Get_Sales_Set_Data()
 658:
 
 659:
@@ -155,11 +163,14 @@ Partial Public Class Form3
                     display_string = "Searching File"
                     Cmd_Display()
                 End If
-                For N2 = 1 To NO_SALES
+                ' Record 1 is the header, which the count includes, so the sales are records 2 on.
+                For N2 = 2 To NO_SALES
                     SAV_CSR = CSRLIN
                     ACTIV_FLG = Not ACTIV_FLG
                     row_value = SAV_CSR
                     col_value = 1
+                    VB.FileSystem.Seek(15, file15_rcd_len * (N2 - 1) + 1)
+                    Get_Sales_Set_Data()
 
                     If SubjectCheck(FFP) <> 0 Then
                         compdist()

@@ -169,6 +169,7 @@ Public Class Engine
         Dim h As Integer = Handle_Of(pos)
         If Not Cursors.TryGetValue(h, c) Then Return 3
         Dim t As Table = c.Table
+        Refresh(t)
         Select Case op
             Case 1
                 Cursors.Remove(h)
@@ -312,6 +313,27 @@ Public Class Engine
         Snapshot = Nothing
     End Sub
 
+    ''' <summary>
+    ''' Reads the file again when another program (another process with its own stand-in) has
+    ''' written it since; each cursor stays on the record with the same bytes, or else where that
+    ''' record was.
+    ''' </summary>
+    Private Shared Sub Refresh(ByVal t As Table)
+        If t.Disk_Stamp() = t.Stamp Then Return
+        Dim fresh As Table = Table.Load(t.FullPath)
+        If fresh Is Nothing Then Return
+        t.Records = fresh.Records
+        t.NextSeq = fresh.NextSeq
+        t.Stamp = fresh.Stamp
+        For Each c In Cursors.Values
+            If c.Table Is t AndAlso c.Current IsNot Nothing Then
+                Dim old As Table.Rec = c.Current
+                Dim same As Table.Rec = t.Records.FirstOrDefault(Function(x) x.Data.SequenceEqual(old.Data))
+                If same IsNot Nothing Then c.Current = same Else c.Deleted = True
+            End If
+        Next
+    End Sub
+
     Private Shared Function Handle_Of(ByVal pos As String) As Integer
         If pos Is Nothing OrElse Not pos.StartsWith("BTRV#") Then Return 0
         Dim e As Integer = pos.IndexOf("#"c, 5)
@@ -328,7 +350,9 @@ Public Class Engine
         Dim full As String = Find_File(name)
         If full Is Nothing Then Return 12
         Dim t As Table = Nothing
-        If Not Tables.TryGetValue(full, t) Then
+        If Tables.TryGetValue(full, t) Then
+            Refresh(t)
+        Else
             Try
                 t = Table.Load(full)
             Catch ex As Exception
@@ -346,19 +370,19 @@ Public Class Engine
         Return 0
     End Function
 
-    ''' <summary>Backslashes become slashes and each part of the path is matched without regard to case.</summary>
+    ''' <summary>
+    ''' Backslashes become slashes and each part of the path is matched against the names on disk,
+    ''' exactly if it can be, else without regard to case; the result carries the names as on disk.
+    ''' </summary>
     Private Shared Function Find_File(ByVal name As String) As String
-        Dim p As String = name.Replace("\"c, "/"c)
-        If File.Exists(p) Then Return Path.GetFullPath(p)
-        Dim full As String = Path.GetFullPath(p)
+        Dim full As String = Path.GetFullPath(name.Replace("\"c, "/"c))
         Dim cur As String = "/"
         For Each part In full.Split(New Char() {"/"c}, StringSplitOptions.RemoveEmptyEntries)
-            Dim nxt As String = Path.Combine(cur, part)
-            If Not File.Exists(nxt) AndAlso Not Directory.Exists(nxt) Then
-                If Not Directory.Exists(cur) Then Return Nothing
-                nxt = Directory.GetFileSystemEntries(cur).FirstOrDefault(Function(x) String.Equals(Path.GetFileName(x), part, StringComparison.OrdinalIgnoreCase))
-                If nxt Is Nothing Then Return Nothing
-            End If
+            If Not Directory.Exists(cur) Then Return Nothing
+            Dim entries() As String = Directory.GetFileSystemEntries(cur)
+            Dim nxt As String = entries.FirstOrDefault(Function(x) Path.GetFileName(x) = part)
+            If nxt Is Nothing Then nxt = entries.FirstOrDefault(Function(x) String.Equals(Path.GetFileName(x), part, StringComparison.OrdinalIgnoreCase))
+            If nxt Is Nothing Then Return Nothing
             cur = nxt
         Next
         If File.Exists(cur) Then Return cur

@@ -37,6 +37,13 @@ Friend Class Table
     Friend Records As New List(Of Rec)
     Friend NextSeq As Integer = 1
     Friend OpenCount As Integer
+    ''' <summary>Size and write time of the file as last read or written here.</summary>
+    Friend Stamp As String
+
+    Friend Function Disk_Stamp() As String
+        Dim fi As New FileInfo(FullPath)
+        Return fi.Length & "/" & fi.LastWriteTimeUtc.Ticks
+    End Function
 
     Friend Shared Function Load(ByVal path As String) As Table
         Dim t As New Table With {.FullPath = path}
@@ -85,6 +92,7 @@ Friend Class Table
             End If
             i += 1
         Loop
+        t.Stamp = t.Disk_Stamp()
         Return t
     End Function
 
@@ -102,6 +110,7 @@ Friend Class Table
             sb.Append("|").Append(ControlChars.Lf)
         Next
         File.WriteAllText(FullPath, sb.ToString(), Text.Encoding.ASCII)
+        Stamp = Disk_Stamp()
     End Sub
 
     Private Shared Function Unescape(ByVal s As String) As Byte()

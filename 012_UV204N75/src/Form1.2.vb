@@ -2,7 +2,6 @@ Option Explicit On
 Imports Microsoft.VisualBasic.ControlChars
 Imports System
 Imports System.IO
-Imports System.IO.FileStream
 Imports System.Globalization.DaylightTime
 Imports System.Drawing.Printing
 

@@ -56,7 +56,11 @@ Partial Public Class Form1
 
     Private Sub Button_Export_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_Export.MouseDown
         Try
-
+            ' The right button exports to Excel instead of a text file.
+            If e.Button = Windows.Forms.MouseButtons.Right Then
+                doing_excel_files = True
+                Process_Export()
+            End If
         Catch ex As Exception
             MsgBox("Button_Export_MouseDown rtn failed: " & ex.ToString, MsgBoxStyle.OkOnly)
         End Try
@@ -93,8 +97,8 @@ Partial Public Class Form1
             fileExport.Filter = "Text Files (*.txt)|*.txt|All files (*.*)|*.*"
             fileExport.ShowHelp = False
 
-            ' doing_excel_files is set to False just before this routine is called, so the dialog
-            ' is always shown.
+            ' A text export asks for the file; an Excel export (right button) fills a new
+            ' workbook instead.
             If doing_excel_files = False Then
                 ' ShowDialog returns a DialogResult. Comparing it with MsgBoxResult works because
                 ' OK and Cancel have the same numeric values in both enums.
@@ -117,6 +121,10 @@ Partial Public Class Form1
                     MsgBox("you have canceled the export")
                     Exit Sub
                 End If
+            Else
+                ul = CInt(Mid(ListBox1.SelectedItem.ToString, 2, 3))
+                return_ul = ListBox1.SelectedIndex
+                Form2.Export_Excel()
             End If
 
         Catch ex As Exception
@@ -140,7 +148,11 @@ Partial Public Class Form1
     Private Sub Button_Import_MouseDown(ByVal sender As Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button_Import.MouseDown
 
         Try
-
+            ' The right button imports from an Excel file instead of a text file.
+            If e.Button = Windows.Forms.MouseButtons.Right Then
+                doing_excel_files = True
+                Process_Import()
+            End If
         Catch ex As Exception
             MsgBox("Button_Import_MouseDown rtn failed: " & ex.ToString, MsgBoxStyle.OkOnly)
         End Try
@@ -194,6 +206,9 @@ Partial Public Class Form1
                     Form2.Process_Import_Value_Table()
 
                     ProgressBar1.Visible = False
+                    MsgBox("Import Complete")
+                Else
+                    Form2.Import_Excel()
                     MsgBox("Import Complete")
                 End If
 

@@ -356,6 +356,7 @@ Partial Public Class Form1
     Private ElmFmt As String
     Private EdFmt As String
     Private ColNbr As String
+    Private Table_Nbr As Integer
     Private RowNbr As String
     Private Dash As String
     Private UMargin As Integer

@@ -118,7 +118,7 @@ Partial Public Class Form2
         End Try
     End Sub
 
-    Private Sub txt_element_value_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txt_element_value_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_element_value.Leave
         Try
 
             ' The cell index is zero-based, so cm_row1 = 1 and cm_rb_row = 3 give row 1 + 3 - 2 =
@@ -159,7 +159,7 @@ Partial Public Class Form2
         End Try
     End Sub
 
-    Private Sub txt_element_name_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub txt_element_name_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_element_name.Leave
         Try
 
             If txt_element_name.Text = ud_cell_element_desc(ListBox1.SelectedIndex) Then
@@ -174,7 +174,7 @@ Partial Public Class Form2
         End Try
     End Sub
 
-    Private Sub num_element_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub num_element_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles num_element.Leave
         Dim x As Integer
         Dim row_cnt As Integer
         Dim col_cnt As Integer
@@ -240,7 +240,7 @@ Partial Public Class Form2
         End Try
     End Sub
 
-    Private Sub lb_element_type_Leave(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub lb_element_type_Leave(ByVal sender As Object, ByVal e As System.EventArgs) Handles lb_element_type.Leave
         Try
 
 

@@ -252,8 +252,8 @@ Partial Public Class Form2
             Call Put_Excel_Cell()
 
             For col = 0 To ud_col_count - 1
-                ' Each column moves one letter to the right of the previous cell.
-                cell_letter = Chr(Asc(cell_letter) + 1)
+                ' Column col + 1 past A: B to Z, then AA, AB ...
+                cell_letter = If(col < 25, "", Chr(64 + (col + 1) \ 26)) & Chr(65 + (col + 1) Mod 26)
                 cell_value = ud_col_hdr_value(col).ToString
                 Call Put_Excel_Cell()
             Next
@@ -268,7 +268,7 @@ Partial Public Class Form2
                     cell_value = ud_row_hdr_value(row).ToString
                     Call Put_Excel_Cell()
                     For col = 0 To ud_col_count - 1
-                        cell_letter = Chr(Asc(cell_letter) + 1)
+                        cell_letter = If(col < 25, "", Chr(64 + (col + 1) \ 26)) & Chr(65 + (col + 1) Mod 26)
                         ' Types above 2 are written between quote characters. Numbers are written
                         ' through ToString.
                         If ud_cell_element_type(ele) > 2 Then
@@ -358,7 +358,7 @@ Partial Public Class Form2
 
             ' Same cell layout and type rules as Export_Excel and the delimited import.
             For col = 0 To ud_col_count - 1
-                cell_letter = Chr(Asc(cell_letter) + 1)
+                cell_letter = If(col < 25, "", Chr(64 + (col + 1) \ 26)) & Chr(65 + (col + 1) Mod 26)
                 Call Get_Excel_Cell()
                 Select Case ud_col_hdr_type
                     Case Is = 1
@@ -393,7 +393,7 @@ Partial Public Class Form2
                     End Select
 
                     For col = 0 To ud_col_count - 1
-                        cell_letter = Chr(Asc(cell_letter) + 1)
+                        cell_letter = If(col < 25, "", Chr(64 + (col + 1) \ 26)) & Chr(65 + (col + 1) Mod 26)
                         Call Get_Excel_Cell()
                         Select Case ud_cell_element_type(ele)
                             Case Is = 1
@@ -451,10 +451,20 @@ Partial Public Class Form2
         ' This rtn sorts the row header of the current value table loaded array.
 
         Try
-            ' Only the first ud_row_count headers are sorted. ud_element rows stay where they are,
-            ' so cells are not moved with their headers. All sorted values must be of one
-            ' comparable type, otherwise Array.Sort throws and the message is shown.
-            Call Array.Sort(ud_row_hdr_value, 0, ud_row_count)
+            ' Only the first ud_row_count headers are sorted, and each row of cells follows its
+            ' header. All sorted values must be of one comparable type, otherwise Array.Sort
+            ' throws and the message is shown.
+            Dim order(98) As Integer
+            Dim old(,,) As Object = CType(ud_element.Clone(), Object(,,))
+            For row = 0 To 98 : order(row) = row : Next
+            Call Array.Sort(ud_row_hdr_value, order, 0, ud_row_count)
+            For row = 0 To ud_row_count - 1
+                For col = 0 To 98
+                    For ele = 0 To 9
+                        ud_element(row, col, ele) = old(order(row), col, ele)
+                    Next
+                Next
+            Next
 
         Catch ex As Exception
             MsgBox("Sort_Row_Hdr rtn failed: " & ex.ToString)
@@ -465,9 +475,19 @@ Partial Public Class Form2
         ' This rtn sorts the col header of the current value table loaded array.
 
         Try
-            ' Only the first ud_col_count headers are sorted. ud_element columns are not moved
-            ' with them.
-            Call Array.Sort(ud_col_hdr_value, 0, ud_col_count)
+            ' Only the first ud_col_count headers are sorted, and each column of cells follows
+            ' its header.
+            Dim order(98) As Integer
+            Dim old(,,) As Object = CType(ud_element.Clone(), Object(,,))
+            For col = 0 To 98 : order(col) = col : Next
+            Call Array.Sort(ud_col_hdr_value, order, 0, ud_col_count)
+            For col = 0 To ud_col_count - 1
+                For row = 0 To 98
+                    For ele = 0 To 9
+                        ud_element(row, col, ele) = old(row, order(col), ele)
+                    Next
+                Next
+            Next
 
         Catch ex As Exception
             MsgBox("Sort_Col_Hdr rtn failed: " & ex.ToString)

@@ -125,9 +125,9 @@ Partial Public Class Form1
                             Case 2 'integer 2 byte
                                 ' Only the first 2, 4 or 8 bytes of each limit string are read,
                                 ' matching the width of the numeric type.
-                                Low_Value = Convert_String_to_Integer(Mid(Form2.ud_low_limit, 1, 2)).ToString
-                                High_Value = Convert_String_to_Integer(Mid(Form2.ud_high_limit, 1, 2)).ToString
-                                Default_Value = Convert_String_to_Integer(Mid(Form2.ud_default_limit, 1, 2)).ToString
+                                Low_Value = rtn.Convert_String_to_Integer(Mid(Form2.ud_low_limit, 1, 2)).ToString
+                                High_Value = rtn.Convert_String_to_Integer(Mid(Form2.ud_high_limit, 1, 2)).ToString
+                                Default_Value = rtn.Convert_String_to_Integer(Mid(Form2.ud_default_limit, 1, 2)).ToString
                                 ' A format above 127 is labelled packed. For example, 3 gives "Unp
                                 ' .3".
                                 If Form2.ud_data_format > 127 Then
@@ -136,18 +136,18 @@ Partial Public Class Form1
                                     CheckChr = "Unp ." & Form2.ud_data_format
                                 End If
                             Case 3 'float/single 4 bytes
-                                Low_Value = Convert_String_to_Single(Mid(Form2.ud_low_limit, 1, 4)).ToString
-                                High_Value = Convert_String_to_Single(Mid(Form2.ud_high_limit, 1, 4)).ToString
-                                Default_Value = Convert_String_to_Single(Mid(Form2.ud_default_limit, 1, 4)).ToString
+                                Low_Value = rtn.Convert_String_to_Single(Mid(Form2.ud_low_limit, 1, 4)).ToString
+                                High_Value = rtn.Convert_String_to_Single(Mid(Form2.ud_high_limit, 1, 4)).ToString
+                                Default_Value = rtn.Convert_String_to_Single(Mid(Form2.ud_default_limit, 1, 4)).ToString
                                 If Form2.ud_data_format > 127 Then
                                     CheckChr = "Pkd ." & Form2.ud_data_format
                                 Else
                                     CheckChr = "Unp ." & Form2.ud_data_format
                                 End If
                             Case 4 'double 8 bytes
-                                Low_Value = Convert_String_to_Double(Mid(Form2.ud_low_limit, 1, 8)).ToString
-                                High_Value = Convert_String_to_Double(Mid(Form2.ud_high_limit, 1, 8)).ToString
-                                Default_Value = Convert_String_to_Double(Mid(Form2.ud_default_limit, 1, 8)).ToString
+                                Low_Value = rtn.Convert_String_to_Double(Mid(Form2.ud_low_limit, 1, 8)).ToString
+                                High_Value = rtn.Convert_String_to_Double(Mid(Form2.ud_high_limit, 1, 8)).ToString
+                                Default_Value = rtn.Convert_String_to_Double(Mid(Form2.ud_default_limit, 1, 8)).ToString
                                 If Form2.ud_data_format > 127 Then
                                     CheckChr = "Pkd ." & Form2.ud_data_format
                                 Else
@@ -164,9 +164,9 @@ Partial Public Class Form1
                                 Default_Value = CheckInt.ToString
                                 CheckChr = " "
                             Case 9  'unsigned integer
-                                Low_Value = Convert_String_to_True_Integer(Mid(Form2.ud_low_limit, 1, 4)).ToString
-                                High_Value = Convert_String_to_True_Integer(Mid(Form2.ud_high_limit, 1, 4)).ToString
-                                Default_Value = Convert_String_to_True_Integer(Mid(Form2.ud_default_limit, 1, 4)).ToString
+                                Low_Value = rtn.Convert_String_to_True_Integer(Mid(Form2.ud_low_limit, 1, 4)).ToString
+                                High_Value = rtn.Convert_String_to_True_Integer(Mid(Form2.ud_high_limit, 1, 4)).ToString
+                                Default_Value = rtn.Convert_String_to_True_Integer(Mid(Form2.ud_default_limit, 1, 4)).ToString
                                 If Form2.ud_data_format > 127 Then
                                     CheckChr = "Pkd ." & Form2.ud_data_format
                                 Else
@@ -215,7 +215,7 @@ Partial Public Class Form1
 
                 ' Characters 2 to 4 of the selected list entry hold the layout number.
                 ul = Mid(ListBox1.SelectedItem.ToString, 2, 3)
-                line = Space(2) & Format(ul, "000") & " " & LSet(WipeOut(Mid(univers_index_line(ul), 1, 40)), 40) & Space(75) & "Page " & LSet(Format(print_page_count, "##0"), 3)
+                line = Space(2) & Format(ul, "000") & " " & LSet(rtn.WipeOut(Mid(univers_index_line(ul), 1, 40)), 40) & Space(75) & "Page " & LSet(Format(print_page_count, "##0"), 3)
 
                 line_height = top_margin + (lines_printed * printFont.GetHeight(e.Graphics))
 

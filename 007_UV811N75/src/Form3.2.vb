@@ -197,7 +197,7 @@ Partial Public Class Form3
         End Try
     End Sub
 
-    Private Sub Button_Browse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button_Browse_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Browse.Click
         Dim dlg As New OpenFileDialog()
         Try
             If txt_import_pathfile.Text = Nothing Then
@@ -221,7 +221,7 @@ Partial Public Class Form3
 
     End Sub
 
-    Private Sub txt_import_pathfile_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub txt_import_pathfile_Leave(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles txt_import_pathfile.Leave
         Try
             Populate_lb_Sample_Data()
             Exit Sub
@@ -325,7 +325,7 @@ Partial Public Class Form3
         End Try
     End Sub
 
-    Private Sub Button_Quit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub Button_Quit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Quit.Click
         Try
             Dim ans As MsgBoxResult
             If ProgressBar1.Visible = True Then

@@ -324,12 +324,12 @@ Partial Public Class Form3
     ''' <summary>
     ''' Clearing the selection on every click keeps the list display-only.
     ''' </summary>
-    Private Sub ListBox1_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub ListBox1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ListBox1.Click
 
         ListBox1.SelectedItem = Nothing
     End Sub
 
-    Private Sub rb_tab_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rb_tab_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rb_tab.CheckedChanged
         Try
 
             If rb_tab.Checked = False Then Exit Sub
@@ -343,7 +343,7 @@ Partial Public Class Form3
         End Try
     End Sub
 
-    Private Sub rb_semicolon_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rb_semicolon_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rb_semicolon.CheckedChanged
         Try
             If rb_semicolon.Checked = False Then Exit Sub
             Mid(univers_control_data_buffer, 2, 1) = Chr(2)
@@ -354,7 +354,7 @@ Partial Public Class Form3
         End Try
     End Sub
 
-    Private Sub rb_comma_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rb_comma_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rb_comma.CheckedChanged
         Try
             ' Comparing a string with Nothing is also True for an empty string, so this returns on
             ' an empty buffer as well.
@@ -368,7 +368,7 @@ Partial Public Class Form3
         End Try
     End Sub
 
-    Private Sub rb_space_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rb_space_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rb_space.CheckedChanged
         Try
             If rb_space.Checked = False Then Exit Sub
             Mid(univers_control_data_buffer, 2, 1) = Chr(4)
@@ -379,7 +379,7 @@ Partial Public Class Form3
         End Try
     End Sub
 
-    Private Sub rb_other_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rb_other_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rb_other.CheckedChanged
         Try
             If rb_other.Checked = False Then Exit Sub
             Mid(univers_control_data_buffer, 2, 1) = Chr(5)
@@ -389,7 +389,7 @@ Partial Public Class Form3
         End Try
     End Sub
 
-    Private Sub rb_delimiters_none_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rb_delimiters_none_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rb_delimiters_none.CheckedChanged
         Try
 
             If univers_control_data_buffer = Nothing Then Exit Sub
@@ -423,7 +423,7 @@ Partial Public Class Form3
         End Try
     End Sub
 
-    Private Sub num_other_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub num_other_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles num_other.ValueChanged
         Try
             ' This fires for user edits and also for the resets in the other delimiter handlers,
             ' so position 3 always follows the control.
@@ -435,7 +435,7 @@ Partial Public Class Form3
         End Try
     End Sub
 
-    Private Sub lb_text_qualifier_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub lb_text_qualifier_SelectedIndexChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lb_text_qualifier.SelectedIndexChanged
         Try
             If lb_text_qualifier.SelectedIndex = 2 Then 'Double Quote
                 Mid(univers_control_data_buffer, 4, 1) = Chr(3)
@@ -451,7 +451,7 @@ Partial Public Class Form3
         End Try
     End Sub
 
-    Private Sub cb_end_of_record_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub cb_end_of_record_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cb_cr_lf_present.CheckedChanged
 
         Try
 
@@ -494,7 +494,7 @@ Partial Public Class Form3
         End Try
     End Sub
 
-    Private Sub rb_updating_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub rb_updating_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles rb_updating.CheckedChanged
         Try
 
             If univers_control_data_buffer = Nothing Then Exit Sub

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' btrnet.Acc on the Btrieve stand-in: CUST (dictionary file id 10, cust.btr) has CODE (6 chars),
 ''' NAME (20), AREA (2-byte integer) and VALUE (4-byte integer); key 0 is CODE, key 1 is AREA then
-''' NAME with duplicates. Rows: A001 SMITH 2, A002 JONES 1, A003 BROWN 2, A004 ADAMS -1.
+''' NAME with duplicates. Rows: A001 SMITH 2, A002 J&#214;NES 1 (a byte above 127), A003 BROWN 2, A004 ADAMS -1.
 ''' </summary>
 Public Class B009_AccTests
 
@@ -39,7 +39,7 @@ Public Class B009_AccTests
             st = db.Get_previous("CUST", key, 1, rec)
         End While
         Assert.Equal(9S, st)
-        Assert.Equal({"SMITH", "BROWN", "JONES", "ADAMS"}, seen.ToArray())
+        Assert.Equal({"SMITH", "BROWN", "J" & Chr(214) & "NES", "ADAMS"}, seen.ToArray())
 
         key = New Hashtable From {{"AREA", 2}, {"NAME", "BROWN"}}
         Assert.Equal(0S, db.Get_equal("CUST", key, 1, rec))

@@ -2,7 +2,7 @@
 ''' Univers.Routines' Btrieve routines on the stand-in, with the data of tests/009_btrnet/data:
 ''' U020NC70.USR names table 1 BASE (64-byte records: 3-byte number, NAME 10, CLASS 1; key 0 the
 ''' number, key 1 the name) and CD02..CD09 (empty). BASE rows: ALLEN R, BAKER R, BELL C, COOK R,
-''' DAY R.
+''' DAY R; BAKER's number is 200, a byte above 127.
 ''' </summary>
 Public Class U013_BtrieveRoutinesTests
 
@@ -51,7 +51,7 @@ Public Class U013_BtrieveRoutinesTests
                    ' ALLEN is below the range, BELL fails the criterion, DAY is past "CZ".
                    Assert.Equal({"BAKER", "COOK"}, Run_Selfil(rtn, "B", "CZ", max_rcds, "BAKER"))
                    Assert.Equal(5, CInt(max_rcds))
-                   Assert.Contains("BAKER     X", File.ReadAllText(dir & "base.btr"))
+                   Assert.Contains("|\00\00\C8BAKER     X\00", File.ReadAllText(dir & "base.btr"))
                    ' A range past the last record ends at the end of the file; BAKER no longer passes.
                    Assert.Equal({"COOK", "DAY"}, Run_Selfil(rtn, "B", "~", max_rcds))
                    Assert.Equal(shown, Ui.Messages.Count)

@@ -100,7 +100,7 @@ Public Class Form4
 			Else
 				rb_chain_to_table_chain.Checked = True
 				txt_chain_to_table_entry.Text = Form1.u011_chain_selfil
-				temp_chain_selfil_line = selfil_line(Form1.u011_chain_selfil)
+				temp_chain_selfil_line = Form1.selfil_line(Form1.u011_chain_selfil)
 			End If
 
 			' Lay the run's low value, high value, find count and key over this copy before
@@ -129,7 +129,7 @@ Public Class Form4
 				Exit Sub
 			End If
 
-			Me.gb_selfil_selection.Text = ("Selfil Selection = " & Format(Form1.u011_current_selfil, "000 " & StrConv(Mid(selfil_line(Form1.u011_current_selfil), 1, 40), VbStrConv.ProperCase)))
+			Me.gb_selfil_selection.Text = ("Selfil Selection = " & Format(Form1.u011_current_selfil, "000") & " " & StrConv(Mid(Form1.selfil_line(Form1.u011_current_selfil), 1, 40), VbStrConv.ProperCase))
 
 		Catch ex As Exception
 			MsgBox("Form4_Load rtn failed: " & ex.ToString)

@@ -72,10 +72,10 @@ Partial Public Class Form1
             univers_index_max_tables = univers_index_max_tables + 1
             Unload_Table()
 
-            ul = add_table_nr
             add_in_progress = False
             Add_Canceled()
             Populate_List_Box()
+            ul = add_table_nr
 
             Form2.Clear_Table()
             Form2.univers_data_first_buffer = rtn.z_ver & rtn.z_user & Chr(0) & Chr(0) & "  UNIVERS -- (c) 1986 --" & Space(16)

@@ -1,0 +1,90 @@
+Imports UV121N75
+
+Public Class P003_Tests
+    ''' <summary>A fresh work folder and a new Form1 loaded as My.Application would start it.</summary>
+    Private Shared Function Start() As Form1
+        SampleData.NewWorkFolder()
+        UV121N75.My.MyProject.Forms.Form2 = Nothing
+        UV121N75.My.MyProject.Forms.Form3 = Nothing
+        UV121N75.My.MyProject.Forms.Form4 = Nothing
+        UV121N75.My.MyProject.Forms.Form1 = Nothing
+        Dim f = UV121N75.My.MyProject.Forms.Form1
+        Ui.CallOn(f, "Form1_Load")
+        Return f
+    End Function
+
+    Private Shared Sub Add_Column(c As Form2, card As String, item As String, format As String, size As String)
+        c.txt_card_type.Text = card
+        c.txt_item_nr.Text = item
+        c.txt_item_name.Text = ""
+        c.txt_data_format.Text = format
+        c.txt_field_size.Text = size
+        c.txt_starting_pos.Text = ""
+        Ui.CallOn(c, "Button_Add_Click")
+    End Sub
+
+    ''' <summary>Runs table 5 from Form1 through Form4 to Form3's screen and returns Form3.</summary>
+    Private Shared Function Run_On_Screen(f As Form1, medians As Boolean) As Form3
+        f.ListBox1.SelectedIndex = 0
+        Ui.CallOn(f, "Button_Run_Click")
+        Ui.CallOn(UV121N75.My.MyProject.Forms.Form4, "Button_Start_Click")
+        Dim v = UV121N75.My.MyProject.Forms.Form3
+        v.rb_view_results_yes.Checked = True
+        v.rb_medians_yes.Checked = medians
+        v.rb_medians_no.Checked = Not medians
+        v.rb_continue_yes.Checked = True
+        Ui.CallOn(v, "Button_Start_Click")
+        Return v
+    End Function
+
+    <Fact>
+    Public Sub Table_with_three_columns_is_added_and_runs_on_screen_with_sums()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Ui.CallOn(f, "Button_Add_Click")
+                   f.txt_add_table_nr.Text = "5"
+                   f.txt_add_table_description.Text = "VALUES"
+                   f.Process_Add_Table()
+                   Dim c = UV121N75.My.MyProject.Forms.Form2
+                   Add_Column(c, "1", "2", "", "12")
+                   Add_Column(c, "1", "7", "###,###,##0", "11")
+                   Add_Column(c, "1", "10", "##0.##", "7")
+                   Ui.CallOn(c, "Button_Save_Click")
+                   Ui.CallOn(c, "Button_Quit_Click")
+                   Assert.Equal(" 005      VALUES", Left(f.ListBox1.Items(0).ToString, 16))
+                   Assert.Equal(48 * 4, File.ReadAllBytes(Path.Combine(CurDir(), "U121N005")).Length)
+                   Assert.Equal(" 01  010  Total Acres          ##0.##                 07   026", c.ListBox1.Items(2).ToString)
+
+                   Dim v = Run_On_Screen(f, False)
+                   Assert.Equal("01-001-0001      160,500    0.25", RTrim(v.txt_line_01.Text))
+                   Assert.Equal("03-021-0002      189,600    5.20", RTrim(v.txt_line_12.Text))
+                   Assert.Equal("", Trim(v.txt_line_13.Text))
+                   Ui.CallOn(v, "Button_Quit_Click")
+                   Assert.True(f.Visible)
+
+                   v = Run_On_Screen(f, True)
+                   Assert.Equal("Assessed Value                       4,326,200.000              360,516.667", RTrim(v.txt_line_02.Text))
+                   Assert.Equal("Total Acres                              113.450                    9.454", RTrim(v.txt_line_03.Text))
+                   Ui.CallOn(v, "Button_Quit_Click")
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Wrong_table_number_and_undefined_item_are_refused()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Ui.CallOn(f, "Button_Add_Click")
+                   f.txt_add_table_nr.Text = "1000"
+                   f.Process_Add_Table()
+                   Assert.Equal(0, f.ListBox1.Items.Count)
+                   f.txt_add_table_nr.Text = "7"
+                   f.Process_Add_Table()
+                   Dim c = UV121N75.My.MyProject.Forms.Form2
+                   Add_Column(c, "1", "1", "", "5")
+                   Add_Column(c, "1", "300", "", "5")
+                   Assert.Equal(0, c.univers_data_max_tables)
+                   Assert.Contains(Ui.Messages, Function(m) m.Contains("not defined on card 1"))
+                   Ui.CallOn(c, "Button_Quit_Click")
+               End Sub)
+    End Sub
+End Class

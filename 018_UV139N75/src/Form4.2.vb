@@ -96,7 +96,7 @@ Partial Public Class Form4
             Else
                 rb_chain_to_table_chain.Checked = True
                 txt_chain_to_table_entry.Text = CStr(Form1.u011_chain_selfil)
-                temp_chain_selfil_line = selfil_line(Form1.u011_chain_selfil)
+                temp_chain_selfil_line = Form1.selfil_line(Form1.u011_chain_selfil)
             End If
 
             ' The Mid statement overwrites in place and never changes the string's length, so a

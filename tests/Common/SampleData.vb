@@ -11,7 +11,8 @@ Public Module SampleData
     ''' <summary>
     ''' Copies data/ into a new temp folder, writes UVGUILNK there (VERSION 70, USER_NAME, USER_EXT
     ''' .USR, EXE_PATH, DATA_PATH = the folder with a trailing backslash, SECURITY, CLT=1,
-    ''' UVLINKDIR = the folder), makes it the current directory and returns its path.
+    ''' UVLINKDIR = the folder) and univers.ini (the same paths, read by UVRCPN75), makes it the
+    ''' current directory and returns its path.
     ''' EXE_PATH is the folder's own "exe" subfolder, holding only a copy of SYSTEM.INI (the
     ''' programs read SYSTEM.INI from EXE_PATH) and no programs, so a hand-over to another program
     ''' (Shell of EXE_PATH &amp; "UVnnnN75.EXE") finds nothing to launch instead of opening a real
@@ -33,6 +34,11 @@ Public Module SampleData
             "SECURITY=N" & vbCrLf &
             "CLT=1" & vbCrLf &
             "UVLINKDIR=" & work & vbCrLf)
+        File.WriteAllText(Path.Combine(work, "univers.ini"),
+            "DATA_PATH=" & work & "\" & vbCrLf &
+            "EXE_PATH=" & exe & "\" & vbCrLf &
+            "USER_NAME=" & UserName & vbCrLf &
+            "USER_EXT=.USR" & vbCrLf)
         Environment.CurrentDirectory = work
         Return work
     End Function

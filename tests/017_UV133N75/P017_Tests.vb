@@ -1,0 +1,165 @@
+Imports System.Drawing
+Imports System.Drawing.Imaging
+Imports System.Drawing.Printing
+Imports System.Windows.Forms
+Imports UV133N75
+
+Public Class P017_Tests
+    ''' <summary>A fresh work folder and Form1 loaded as My.Application would start it.</summary>
+    Private Shared Function Start() As Form1
+        SampleData.NewWorkFolder()
+        Ui.Messages.Clear()
+        Return Reload()
+    End Function
+
+    ''' <summary>Form1 made again in the same work folder (the index lock released first).</summary>
+    Private Shared Function Reload() As Form1
+        If UV133N75.My.MyProject.Forms.m_Form1 IsNot Nothing Then
+            UV133N75.My.MyProject.Forms.Form1.Unlock_univers_index_Index()
+            UV133N75.My.MyProject.Forms.Form1.Hide()
+        End If
+        UV133N75.My.MyProject.Forms.Form2 = Nothing
+        UV133N75.My.MyProject.Forms.Form3 = Nothing
+        UV133N75.My.MyProject.Forms.Form4 = Nothing
+        UV133N75.My.MyProject.Forms.Form1 = Nothing
+        Dim f = UV133N75.My.MyProject.Forms.Form1
+        f.Show()
+        Return f
+    End Function
+
+    Private Shared Sub Pick(f As Form1, nr As String)
+        f.ListBox1.SelectedIndex = f.ListBox1.FindString(" " & nr)
+    End Sub
+
+    <Fact>
+    Public Sub Added_table_with_C_D_T_lines_and_a_calc_is_saved_and_read_back()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   f.txt_add_table_nr.Text = "7"
+                   Ui.CallOn(f, "txt_add_table_nr_Leave")
+                   f.txt_add_table_description.Text = "Test Table"
+                   Ui.Answers.Enqueue(DialogResult.Yes)
+                   Ui.CallOn(f, "Process_Add_Table")
+                   Dim t = UV133N75.My.MyProject.Forms.Form2
+                   Assert.True(t.Visible)
+                   Assert.Equal(1, t.ListBox1.Items.Count)
+                   For Each l In {({"2", "1", "D", "       01      007 ###,###"}), ({"3", "1", "T", "       001"})}
+                       t.txt_start_row.Text = l(0) : t.txt_start_col.Text = l(1) : t.txt_item_type.Text = l(2) : t.txt_data.Text = l(3)
+                       Ui.CallOn(t, "Button_Add_Click")
+                   Next
+                   t.txt_start_row.Text = "0"
+                   Ui.CallOn(t, "Button_Add_Click")
+                   Assert.Equal(3, t.ListBox1.Items.Count)
+                   Ui.CallOn(t, "Button_Save_Click")
+                   Ui.CallOn(t, "Button_Quit_Click")
+                   Ui.CallOn(f, "Button_Calc_Click")
+                   Dim c = UV133N75.My.MyProject.Forms.Form3
+                   Dim boxes = {"1", "DOUBLE", "###,###", "1", "7", "3", "C", "0", "2.5", "0", "-1"}
+                   For i = 0 To 10
+                       c.txt_calc(i).Text = boxes(i)
+                   Next
+                   Ui.CallOn(c, "Button_Add_Click")
+                   Ui.CallOn(c, "Button_Save_Click")
+                   Ui.CallOn(c, "Button_Quit_Click")
+                   f = Reload()
+                   Pick(f, "007")
+                   Ui.CallOn(f, "Button_Modify_Click")
+                   t = UV133N75.My.MyProject.Forms.Form2
+                   Assert.Equal(3, t.univers_data_max_tables)
+                   Assert.Equal(1, t.univers_calc_data_max_tables)
+                   t.ud = 1 : t.Update_UD_Items_From_Table()
+                   Assert.Equal({"1", "1", "C", "Report Generator"}, {CStr(t.ud_start_row), CStr(t.ud_start_col), t.ud_item_type, RTrim(t.ud_data)})
+                   t.ud = 2 : t.Update_UD_Items_From_Table()
+                   Assert.Equal({"2", "1", "D", "       01      007 ###,###"}, {CStr(t.ud_start_row), CStr(t.ud_start_col), t.ud_item_type, RTrim(t.ud_data)})
+                   t.ud = 3 : t.Update_UD_Items_From_Table()
+                   Assert.Equal("T", t.ud_item_type)
+                   Assert.Equal("       001", RTrim(t.ud_data))
+                   c = UV133N75.My.MyProject.Forms.Form3
+                   t.udc = 1 : c.Update_UD_Calc_Items_From_Table()
+                   Assert.Equal({"1", "DOUBLE    ", "###,###       ", "1", "7", "3", "67", "2.5", "-1"},
+                                {CStr(c.ud_calc_nr), c.ud_calc_desc, c.ud_calc_format, CStr(c.ud_calc_card_type1), CStr(c.ud_calc_item_nr1),
+                                 CStr(c.ud_calc_op_code), CStr(c.ud_calc_card_type2), CStr(c.ud_calc_constant1), CStr(c.ud_calc_round)})
+                   ' the row 0 line was refused
+                   Assert.Contains(Ui.Messages, Function(m) m.Contains("Row and column must be between 1 and 99"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Options_are_saved_at_index_positions_40_to_67()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Pick(f, "001")
+                   Ui.CallOn(f, "Button_Option_Click")
+                   Dim o = UV133N75.My.MyProject.Forms.Form4
+                   o.rb_lpi_8.Checked = True
+                   Ui.CallOn(o, "gb_lpi_Leave")
+                   o.num_ipp.Value = 14
+                   Ui.CallOn(o, "num_ipp_Leave")
+                   Ui.CallOn(o, "Button_Save_Click")
+                   f = Reload()
+                   Dim l = f.univers_index_line(1)
+                   Assert.Equal(Chr(10), Mid(l, 43, 1))
+                   Assert.Equal(Chr(8), Mid(l, 44, 1))
+                   Assert.Equal("14.0", Mid(l, 45, 4))
+                   Assert.Equal("NNN", Mid(l, 50, 3))
+                   ' the record counts beside the options are left as they were
+                   Assert.Equal(8, f.rtn.Convert_String_to_Integer(Mid(l, 75, 2)))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Detail_preview_shows_the_lines_then_the_calculations_and_options()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Pick(f, "001")
+                   Dim preview As New PreviewPrintController
+                   f.PrintDocument1.PrintController = preview
+                   Ui.Answers.Enqueue(DialogResult.Yes)
+                   Ui.CallOn(f, "Button_Print_Click")
+                   Dim pages = preview.GetPreviewPageInfo()
+                   Assert.Equal(3, pages.Length)
+                   ' rows 5 and 6 of the detail page: the first two template lines
+                   Dim font As New Font("Courier New", 7)
+                   Dim expected = {"  001  001    001     C   PARCEL REPORT", "  002  002    001     F          01      002"}
+                   Dim h As Single
+                   Using probe As New Bitmap(10, 10), g = Graphics.FromImage(probe)
+                       h = font.GetHeight(g)
+                   End Using
+                   Dim page = pages(0).Image
+                   Using ref As New Bitmap(page.Width, page.Height), g = Graphics.FromImage(ref)
+                       g.FillRectangle(Brushes.White, 0, 0, ref.Width, ref.Height)
+                       For i = 0 To 1
+                           g.DrawString(expected(i), font, Brushes.Black, 10, 50 + (5 + i) * h, New StringFormat())
+                       Next
+                       Dim y0 = CInt(50 + 5 * h) + 1, y1 = CInt(50 + 7 * h) - 1
+                       Assert.Equal(Strip(ref, y0, y1), Strip(page, y0, y1))
+                   End Using
+               End Sub)
+    End Sub
+
+    ''' <summary>The pixels of rows y0 to y1 of an image.</summary>
+    Private Shared Function Strip(img As Image, y0 As Integer, y1 As Integer) As Byte()
+        Using b As New Bitmap(img)
+            Dim d = b.LockBits(New Rectangle(0, y0, b.Width, y1 - y0), ImageLockMode.ReadOnly, PixelFormat.Format32bppArgb)
+            Dim bytes(d.Stride * d.Height - 1) As Byte
+            Runtime.InteropServices.Marshal.Copy(d.Scan0, bytes, 0, bytes.Length)
+            b.UnlockBits(d)
+            Return bytes
+        End Using
+    End Function
+
+    <Fact>
+    Public Sub Run_writes_the_table_number_into_the_station_block()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Pick(f, "001")
+                   Dim path = f.data_path & f.u011_file_id
+                   Dim before = File.ReadAllBytes(path)
+                   before((f.lsn * 50 + 50) * 4 + 1) = 9
+                   File.WriteAllBytes(path, before)
+                   Ui.CallOn(f, "Button_Run_Click")
+                   Dim after = File.ReadAllBytes(path)
+                   Assert.Equal(1, BitConverter.ToInt16(after, (f.lsn * 50 + 50) * 4 + 1))
+               End Sub)
+    End Sub
+End Class

@@ -120,8 +120,10 @@ Partial Public Class Form3
             print_file_open = True
             sw.WriteLine("Import Exception Report  " & DateString & " " & TimeString & "  " & txt_import_pathfile.Text)
 
-            Form1.rtn.Btrieve_Stat()
+            ' The first read opens the tables the layout names (card_type) and leaves them open.
             temp_selfil_line = StrDup(305, Chr(0))
+            Dim not_found As Boolean
+            Form1.rtn.Btrieve_Normal_Read(btrnet.Cnst.OC.GETFIRST, Abort, EOFile, 1, StrDup(3, Chr(0)), b_max_base_rcds, not_found, 1, b_series_card_present)
             import_file_size = FileLen(txt_import_pathfile.Text)
             ProgressBar1.Maximum = Math.Max(CInt(import_file_size), 1)
             ProgressBar1.Value = 0
@@ -165,7 +167,7 @@ Partial Public Class Form3
             Loop
             FileClose(2)
             import_file_opened = False
-            Form1.rtn.Btrieve_Stat_Close()
+            Form1.rtn.Btrieve_Close(Abort, EOFile)
             ProgressBar1.Visible = False
             If errors = 0 Then
                 sw.Close()

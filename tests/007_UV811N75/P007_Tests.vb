@@ -23,10 +23,9 @@ Public Class P007_Tests
         Dim abort As Object = 0, eof As Object = 0, max As Object = 0, missing As Object = False, present As Object = False
         Array.Clear(rtn.card_type, 0, rtn.card_type.Length)
         rtn.card_type(0) = 1
-        rtn.Btrieve_Stat()
         rtn.Btrieve_Normal_Read(btrnet.Cnst.OC.GETEQUAL, abort, eof, 1, ChrW(0) & ChrW(0) & ChrW(ppn), max, missing, 1, present)
         Dim result = rtn.WipeOut(Mid(rtn.DBuf(1), 28, 30)).Trim() & "/" & rtn.Convert_String_to_Double(Mid(rtn.DBuf(1), 89, 8))
-        rtn.Btrieve_Stat_Close()
+        rtn.Btrieve_Close(abort, eof)
         Return result
     End Function
 
@@ -70,7 +69,10 @@ Public Class P007_Tests
                    Assert.True(f3.rb_comma.Checked)
                    f3.txt_import_pathfile.Text = csv
                    Ui.CallOn(f3, "Button_Save_Click")
+                   Ui.Messages.Clear()
                    Ui.CallOn(f3, "Button_Start_Click")
+                   Assert.Equal(1, Ui.Messages.Count)              ' only the closing count
+                   Assert.Contains("2 records read, 1 errors", Ui.Messages(0))
                    Ui.Answers.Enqueue(DialogResult.Yes)
                    Ui.CallOn(f3, "Button_Quit_Click")
                    Assert.Equal("ADAMS NEW/150000", Parcel(f1.rtn, 1))

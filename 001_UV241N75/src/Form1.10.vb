@@ -175,7 +175,9 @@ Partial Public Class Form1
         Label6.Visible = False
         add_in_progress = False
         copy_in_progress = False
+        Dim new_ul As Integer = ul
         Populate_List_Box()
+        ul = new_ul
         ListBox1.SelectedIndex = ListBox1.FindString(" " & Format(ul, "000"))
         Form2.Label2.Text = "Table : " & Format(ul, "000") & "   " & rtn.WipeOut(Mid(univers_index_line(ul), 1, 40))
         Form2.SetDesktopLocation(0, 0)
@@ -198,6 +200,7 @@ Partial Public Class Form1
 
             For i As Integer = 0 To UBound(Form2.univers_data)
                 Form2.univers_data(i) = Nothing
+                Form2.ud_data_pre_format(i) = Nothing
             Next
             Form2.univers_data(4) = StrDup(Form2.ud_rcd_lgth, Chr(0))
             Form4.ud_parm_max_comps = 4
@@ -247,6 +250,7 @@ Partial Public Class Form1
             Label6.Visible = False
             rename_in_progress = False
             Populate_List_Box()
+            ul = CInt(Mid(ListBox1.Items(return_ul).ToString, 2, 3))
             ListBox1.SelectedIndex = return_ul
         Catch ex As Exception
             MsgBox("Process_Rename_Table rtn failed: " & ex.ToString)

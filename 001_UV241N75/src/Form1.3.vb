@@ -278,17 +278,17 @@ Partial Public Class Form1
                     File.Delete(Form2.univers_data_pathfile)
                 End If
                 ' take out corresponding ".dat"
-                Form2.univers_data_pathfile = data_path & Form2.univers_data_file_id & ".dat"
+                Form2.univers_data_pathfile = data_path & Form2.univers_data_file_id & ".DAT"
                 If File.Exists(Form2.univers_data_pathfile) Then
                     File.Delete(Form2.univers_data_pathfile)
                 End If
                 ' take out corresponding ".ndx"
-                Form2.univers_data_pathfile = data_path & Form2.univers_data_file_id & ".ndx"
+                Form2.univers_data_pathfile = data_path & Form2.univers_data_file_id & ".NDX"
                 If File.Exists(Form2.univers_data_pathfile) Then
                     File.Delete(Form2.univers_data_pathfile)
                 End If
                 ' take out corresponding ".USR"
-                Form2.univers_data_pathfile = data_path & Form2.univers_data_file_id & ".usr"
+                Form2.univers_data_pathfile = data_path & Form2.univers_data_file_id & ".USR"
                 If File.Exists(Form2.univers_data_pathfile) Then
                     File.Delete(Form2.univers_data_pathfile)
                 End If

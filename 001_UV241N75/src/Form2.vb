@@ -67,16 +67,19 @@ Public Class Form2
     Public Sub Unload_Table()
         Try
             Dim last As Integer = 4
+            For i As Integer = 0 To 4
+                univers_data(i) = Form1.rtn.Pad_With_Nulls(univers_data(i), ud_rcd_lgth)
+            Next
             For i As Integer = 1 To 99
                 Mid(univers_data(1 + (i - 1) \ 33), ((i - 1) Mod 33) * 13 + 1, 13) = ud_data_pre_format(i) & StrDup(13, Chr(0))
             Next
             For i As Integer = 5 To UBound(univers_data)
-                If Form1.rtn.WipeOut(univers_data(i)) <> "" Then last = i
+                If Trim(Form1.rtn.WipeOut(univers_data(i))) <> "" Then last = i
             Next
             If File.Exists(univers_data_pathfile) Then File.Delete(univers_data_pathfile)
             FileOpen(1, univers_data_pathfile, OpenMode.Binary, OpenAccess.Write)
             For i As Integer = 0 To last
-                FilePut(1, Form1.rtn.Pad_With_Nulls(univers_data(i), ud_rcd_lgth), -1, False)
+                FilePut(1, CStr(Form1.rtn.Pad_With_Nulls(univers_data(i), ud_rcd_lgth)), -1, False)
             Next
             FileClose(1)
         Catch ex As Exception

@@ -54,8 +54,8 @@ Partial Public Class Form4 : Inherits System.Windows.Forms.Form
             CtPos(3) = Form2.ud_statistics_card_type
             CrdNum(3) = Form2.ud_statistics_card_type
             ItmNum(3) = Form2.ud_statistics_item_nr
-            ItmNam(3) = Form1.nf_name(Form2.ud_statistics_card_type - 1, Form2.ud_statistics_item_nr - 1)
-            Typ(3) = Form1.nf_type(Form2.ud_statistics_card_type - 1, Form2.ud_statistics_item_nr - 1)
+            If CrdNum(3) > 0 Then ItmNam(3) = Form1.nf_name(Form2.ud_statistics_card_type - 1, Form2.ud_statistics_item_nr - 1)
+            If CrdNum(3) > 0 Then Typ(3) = Form1.nf_type(Form2.ud_statistics_card_type - 1, Form2.ud_statistics_item_nr - 1)
 
             Call Calc_Cross_Tab_Vals()
 

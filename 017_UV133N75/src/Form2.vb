@@ -161,7 +161,7 @@ Public Class Form2
             Mid(univers_data(ud), 3, 2) = Form1.rtn.Convert_Integer_to_String(ud_start_row)
             Mid(univers_data(ud), 5, 2) = Form1.rtn.Convert_Integer_to_String(ud_start_col)
             Mid(univers_data(ud), 7, 1) = Strings.Left(ud_item_type & " ", 1)
-            Mid(univers_data(ud), 8, 41) = Form1.rtn.Pad_With_Nulls(ud_data, 41)
+            Mid(univers_data(ud), 8, 41) = LSet(ud_data, 41)
             If ud > univers_data_max_tables Then univers_data_max_tables = ud
         Catch ex As Exception
             MsgBox("Update_UD_Items_To_Table rtn failed: " & ex.ToString)

@@ -1,0 +1,116 @@
+Imports System.Drawing
+Imports System.Drawing.Imaging
+Imports System.Drawing.Printing
+Imports System.Windows.Forms
+Imports UV134N75
+
+Public Class P011_Tests
+    ''' <summary>
+    ''' A fresh work folder whose station block asks for report <paramref name="report"/> over the
+    ''' first three parcels, and the run screen started as My.Application would start it.
+    ''' </summary>
+    Private Shared Function Start(report As Short) As Form1
+        Dim work = SampleData.NewWorkFolder()
+        Ui.Messages.Clear()
+        Dim u011 = Path.Combine(work, "U011NS70.USR")
+        Dim block = File.ReadAllBytes(u011)
+        Dim j = (1 * 50 + 50) * 4
+        BitConverter.GetBytes(report).CopyTo(block, j + 1)
+        BitConverter.GetBytes(CShort(3)).CopyTo(block, j + 50)
+        File.WriteAllBytes(u011, block)
+        UV134N75.My.MyProject.Forms.Form1 = Nothing
+        Dim f = UV134N75.My.MyProject.Forms.Form1
+        f.Show()
+        Return f
+    End Function
+
+    ''' <summary>Runs Start (left button) through a preview and returns the pages that hold any ink.</summary>
+    Private Shared Function PrintedPages(f As Form1) As List(Of Image)
+        Dim preview As New PreviewPrintController
+        f.PrintDocument1.PrintController = preview
+        Ui.CallOn(f, "Button_Start_Click")
+        Return preview.GetPreviewPageInfo().Select(Function(p) p.Image).Where(Function(i) Not Blank(i)).ToList()
+    End Function
+
+    ''' <summary>The page as the report draws it: rows of Courier New 12 at 6 lines an inch.</summary>
+    Private Shared Function Expected(page As Image, rows As String()) As Byte()
+        Using ref As New Bitmap(page.Width, page.Height), g = Graphics.FromImage(ref), font As New Font("Courier New", 12)
+            g.FillRectangle(Brushes.White, 0, 0, ref.Width, ref.Height)
+            For i = 0 To rows.Length - 1
+                g.DrawString(rows(i), font, Brushes.Black, 0, CSng(i * 16.666667), New StringFormat())
+            Next
+            Return Pixels(ref)
+        End Using
+    End Function
+
+    Private Shared Function Pixels(img As Image) As Byte()
+        Using b As New Bitmap(img)
+            Dim d = b.LockBits(New Rectangle(0, 0, b.Width, b.Height), ImageLockMode.ReadOnly, PixelFormat.Format32bppArgb)
+            Dim bytes(d.Stride * d.Height - 1) As Byte
+            Runtime.InteropServices.Marshal.Copy(d.Scan0, bytes, 0, bytes.Length)
+            b.UnlockBits(d)
+            Return bytes
+        End Using
+    End Function
+
+    Private Shared Function Blank(img As Image) As Boolean
+        Dim px = Pixels(img)
+        For i = 0 To px.Length - 1 Step 4
+            If px(i) < 128 Then Return False
+        Next
+        Return True
+    End Function
+
+    <Fact>
+    Public Sub Report_with_C_D_F_T_E_lines_prints_one_page_per_parcel()
+        Ui.Run(Sub()
+                   Dim f = Start(1)
+                   Dim pages = PrintedPages(f)
+                   Dim parcels = {({"01-001-0001", "160,500", "321,000"}), ({"01-001-0002", "136,800", "273,600"}), ({"01-002-0001", "795,000", "1,590,000"})}
+                   Assert.Equal(3, pages.Count)
+                   For p = 0 To 2
+                       Dim rows = {"PARCEL REPORT",
+                                   "PARCEL ID          " & parcels(p)(0),
+                                   "ASSESSED VALUE     " & parcels(p)(1).PadLeft(11),
+                                   "TWICE ASSESSED     " & parcels(p)(2).PadLeft(11)}
+                       Assert.Equal(Expected(pages(p), rows), Pixels(pages(p)))
+                   Next
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("rtn failed"))
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' Value table 1 as the value-table program writes it: U202N001.USR the headers (three text
+    ''' rows, the parcel ids, one column, one text element of 10), U202N001 the cells row by row.
+    ''' </summary>
+    Private Shared Sub Write_Value_Table(folder As String, ids As String(), names As String())
+        Dim ascii = System.Text.Encoding.ASCII
+        Using w As New BinaryWriter(File.Create(Path.Combine(folder, "U202N001.USR")))
+            w.Write(New Byte() {3, 3, 23, 2})
+            w.Write(ascii.GetBytes("PARCEL" & StrDup(2, Chr(0))))
+            w.Write(New Byte() {1, 1, 2, 0})
+            w.Write(ascii.GetBytes("COL" & StrDup(5, Chr(0))))
+            w.Write(New Byte() {10, 1, 1, 110})
+            w.Write(New Byte(18 + 2 + 120 - 1) {})
+            For Each id In ids
+                w.Write(ascii.GetBytes(id.PadRight(24, Chr(0))))
+            Next
+            w.Write(CShort(1)) : w.Write(New Byte(21) {})
+        End Using
+        File.WriteAllBytes(Path.Combine(folder, "U202N001"), ascii.GetBytes(String.Concat(names.Select(Function(n) n.PadRight(10, Chr(0))))))
+    End Sub
+
+    <Fact>
+    Public Sub Value_table_line_prints_the_element_of_the_matching_row()
+        Ui.Run(Sub()
+                   Dim f = Start(2)
+                   Dim names = {"FIRST", "SECOND", "THIRD"}
+                   Write_Value_Table(f.data_path, {"01-001-0001", "01-001-0002", "01-002-0001"}, names)
+                   Dim pages = PrintedPages(f)
+                   Assert.Equal(3, pages.Count)
+                   For p = 0 To 2
+                       Assert.Equal(Expected(pages(p), {"PARCEL   " & names(p)}), Pixels(pages(p)))
+                   Next
+               End Sub)
+    End Sub
+End Class

@@ -20,7 +20,7 @@ work="${UNIVERS_WORK:-/tmp/univers-work}"
 exe="$work/exe"
 
 # 1. build when the program is not built
-built() { ls "$repo"/[0-9][0-9][0-9]_"$prog"/src/bin/Debug/net48/"$prog".exe >/dev/null 2>&1; }
+built() { local f=("$repo"/[0-9][0-9][0-9]_"$prog"/src/bin/Debug/net48/"$prog".exe); [ ${#f[@]} -gt 0 ]; }
 if ! built; then
   echo "building Univers.slnx ..."
   ( cd "$repo" && flock /tmp/univers-build.lock dotnet build Univers.slnx -nologo -v q ) || true

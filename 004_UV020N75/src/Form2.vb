@@ -160,7 +160,7 @@ Public Class Form2
                     FilePut(2, Form1.nf_dept_sec(c, x))
                     FilePut(2, Form1.nf_r_w_sec(c, x))
                     FilePut(2, Form1.nf_reserve(c, x))
-                    FilePut(2, Form1.rtn.Pad_With_Nulls(Form1.nf_name(c, x), 20))
+                    FilePut(2, CStr(Form1.rtn.Pad_With_Nulls(Form1.nf_name(c, x), 20)))
                 End If
             Next
             FileClose(1)

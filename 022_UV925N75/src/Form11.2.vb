@@ -43,8 +43,8 @@ Partial Public Class Form11
             Me.SetDesktopLocation(0, 0)
             For i = 1 To 9
                 ' Slot i goes to card_type(i - 1). For example, slot 3 sets card_type(2) = 3.
-                ' Slots whose hash code is not positive leave their entry unchanged.
-                If Form1.rtn.BFCB(i).GetHashCode > 0 Then
+                ' Slots with no buffer (a zero pointer) leave their entry unchanged.
+                If Form1.rtn.BFCB(i).GetHashCode <> 0 Then
                     Form1.rtn.card_type(i - 1) = CByte(i)
                 End If
             Next i

@@ -33,6 +33,53 @@ Public Class P001_Tests
         Return String.Join(vbLf, Ui.Messages.Where(Function(m) m.Contains("failed")))
     End Function
 
+    ''' <summary>Sets the station's key range in U011NS70.USR (low at block + 53, high at + 83).</summary>
+    Friend Shared Sub SetRange(dataPath As String, low As String, high As String)
+        Dim u = dataPath & "U011NS70.USR"
+        Dim b = File.ReadAllBytes(u)
+        Dim pos = (1 * 50 + 50) * 4
+        For i = 0 To 29
+            b(pos + 52 + i) = If(i < low.Length, CByte(AscW(low(i))), CByte(0))
+            b(pos + 82 + i) = If(i < high.Length, CByte(AscW(high(i))), CByte(0))
+        Next
+        File.WriteAllBytes(u, b)
+    End Sub
+
+    Private Shared Sub SetLine(t As Form2, index As Integer, ParamArray values() As String)
+        t.ListBox1.SelectedIndex = index
+        Dim boxes = {t.txt_card, t.txt_item, t.txt_selwgt, t.txt_adj, t.txt_screen, t.txt_selwgt_type, t.txt_adj_type}
+        For i = 0 To 6
+            boxes(i).Text = values(i)
+        Next
+        Ui.CallOn(t, "Button_Modify_Click")
+    End Sub
+
+    ''' <summary>
+    ''' Table 1 as the runtime's sample uses it: acres (weight 10, 20,000 an acre) and building value
+    ''' (weight 0.001); parcel ID 1-2, sale price 1-7, MRA value 1-8, neighbourhood group 1-11,
+    ''' estimates to 1-8 and 1-9; screen format 1, 4 comparables, distance 999.
+    ''' </summary>
+    Friend Shared Function MakeSampleTable() As Form1
+        Dim f = Start()
+        AddTable(f, "1", "Comp sales sample")
+        Dim t = UV241N75.My.MyProject.Forms.Form2
+        SetLine(t, 0, "1", "10", "10", "20000", "1", "1", "1")
+        SetLine(t, 1, "1", "9", "0.001", "0", "1", "1", "1")
+        Ui.CallOn(t, "Button_Save_Click")
+        Ui.CallOn(t, "Button_Quit_Click")
+        Ui.CallOn(f, "Button_Parms_Click")
+        Dim p = UV241N75.My.MyProject.Forms.Form4
+        p.ud_parm_parcel_id_card_type = 1 : p.ud_parm_parcel_id_item_nr = 2
+        p.ud_parm_sales_price_card_type = 1 : p.ud_parm_sales_price_item_nr = 7
+        p.ud_parm_mra_value_card_type = 1 : p.ud_parm_mra_value_item_nr = 8
+        p.ud_parm_nbhd_group_card_type = 1 : p.ud_parm_nbhd_group_item_nr = 11
+        p.ud_parm_market_estimate_card_type = 1 : p.ud_parm_market_estimate_item_nr = 8
+        p.ud_parm_weighted_estimate_card_type = 1 : p.ud_parm_weighted_estimate_item_nr = 9
+        Ui.CallOn(p, "Button_Save_Click")
+        Ui.CallOn(p, "Button_Quit_Click")
+        Return f
+    End Function
+
     <Fact>
     Public Sub Load_creates_the_index_locked_by_the_station_and_quit_unlocks_it()
         Ui.Run(Sub()
@@ -89,6 +136,47 @@ Public Class P001_Tests
                    Assert.Equal(1, f.ListBox1.Items.Count)
                    Assert.StartsWith(" 007      Renamed", f.ListBox1.Items(0).ToString())
                    Assert.Equal("", Failures())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Lines_and_parameters_are_saved_and_generate_writes_the_sales_set_and_its_groups()
+        Ui.Run(Sub()
+                   Dim f = MakeSampleTable()
+                   Dim table = File.ReadAllBytes(f.data_path & "U241N001.USR")
+                   Assert.Equal({1, 10}, {CInt(table(429)), CInt(table(430))})             ' line 1: card 1 item 10
+                   Assert.Equal(10.0F, BitConverter.ToSingle(table, 431))                 ' its weight
+                   Assert.Equal({1, 9}, {CInt(table(429 + 13)), CInt(table(430 + 13))})   ' line 2
+                   Assert.Equal({1, 1, 1, 1, 1, 1, 2, 7, 8, 11, 8, 9}, table.Skip(4 * 429).Take(12).Select(Function(b) CInt(b)).ToArray())
+
+                   SetRange(f.data_path, "02-010-0005", "03-020-0004")
+                   f.ListBox1.SelectedIndex = 0
+                   Ui.CallOn(f, "Button_Generate_Click")
+                   Ui.CallOn(UV241N75.My.MyProject.Forms.Form5, "Button_Start_Click")
+                   Assert.Equal("", Failures())
+
+                   ' .DAT: a 48-byte header (records + 1, record length, date), then acres, building
+                   ' value, parcel ID, sale price and MRA value of the five parcels in key order
+                   Dim dat = File.ReadAllBytes(f.data_path & "U241N001.DAT")
+                   Assert.Equal(6 * 48, dat.Length)
+                   Assert.Equal(6, BitConverter.ToInt32(dat, 0))
+                   Assert.Equal(48, CInt(BitConverter.ToInt16(dat, 4)))
+                   Dim ids = Enumerable.Range(1, 5).Select(Function(r) Text.Encoding.ASCII.GetString(dat, r * 48 + 12, 11)).ToArray()
+                   Assert.Equal({"02-010-0005", "02-010-0007", "02-011-0002", "03-020-0001", "03-020-0004"}, ids)
+                   Assert.Equal(1.05F, BitConverter.ToSingle(dat, 48))
+                   Assert.Equal(312000.0, BitConverter.ToDouble(dat, 48 + 4))
+                   Assert.Equal(400000.0, BitConverter.ToDouble(dat, 48 + 32))
+                   Assert.Equal(88000.0, BitConverter.ToDouble(dat, 48 + 40))
+
+                   ' .NDX: 10-byte records; header (2 groups, key length 2), the groups (key, record of
+                   ' first member, member count), then the members (key, .DAT record)
+                   Dim ndx = File.ReadAllBytes(f.data_path & "U241N001.NDX")
+                   Assert.Equal(8 * 10, ndx.Length)
+                   Assert.Equal({2, 2}, {CInt(BitConverter.ToInt16(ndx, 0)), CInt(BitConverter.ToInt16(ndx, 2))})
+                   Assert.Equal({1, 4, 4}, {CInt(BitConverter.ToInt16(ndx, 10)), BitConverter.ToInt32(ndx, 12), BitConverter.ToInt32(ndx, 16)})
+                   Assert.Equal({2, 8, 1}, {CInt(BitConverter.ToInt16(ndx, 20)), BitConverter.ToInt32(ndx, 22), BitConverter.ToInt32(ndx, 26)})
+                   Assert.Equal({2, 3, 4, 6, 5}, Enumerable.Range(3, 5).Select(Function(r) BitConverter.ToInt32(ndx, r * 10 + 2)).ToArray())
+                   Assert.False(File.Exists(f.data_path & "U241N001.NDR"))
                End Sub)
     End Sub
 End Class

@@ -24,25 +24,4 @@ Partial Class Form2
     Friend WithEvents Label17 As System.Windows.Forms.Label
     Friend WithEvents GroupBox1 As System.Windows.Forms.GroupBox
     Friend WithEvents Button_Drop As System.Windows.Forms.Button
-    Friend WithEvents Panel1_Textbox1 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox2 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox3 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox4 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox5 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox6 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox7 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox8 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox9 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox10 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox11 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox12 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox13 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox14 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox15 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox16 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox17 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox18 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox19 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox20 As System.Windows.Forms.TextBox
-    Friend WithEvents Panel1_Textbox21 As System.Windows.Forms.TextBox
 End Class

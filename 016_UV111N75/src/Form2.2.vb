@@ -5,34 +5,34 @@ Partial Public Class Form2
     ''' The arrays run from index 0 to 38, but only slots 1 to 38 are used. A card type of 0 marks
     ''' an empty slot.
     ''' </summary>
-    Dim ud_card_type(38) As Byte
-    Dim ud_item_nr(38) As Byte
-    Dim ud_range_low(38) As String
-    Dim ud_range_high(38) As String
-    Dim ud_location_x(38) As Integer
-    Dim ud_location_y(38) As Integer
+    Friend ud_card_type(38) As Byte
+    Friend ud_item_nr(38) As Byte
+    Friend ud_range_low(38) As String
+    Friend ud_range_high(38) As String
+    Friend ud_location_x(38) As Integer
+    Friend ud_location_y(38) As Integer
 
-    Private Panel1_Textbox1 As New System.Windows.Forms.TextBox, Panel1_Label1 As New System.Windows.Forms.Label
-    Private Panel1_Textbox2 As New System.Windows.Forms.TextBox, Panel1_Label2 As New System.Windows.Forms.Label
-    Private Panel1_Textbox3 As New System.Windows.Forms.TextBox, Panel1_Label3 As New System.Windows.Forms.Label
-    Private Panel1_Textbox4 As New System.Windows.Forms.TextBox, Panel1_Label4 As New System.Windows.Forms.Label
-    Private Panel1_Textbox5 As New System.Windows.Forms.TextBox, Panel1_Label5 As New System.Windows.Forms.Label
-    Private Panel1_Textbox6 As New System.Windows.Forms.TextBox, Panel1_Label6 As New System.Windows.Forms.Label
-    Private Panel1_Textbox7 As New System.Windows.Forms.TextBox, Panel1_Label7 As New System.Windows.Forms.Label
-    Private Panel1_Textbox8 As New System.Windows.Forms.TextBox, Panel1_Label8 As New System.Windows.Forms.Label
-    Private Panel1_Textbox9 As New System.Windows.Forms.TextBox, Panel1_Label9 As New System.Windows.Forms.Label
-    Private Panel1_Textbox10 As New System.Windows.Forms.TextBox, Panel1_Label10 As New System.Windows.Forms.Label
-    Private Panel1_Textbox11 As New System.Windows.Forms.TextBox, Panel1_Label11 As New System.Windows.Forms.Label
-    Private Panel1_Textbox12 As New System.Windows.Forms.TextBox, Panel1_Label12 As New System.Windows.Forms.Label
-    Private Panel1_Textbox13 As New System.Windows.Forms.TextBox, Panel1_Label13 As New System.Windows.Forms.Label
-    Private Panel1_Textbox14 As New System.Windows.Forms.TextBox, Panel1_Label14 As New System.Windows.Forms.Label
-    Private Panel1_Textbox15 As New System.Windows.Forms.TextBox, Panel1_Label15 As New System.Windows.Forms.Label
-    Private Panel1_Textbox16 As New System.Windows.Forms.TextBox, Panel1_Label16 As New System.Windows.Forms.Label
-    Private Panel1_Textbox17 As New System.Windows.Forms.TextBox, Panel1_Label17 As New System.Windows.Forms.Label
-    Private Panel1_Textbox18 As New System.Windows.Forms.TextBox, Panel1_Label18 As New System.Windows.Forms.Label
-    Private Panel1_Textbox19 As New System.Windows.Forms.TextBox, Panel1_Label19 As New System.Windows.Forms.Label
-    Private Panel1_Textbox20 As New System.Windows.Forms.TextBox, Panel1_Label20 As New System.Windows.Forms.Label
-    Private Panel1_Textbox21 As New System.Windows.Forms.TextBox, Panel1_Label21 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox1 As New System.Windows.Forms.TextBox, Panel1_Label1 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox2 As New System.Windows.Forms.TextBox, Panel1_Label2 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox3 As New System.Windows.Forms.TextBox, Panel1_Label3 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox4 As New System.Windows.Forms.TextBox, Panel1_Label4 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox5 As New System.Windows.Forms.TextBox, Panel1_Label5 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox6 As New System.Windows.Forms.TextBox, Panel1_Label6 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox7 As New System.Windows.Forms.TextBox, Panel1_Label7 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox8 As New System.Windows.Forms.TextBox, Panel1_Label8 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox9 As New System.Windows.Forms.TextBox, Panel1_Label9 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox10 As New System.Windows.Forms.TextBox, Panel1_Label10 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox11 As New System.Windows.Forms.TextBox, Panel1_Label11 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox12 As New System.Windows.Forms.TextBox, Panel1_Label12 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox13 As New System.Windows.Forms.TextBox, Panel1_Label13 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox14 As New System.Windows.Forms.TextBox, Panel1_Label14 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox15 As New System.Windows.Forms.TextBox, Panel1_Label15 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox16 As New System.Windows.Forms.TextBox, Panel1_Label16 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox17 As New System.Windows.Forms.TextBox, Panel1_Label17 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox18 As New System.Windows.Forms.TextBox, Panel1_Label18 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox19 As New System.Windows.Forms.TextBox, Panel1_Label19 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox20 As New System.Windows.Forms.TextBox, Panel1_Label20 As New System.Windows.Forms.Label
+    Friend WithEvents Panel1_Textbox21 As New System.Windows.Forms.TextBox, Panel1_Label21 As New System.Windows.Forms.Label
     Friend WithEvents Panel1_Textbox22 As New System.Windows.Forms.TextBox
     Private Panel1_Label22 As New System.Windows.Forms.Label
     Friend WithEvents Panel1_Textbox23 As New System.Windows.Forms.TextBox

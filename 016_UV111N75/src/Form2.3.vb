@@ -130,6 +130,10 @@ Partial Public Class Form2
                     Panel1.Controls.Remove(Panel1_Textbox38)
                     Panel1.Controls.Remove(Panel1_Label38)
             End Select
+            ' The field leaves the saved layout too.
+            ud_card_type(num_qd_current_field.Value) = 0
+            ud_item_nr(num_qd_current_field.Value) = 0
+            something_changed = True
 
         Catch ex As Exception
             ' Any failure is shown to the user with the full exception text and is not passed on.

@@ -262,7 +262,7 @@ Partial Public Class Form2
                 cbo_srch_item_nr1.SelectedIndex = 1
             End If
             Populate_CBO_Srch_Item_Nr(1)
-            Formx2.something_changed = True
+            something_changed = True
         Catch ex As Exception
             MsgBox("cbo_srch_card_type1_SelectedValueChanged rtn failed: " & ex.ToString)
         End Try

@@ -118,6 +118,7 @@ Public Class P017_Tests
                    Ui.CallOn(f, "Button_Print_Click")
                    Dim pages = preview.GetPreviewPageInfo()
                    Assert.Equal(3, pages.Length)
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("rtn failed"))
                    ' rows 5 and 6 of the detail page: the first two template lines
                    Dim font As New Font("Courier New", 7)
                    Dim expected = {"  001  001    001     C   PARCEL REPORT", "  002  002    001     F          01      002"}

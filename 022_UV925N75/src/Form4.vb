@@ -59,17 +59,17 @@ Public Class Form4
                     ' A downward search skips the selected entry. Row i is entry i + 1, so the
                     ' next entry is i + 2.
                     start_at = Form2.ListBox1.SelectedIndex + 2
-                    end_at = Form2.univers_data_max_tables
+                    end_at = Form2.univers_data_max_tables + 1
                 End If
 
             Else
                 If Me.cb_search_up.Checked = True Then
-                    start_at = Form2.univers_data_max_tables - 1
+                    start_at = Form2.univers_data_max_tables
                     end_at = -1
                 Else
                     ' A search from the top begins at entry 1, never at entry 0.
                     start_at = 1
-                    end_at = Form2.univers_data_max_tables
+                    end_at = Form2.univers_data_max_tables + 1
                 End If
             End If
 
@@ -168,16 +168,16 @@ Public Class Form4
                     end_at = -1
                 Else
                     start_at = Form2.ListBox1.SelectedIndex + 1
-                    end_at = Form2.univers_data_max_tables
+                    end_at = Form2.univers_data_max_tables + 1
                 End If
 
             Else
                 If Me.cb_search_up.Checked = True Then
-                    start_at = Form2.univers_data_max_tables - 1
+                    start_at = Form2.univers_data_max_tables
                     end_at = -1
                 Else
                     start_at = 1
-                    end_at = Form2.univers_data_max_tables
+                    end_at = Form2.univers_data_max_tables + 1
                 End If
             End If
 

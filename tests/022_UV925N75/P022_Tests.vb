@@ -1,0 +1,173 @@
+Imports System.Linq
+Imports System.Text
+Imports System.Windows.Forms
+Imports UV925N75.My
+
+''' <summary>
+''' System utilities on the sample data. Each test prepares its own work folder (Prepare_Database)
+''' and starts the menu the way My.Application does.
+''' </summary>
+Public Class P022_Tests
+    Private Shared ReadOnly Latin1 As Encoding = Encoding.GetEncoding(28591)
+
+    ''' <summary>
+    ''' Brings the work folder to what the utilities take for granted and the sample data lacks so
+    ''' far: records of at least 64 bytes (the STAT answer of three keys), LCI a text factor
+    ''' holding R or C (parcel 3 commercial), [CARD_1] PPN naming the card key (item 1),
+    ''' MAX_SUB_CARD naming a factor of at least 1 (LAND CARDS), and the five graphics folders.
+    ''' </summary>
+    Private Shared Sub Prepare_Database(work As String)
+        Dim nc = IO.File.ReadAllBytes(Path.Combine(work, "U020NC70.USR"))
+        For c = 0 To 8
+            Dim file = Path.Combine(work, Latin1.GetString(nc, 60 + c * 16, 4).Trim() & ".DAT")
+            Dim lines = IO.File.ReadAllLines(file, Latin1)
+            Dim len = CInt(lines(1).Split(" "c)(1))
+            If len >= 64 Then Continue For
+            nc(48 + c * 16) = 64
+            lines(1) = "record_length 64"
+            For i = 0 To lines.Length - 1
+                If lines(i).StartsWith("|") Then lines(i) = lines(i).TrimEnd("|"c) & String.Concat(Enumerable.Repeat("\00", 64 - len)) & "|"
+            Next
+            IO.File.WriteAllLines(file, lines, Latin1)
+        Next
+        IO.File.WriteAllBytes(Path.Combine(work, "U020NC70.USR"), nc)
+        For Each name In {"U020NF70.USR", "u020nf70.usr"}
+            Dim nf = IO.File.ReadAllBytes(Path.Combine(work, name))
+            For r = 0 To nf.Length \ 33 - 1
+                If Latin1.GetString(nf, r * 33 + 13, 4) = "LCI " OrElse Latin1.GetString(nf, r * 33 + 13, 4) = "LCI" & ChrW(0) Then nf(r * 33 + 2) = 1
+            Next
+            IO.File.WriteAllBytes(Path.Combine(work, name), nf)
+        Next
+        Dim base = IO.File.ReadAllLines(Path.Combine(work, "BASE.DAT"), Latin1)
+        For i = 0 To base.Length - 1
+            If base(i).StartsWith("|") Then
+                Dim rec = Unescape(base(i))
+                rec = rec.Substring(0, 148) & If(rec.Substring(0, 3) = ChrW(0) & ChrW(0) & ChrW(3), "C", "R") & rec.Substring(149)
+                base(i) = Escape(rec)
+            End If
+        Next
+        IO.File.WriteAllLines(Path.Combine(work, "BASE.DAT"), base, Latin1)
+        Dim ini = Path.Combine(work, "exe", "SYSTEM.INI")
+        IO.File.WriteAllText(ini, IO.File.ReadAllText(ini).Replace(vbLf & "PPN=3", vbLf & "PPN=1").Replace("MAX_SUB_CARD=16", "MAX_SUB_CARD=11"))
+        For Each folder In {"GIS", "HPGL", "PICTURE", "SKETCH", "SNAP"}
+            IO.Directory.CreateDirectory(Path.Combine(work, folder))
+        Next
+    End Sub
+
+    Private Shared Function Unescape(line As String) As String
+        Return Text.RegularExpressions.Regex.Replace(line.Substring(1, line.Length - 2), "\\([0-9A-F]{2})", Function(m) ChrW(Convert.ToInt32(m.Groups(1).Value, 16)))
+    End Function
+
+    Private Shared Function Escape(rec As String) As String
+        Return "|" & String.Concat(rec.Select(Function(ch) If(AscW(ch) >= 32 AndAlso AscW(ch) <= 126 AndAlso ch <> "\"c, CStr(ch), "\" & AscW(ch).ToString("X2")))) & "|"
+    End Function
+
+    ''' <summary>Fresh default instances of every form; the menu shown.</summary>
+    Private Shared Function Start() As UV925N75.Form1
+        With MyProject.Forms
+            .Form1 = Nothing : .Form2 = Nothing : .Form4 = Nothing : .Form5 = Nothing : .Form7 = Nothing
+            .Form8 = Nothing : .Form10 = Nothing : .Form11 = Nothing : .Form13 = Nothing
+            .Form1.Show()
+            Return .Form1
+        End With
+    End Function
+
+    Private Shared Function Records(file As String) As String()
+        Return IO.File.ReadAllLines(file, Latin1).Where(Function(l) l.StartsWith("|")).Select(AddressOf Unescape).ToArray()
+    End Function
+
+    <Fact>
+    Public Sub Statistics_show_each_sample_table_and_its_record_count()
+        Dim work = SampleData.NewWorkFolder()
+        Prepare_Database(work)
+        Ui.Run(Sub()
+                   Dim f1 = Start()
+                   f1.ListBox1.SelectedIndex = 2
+                   Ui.CallOn(f1, "Button_Select_Click")
+                   Dim rows = MyProject.Forms.Form7.ListBox1.Items.Cast(Of String).Select(Function(r) r.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)).ToArray()
+                   Assert.Equal({"BASE", "LAND", "RBLD", "ROBY", "CBLD", "COBY", "SALE", "NOTE", "VALU"}, rows.Select(Function(r) r(0)).ToArray())
+                   Assert.Equal(rows.Select(Function(r) Records(Path.Combine(work, r(0) & ".DAT")).Length.ToString()).ToArray(), rows.Select(Function(r) r(3)).ToArray())
+                   Ui.CallOn(MyProject.Forms.Form7, "Button_Quit_Click")
+               End Sub)
+    End Sub
+
+    ''' <summary>
+    ''' The ghost: parcel 9's base card (and its note) are removed, leaving its land card behind.
+    ''' The check reports the parcel; Delete Ghost Records, allowed only after a check, removes
+    ''' the land card.
+    ''' </summary>
+    <Fact>
+    Public Sub Check_reports_a_ghost_record_and_Delete_Ghost_Records_removes_it()
+        Dim work = SampleData.NewWorkFolder()
+        Prepare_Database(work)
+        For Each table In {"BASE", "NOTE"}
+            Dim file = Path.Combine(work, table & ".DAT")
+            IO.File.WriteAllLines(file, IO.File.ReadAllLines(file, Latin1).Where(Function(l) Not l.StartsWith("|\00\00\09") AndAlso Not l.StartsWith("|\01\00\00\09")), Latin1)
+        Next
+        Dim ghost = ChrW(1) & ChrW(0) & ChrW(0) & ChrW(9)
+        Assert.Contains(Records(Path.Combine(work, "LAND.DAT")), Function(r) r.StartsWith(ghost))
+        Ui.Run(Sub()
+                   Dim f1 = Start()
+                   f1.ListBox1.SelectedIndex = 2
+                   Ui.CallOn(f1, "Button_Select_Click")
+                   Dim f7 = MyProject.Forms.Form7
+                   Ui.Messages.Clear()
+                   Ui.CallOn(f7, "Button_RepairDB_Click")
+                   Assert.Contains(Ui.Messages, Function(m) m.Contains("CheckDb must be run first"))
+                   Ui.CallOn(f7, "Button_CheckDB_Click")
+                   Ui.CallOn(MyProject.Forms.Form8, "Button_Start_Click")
+                   Assert.True(f1.DbCheckFlag)
+                   Ui.CallOn(MyProject.Forms.Form8, "Button_Quit_Click")
+                   Ui.CallOn(f7, "Button_RepairDB_Click")
+                   Ui.CallOn(MyProject.Forms.Form11, "Button_Do4_Click")
+                   Ui.CallOn(MyProject.Forms.Form11, "Button_Quit_Click")
+                   Ui.CallOn(f7, "Button_Quit_Click")
+               End Sub)
+        Dim report = IO.File.ReadAllLines(Path.Combine(work, "DBCHECK.TXT"))
+        Assert.Contains("             9    1           PPN not found in base card", report)
+        Assert.Equal("1", report.First(Function(l) l.Contains("Record Not Found")).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)(3))
+        Assert.Contains(report, Function(l) l.EndsWith("No corresponding base card entry for PPN = 9"))
+        Assert.DoesNotContain(Records(Path.Combine(work, "LAND.DAT")), Function(r) r.StartsWith(ghost))
+    End Sub
+
+    ''' <summary>Pictures stand for parcels 1 and 2; every other parcel's series (1 to its land
+    ''' card count; parcels 3 and 8 have two) is listed in PICTURE\MISSING.TXT.</summary>
+    <Fact>
+    Public Sub Missing_graphics_lists_the_parcels_with_no_picture()
+        Dim work = SampleData.NewWorkFolder()
+        Prepare_Database(work)
+        IO.File.WriteAllText(Path.Combine(work, "PICTURE", "00000101.JPG"), "")
+        IO.File.WriteAllText(Path.Combine(work, "PICTURE", "00000201.JPG"), "")
+        Ui.Run(Sub()
+                   Dim f1 = Start()
+                   f1.ListBox1.SelectedIndex = 2
+                   Ui.CallOn(f1, "Button_Select_Click")
+                   Ui.CallOn(MyProject.Forms.Form7, "Button_Missing_Click")
+                   Ui.Answers.Enqueue(DialogResult.Yes)    ' all parcels, not only improved ones
+                   Ui.CallOn(MyProject.Forms.Form10, "Button_Start_Click")
+                   Ui.CallOn(MyProject.Forms.Form10, "Button_Quit_Click")
+                   Ui.CallOn(MyProject.Forms.Form7, "Button_Quit_Click")
+               End Sub)
+        Dim listed = IO.File.ReadAllLines(Path.Combine(work, "PICTURE", "MISSING.TXT")).Skip(1).Select(Function(l) l.Split(","c)(0).Trim(""""c)).ToArray()
+        Assert.Equal({"00000301.JPG", "00000302.JPG", "00000401.JPG", "00000501.JPG", "00000601.JPG", "00000701.JPG", "00000801.JPG", "00000802.JPG", "00000901.JPG", "00001001.JPG", "00001101.JPG", "00001201.JPG"}, listed)
+    End Sub
+
+    ''' <summary>Find Next searches down to the file's last line.</summary>
+    <Fact>
+    Public Sub Fatal_error_file_is_listed_and_Find_reaches_the_last_line()
+        Dim work = SampleData.NewWorkFolder()
+        Ui.Run(Sub()
+                   Dim f1 = Start()
+                   f1.ListBox1.SelectedIndex = 0
+                   Ui.CallOn(f1, "Button_Select_Click")
+                   Dim f2 = MyProject.Forms.Form2
+                   Dim lines = IO.File.ReadAllLines(Path.Combine(work, "FATAL.ERR"))
+                   Assert.Equal(lines.Length, f2.ListBox1.Items.Count)
+                   Ui.CallOn(f2, "FindAndReplaceToolStripMenuItem_Click")
+                   MyProject.Forms.Form4.cmb_find_what.Text = lines.Last().Substring(lines.Last().Length - 8)
+                   f2.ListBox1.SelectedIndex = 0
+                   Ui.CallOn(MyProject.Forms.Form4, "Button_Find_Next_Click")
+                   Assert.Equal(lines.Length - 1, f2.ListBox1.SelectedIndex)
+               End Sub)
+    End Sub
+End Class

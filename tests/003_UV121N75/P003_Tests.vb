@@ -9,7 +9,7 @@ Public Class P003_Tests
         UV121N75.My.MyProject.Forms.Form4 = Nothing
         UV121N75.My.MyProject.Forms.Form1 = Nothing
         Dim f = UV121N75.My.MyProject.Forms.Form1
-        Ui.CallOn(f, "Form1_Load")
+        f.Show()
         Return f
     End Function
 
@@ -63,8 +63,8 @@ Public Class P003_Tests
                    Assert.True(f.Visible)
 
                    v = Run_On_Screen(f, True)
-                   Assert.Equal("Assessed Value                       4,326,200.000              360,516.667", RTrim(v.txt_line_02.Text))
-                   Assert.Equal("Total Acres                              113.450                    9.454", RTrim(v.txt_line_03.Text))
+                   Assert.Equal(LSet("Assessed Value", 25) & RSet("4,326,200.000", 25) & RSet("360,516.667", 25), RTrim(v.txt_line_02.Text))
+                   Assert.Equal(LSet("Total Acres", 25) & RSet("113.450", 25) & RSet("9.454", 25), RTrim(v.txt_line_03.Text))
                    Ui.CallOn(v, "Button_Quit_Click")
                End Sub)
     End Sub

@@ -64,16 +64,19 @@ Public Class P008_Form1Tests
                End Sub)
     End Sub
 
-    ' A factor with format number 0 ("no format") shows its plain value, here a series number.
+    ' Another card of the record in the chosen series; its series factor has format number 0
+    ' ("no format") and shows its plain value.
     <Fact>
-    Public Sub A_Factor_Without_Format_Shows_Its_Value()
+    Public Sub Another_Card_Shows_The_Chosen_Series()
         Ui.Run(Sub()
                    Ui.Messages.Clear()
                    Dim f = Start()
+                   f.num_series_card.Value = 2
                    GetEqual(f, "01-002-0001")
                    f.rb_card2.Checked = True
                    Ui.CallOn(f, "rb_card2_Click")
-                   Assert.Equal("003, Series               =1", Line(f, 3))
+                   Assert.Equal("003, Series               =2", Line(f, 3))
+                   Assert.Equal("006, Frontage             =90", Line(f, 6))
                    Assert.Empty(Ui.Messages)
                    f.Close()
                End Sub)

@@ -73,4 +73,18 @@ Public Class P002_Tests
                    Assert.Equal(5.0, Math.Round(Ui.FieldOf(f, "CODM") * 100, 2))
                End Sub)
     End Sub
+    <Fact>
+    Public Sub Quit_writes_the_common_block_and_unlocks_the_index()
+        Ui.Run(Sub()
+                   Dim dir = SampleData.NewWorkFolder()
+                   UV472N75.My.MyProject.Forms.Form2 = Nothing
+                   UV472N75.My.MyProject.Forms.Form1 = Nothing
+                   Dim f = UV472N75.My.MyProject.Forms.Form1
+                   Ui.CallOn(f, "Form1_Load")
+                   Assert.Equal(1, File.ReadAllBytes(Path.Combine(dir, "U471NX70.USR"))(0))
+                   Ui.CallOn(f, "Button_Quit_Click")
+                   Assert.Equal(0, File.ReadAllBytes(Path.Combine(dir, "U471NX70.USR"))(0))
+                   Assert.Equal("000", File.ReadAllLines(Path.Combine(dir, "U000N1"))(1))
+               End Sub)
+    End Sub
 End Class

@@ -70,7 +70,7 @@ Public Class P003_Tests
     End Sub
 
     <Fact>
-    Public Sub Wrong_table_number_and_undefined_item_are_refused()
+    Public Sub Wrong_table_number_and_undefined_item_are_refused_and_quit_unlocks()
         Ui.Run(Sub()
                    Dim f = Start()
                    Ui.CallOn(f, "Button_Add_Click")
@@ -85,6 +85,10 @@ Public Class P003_Tests
                    Assert.Equal(0, c.univers_data_max_tables)
                    Assert.Contains(Ui.Messages, Function(m) m.Contains("not defined on card 1"))
                    Ui.CallOn(c, "Button_Quit_Click")
+                   Assert.Equal(1, File.ReadAllBytes(Path.Combine(CurDir(), "U121NX70.USR"))(0))
+                   Ui.CallOn(f, "Button_Quit_Click")
+                   Assert.Equal(0, File.ReadAllBytes(Path.Combine(CurDir(), "U121NX70.USR"))(0))
+                   Assert.Equal("000", File.ReadAllLines(Path.Combine(CurDir(), "U000N1"))(1))
                End Sub)
     End Sub
 End Class

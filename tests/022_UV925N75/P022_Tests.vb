@@ -94,7 +94,7 @@ Public Class P022_Tests
     ''' <summary>
     ''' The ghost: parcel 9's base card (and its note) are removed, leaving its land card behind.
     ''' The check reports the parcel; Delete Ghost Records, allowed only after a check, removes
-    ''' the land card.
+    ''' the land card; the ODBC key update then runs through.
     ''' </summary>
     <Fact>
     Public Sub Check_reports_a_ghost_record_and_Delete_Ghost_Records_removes_it()
@@ -120,6 +120,8 @@ Public Class P022_Tests
                    Ui.CallOn(MyProject.Forms.Form8, "Button_Quit_Click")
                    Ui.CallOn(f7, "Button_RepairDB_Click")
                    Ui.CallOn(MyProject.Forms.Form11, "Button_Do4_Click")
+                   Ui.CallOn(MyProject.Forms.Form11, "Button_Do5_Click")    ' series numbers have format 0
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("failed"))
                    Ui.CallOn(MyProject.Forms.Form11, "Button_Quit_Click")
                    Ui.CallOn(f7, "Button_Quit_Click")
                End Sub)
@@ -128,6 +130,7 @@ Public Class P022_Tests
         Assert.Equal("1", report.First(Function(l) l.Contains("Record Not Found")).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)(3))
         Assert.Contains(report, Function(l) l.EndsWith("No corresponding base card entry for PPN = 9"))
         Assert.DoesNotContain(Records(Path.Combine(work, "LAND.DAT")), Function(r) r.StartsWith(ghost))
+        Assert.Contains("   ===End ODBC Key Updates", report)
     End Sub
 
     ''' <summary>Pictures stand for parcels 1 and 2; every other parcel's series (1 to its land

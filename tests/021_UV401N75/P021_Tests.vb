@@ -1,30 +1,13 @@
 Imports System.Linq
-Imports System.Text
 Imports System.Windows.Forms
 Imports System.Drawing.Printing
 Imports UV401N75.My
 
 ''' <summary>
 ''' Cross tabs on the sample data (12 parcels in BASE). The sample data holds no cross-tab index,
-''' so Form1 starts with 15 empty slots; the selfil index the run needs is written into the work
-''' folder.
+''' so Form1 starts with 15 empty slots; the station block chooses selfil table 1 (all parcels).
 ''' </summary>
 Public Class P021_Tests
-    Private Shared ReadOnly Latin1 As Encoding = Encoding.GetEncoding(28591)
-
-    ''' <summary>Selfil table 1: card type 1 only, no criteria, read/write; this station's block
-    ''' points at it with key 1, no chain, all finds, low nulls and high Chr(255).</summary>
-    Private Shared Sub Write_Selfil(work As String)
-        Dim line As String = "ALL PARCELS".PadRight(40) & New String(ChrW(0), 34) & New String(ChrW(255), 30) &
-            ChrW(1) & New String(ChrW(0), 302 - 105) & ChrW(1) & New String(ChrW(0), 2)
-        IO.File.WriteAllBytes(Path.Combine(work, "U095NX70.USR"), Latin1.GetBytes(ChrW(0) & ChrW(1) & ChrW(0) & New String(ChrW(0), 306) & ChrW(0) & "001" & line))
-        Dim sys = IO.File.ReadAllBytes(Path.Combine(work, "U011NS70.USR"))
-        sys(420) = 1 : sys(421) = 0 : sys(422) = 255 : sys(423) = 255 : sys(448) = 1 : sys(449) = 0 : sys(450) = 0 : sys(451) = 0
-        For i = 0 To 29
-            sys(452 + i) = 0 : sys(482 + i) = 255
-        Next
-        IO.File.WriteAllBytes(Path.Combine(work, "U011NS70.USR"), sys)
-    End Sub
 
     ''' <summary>Adds table 3 through the entry boxes and defines it in Form2: assessed value
     ''' (card 1 item 7) by total acres (card 1 item 10), breaks 0/150000/300000 .. 2000000 and
@@ -93,7 +76,6 @@ Public Class P021_Tests
     <Fact>
     Public Sub Report_counts_the_sample_parcels_into_the_break_cells()
         Dim work = SampleData.NewWorkFolder()
-        Write_Selfil(work)
         Ui.Run(Sub()
                    New_Forms()
                    Dim f1 = Add_Table_3()

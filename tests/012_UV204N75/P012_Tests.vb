@@ -1,0 +1,115 @@
+Imports UV204N75
+
+Public Class P012_Tests
+    ''' <summary>A fresh work folder with an empty value-table index, and Form1 loaded as My.Application starts it.</summary>
+    Private Shared Function Start() As Form1
+        Dim work = SampleData.NewWorkFolder()
+        ' The index as a new installation holds it: free lock, no tables, 75-byte header.
+        File.WriteAllBytes(Path.Combine(work, "U202NX70.USR"), New Byte(77) {})
+        UV204N75.My.MyProject.Forms.Form2 = Nothing
+        UV204N75.My.MyProject.Forms.Form3 = Nothing
+        UV204N75.My.MyProject.Forms.Form1 = Nothing
+        Dim f = UV204N75.My.MyProject.Forms.Form1
+        Ui.CallOn(f, "Form1_Load")
+        Return f
+    End Function
+
+    ''' <summary>Adds table nr through Form1's add boxes, then gives it 2 rows, 3 columns and 2 elements (Short, Single).</summary>
+    Private Shared Sub Add_Table(f As Form1, nr As Integer, scale As Integer)
+        Ui.CallOn(f, "Button_Add_Click")
+        f.txt_add_table_nr.Text = CStr(nr)
+        Ui.CallOn(f, "txt_add_table_nr_Leave")
+        f.txt_add_table_description.Text = "TABLE " & nr
+        Ui.Answers.Enqueue(System.Windows.Forms.DialogResult.Yes)
+        f.Process_Add_Table()
+        Dim t = UV204N75.My.MyProject.Forms.Form2
+        t.ud_row_count = 2 : t.ud_col_count = 3 : t.ud_cell_element_count = 2
+        t.ud_cell_element_type(1) = 2 : t.ud_cell_element_desc(1) = "RATE"
+        For r = 0 To 1
+            t.ud_row_hdr_value(r) = CShort(10 * (r + 1))
+            For c = 0 To 2
+                t.ud_col_hdr_value(c) = CShort(c + 1)
+                t.ud_element(r, c, 0) = CShort(scale * (r * 3 + c + 1))
+                t.ud_element(r, c, 1) = CSng(scale * (r + c) + 0.5)
+            Next
+        Next
+        t.Unload_Table()
+    End Sub
+
+    <Fact>
+    Public Sub Table_exported_and_imported_into_another_table_keeps_headers_and_cells()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Add_Table(f, 1, 100)
+                   Add_Table(f, 2, 0)
+                   Assert.Equal(2, f.ListBox1.Items.Count)
+                   Dim t = UV204N75.My.MyProject.Forms.Form2
+                   Dim export = Path.Combine(f.data_path, "vt1.txt")
+                   f.dialog_export_pathfile = export
+                   f.ul = 1
+                   t.Process_Export_Value_Table()
+                   Dim lines = File.ReadAllLines(export)
+                   Assert.Equal({"1,1,2,3", "10,100,200,300", "10,0.5,100.5,200.5", "20,400,500,600", "20,100.5,200.5,300.5"}, lines)
+                   ' The import takes a file only for the table number it names.
+                   lines(0) = "2" & lines(0).Substring(1)
+                   File.WriteAllText(export, String.Join(vbCrLf, lines) & vbCrLf)
+                   f.dialog_import_pathfile = export
+                   f.ul = 2
+                   t.Process_Import_Value_Table()
+                   t.Load_Table()
+                   Assert.Equal(CShort(20), t.ud_row_hdr_value(1))
+                   Assert.Equal(CShort(3), t.ud_col_hdr_value(2))
+                   Assert.Equal(CShort(600), t.ud_element(1, 2, 0))
+                   Assert.Equal(200.5F, t.ud_element(0, 2, 1))
+                   Assert.Equal(300.5F, t.ud_element(1, 2, 1))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Sorting_row_headers_moves_the_cells_with_them()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Add_Table(f, 1, 1)
+                   Dim t = UV204N75.My.MyProject.Forms.Form2
+                   t.ud_row_hdr_value(0) = CShort(30)
+                   t.Sort_Row_Hdr()
+                   Assert.Equal({CShort(20), CShort(30)}, {t.ud_row_hdr_value(0), t.ud_row_hdr_value(1)})
+                   Assert.Equal({CShort(4), CShort(5), CShort(6)}, {t.ud_element(0, 0, 0), t.ud_element(0, 1, 0), t.ud_element(0, 2, 0)})
+                   Assert.Equal(CShort(1), t.ud_element(1, 0, 0))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Excel_export_letters_columns_past_Z_and_import_reads_a_sheet()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Add_Table(f, 1, 1)
+                   Dim t = UV204N75.My.MyProject.Forms.Form2
+                   t.ud_col_count = 27
+                   For c = 0 To 26
+                       t.ud_col_hdr_value(c) = CShort(c + 1)
+                       t.ud_element(0, c, 0) = CShort(0) : t.ud_element(1, c, 0) = CShort(0)
+                       t.ud_element(0, c, 1) = 0F : t.ud_element(1, c, 1) = 0F
+                   Next
+                   t.ud_element(1, 26, 0) = CShort(77)
+                   t.Unload_Table()
+                   f.ul = 1
+                   t.Export_Excel()
+                   Dim sheet = CType(Ui.FieldOf(t, "worksheet"), Microsoft.Office.Interop.Excel._Worksheet)
+                   Assert.Equal("26", sheet.Range("AA1").Value2)
+                   Assert.Equal("27", sheet.Range("AB1").Value2)
+                   Assert.Equal("77", sheet.Range("AB4").Value2)
+                   ' A sheet saved as tab-separated text comes back through Import_Excel.
+                   Dim rows = Enumerable.Range(1, 5).Select(Function(r) String.Join(vbTab, Enumerable.Range(0, 28).Select(
+                       Function(c) CStr(If(sheet.Range(If(c < 26, "", Chr(64 + c \ 26)) & Chr(65 + c Mod 26) & r).Value2, ""))))).ToArray()
+                   rows(3) = rows(3).Replace(vbTab & "77", vbTab & "88")
+                   Dim sheetfile = Path.Combine(f.data_path, "vt1.xls")
+                   File.WriteAllLines(sheetfile, rows)
+                   f.dialog_import_pathfile = sheetfile
+                   t.Import_Excel()
+                   t.Load_Table()
+                   Assert.Equal(CShort(88), t.ud_element(1, 26, 0))
+                   Assert.Equal(CShort(27), t.ud_col_hdr_value(26))
+               End Sub)
+    End Sub
+End Class

@@ -283,6 +283,7 @@ Partial Public Class Form3
                 ' second time.
                 print_file_open = False
             End If
+            FileClose(14, 15)
             ' Form1 is shown again before this form is hidden and closed.
             Form1.SetDesktopLocation(0, 0)
             Form1.Visible = True

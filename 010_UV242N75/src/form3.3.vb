@@ -256,6 +256,8 @@ Partial Public Class Form3
                         Call Execute_Commands()
                     End If
                 Loop
+                ' A finished or canceled run gives up the sales set and its index.
+                If processed_quit Or Exitrun <> 0 Then FileClose(14, 15)
 
                 Button_Quit.Enabled = True
                 lbl_status.Text = "Status = Normal PAUSE"

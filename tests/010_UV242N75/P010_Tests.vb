@@ -3,8 +3,8 @@ Imports UV242N75
 
 Public Class P010_Tests
     ''' <summary>A fresh work folder with the station's key range set, and Form1 shown as My.Application starts it.</summary>
-    Private Shared Function Start(low As String, high As String) As Form1
-        Dim work = SampleData.NewWorkFolder()
+    Private Shared Function Start(low As String, high As String, Optional work As String = Nothing) As Form1
+        If work Is Nothing Then work = SampleData.NewWorkFolder()
         Dim u = Path.Combine(work, "U011NS70.USR")
         Dim b = File.ReadAllBytes(u)
         For i = 0 To 29                                  ' station 1's block starts at byte 400
@@ -64,6 +64,99 @@ Public Class P010_Tests
                    Assert.Contains("Wtd Estimate:    374,200", second(20))
                    Assert.Contains("Mkt Estimate:    374,200", second(21))
                    Assert.Contains("5th Comp. ID: 02-011-0002", second(22))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Settings_show_the_table_lines_with_their_formats()
+        Ui.Run(Sub()
+                   Dim f = Start("01-002-0001", "01-002-0003")
+                   Assert.Equal(2, f.ListBox1.Items.Count)
+                   Assert.Contains("Total Acres", f.ListBox1.Items(0).ToString())
+                   Assert.Contains("####.##", f.ListBox1.Items(0).ToString())
+                   Assert.Contains("###,###,###", f.ListBox1.Items(1).ToString())
+                   Assert.Contains(" 4   Nbhd Group       1-011", f.ListBox3.Items.Cast(Of Object).Select(Function(o) o.ToString()))
+                   Assert.True(f.rb_output_screen.Checked And f.rb_output_fmt1.Checked)
+                   Assert.Equal("Selfil Selection = 001 All Parcels", f.gb_selfil_selection.Text)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Printer_run_prints_a_page_a_subject()
+        Ui.Run(Sub()
+                   Dim work = SampleData.NewWorkFolder()
+                   Dim table = File.ReadAllBytes(Path.Combine(work, "U241N001.USR"))
+                   table(4 * 429 + 12) = 4                      ' output device: printer, format 1
+                   File.WriteAllBytes(Path.Combine(work, "U241N001.USR"), table)
+                   Dim f = Start("01-002-0001", "01-002-0003", work)
+                   Ui.CallOn(f, "Button_Start_Click")
+                   Dim r = UV242N75.My.MyProject.Forms.Form3
+                   Dim preview As New System.Drawing.Printing.PreviewPrintController
+                   r.PrintDocument1.PrintController = preview
+                   Ui.CallOn(r, "Button_Pause_Click")
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("failed"))
+                   Assert.Equal(2, preview.GetPreviewPageInfo().Length)
+               End Sub)
+    End Sub
+
+    ''' <summary>The bytes of the BASE.DAT record (stand-in text format) whose parcel ID is id.</summary>
+    Private Shared Function BaseRecord(work As String, id As String) As Byte()
+        Dim line = File.ReadAllLines(Path.Combine(work, "BASE.DAT"), Text.Encoding.GetEncoding(28591)).First(Function(l) l.Contains(id))
+        Dim bytes As New List(Of Byte)
+        Dim i = 1
+        While i < line.Length - 1
+            If line(i) = "\"c Then
+                bytes.Add(Convert.ToByte(line.Substring(i + 1, 2), 16)) : i += 3
+            Else
+                bytes.Add(CByte(AscW(line(i)))) : i += 1
+            End If
+        End While
+        Return bytes.ToArray()
+    End Function
+
+    <Fact>
+    Public Sub Read_write_selfil_writes_the_estimates_back_to_the_parcels()
+        Ui.Run(Sub()
+                   Dim work = SampleData.NewWorkFolder()
+                   Dim u = File.ReadAllBytes(Path.Combine(work, "U011NS70.USR"))
+                   u(400 + 20) = 2                              ' current selfil 2: read/write, cards 1 and 3
+                   File.WriteAllBytes(Path.Combine(work, "U011NS70.USR"), u)
+                   Dim f = Start("01-002-0001", "01-002-0003", work)
+                   Ui.CallOn(f, "Button_Start_Click")
+                   Dim r = UV242N75.My.MyProject.Forms.Form3
+                   Ui.Answers.Enqueue(DialogResult.OK)
+                   Ui.Answers.Enqueue(DialogResult.Yes)
+                   Ui.CallOn(r, "Button_Pause_Click")
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("failed"))
+                   ' market estimate into land value (1-8), weighted estimate into building value (1-9)
+                   Dim first = BaseRecord(work, "01-002-0001")
+                   Assert.Equal({574800.0, 583400.0}, {BitConverter.ToDouble(first, 96), BitConverter.ToDouble(first, 104)})
+                   Dim second = BaseRecord(work, "01-002-0003")
+                   Assert.Equal({374200.0, 374200.0}, {BitConverter.ToDouble(second, 96), BitConverter.ToDouble(second, 104)})
+                   Ui.CallOn(r, "Button_Quit_Click")
+                   Assert.True(f.Visible)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Market_estimate_with_MRA_off_ignores_the_last_parcels_first_slot()
+        Ui.Run(Sub()
+                   UV242N75.My.MyProject.Forms.Form3 = Nothing
+                   Dim r = UV242N75.My.MyProject.Forms.Form3
+                   Dim setField = Sub(name As String, value As Object) r.GetType().GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(r, value)
+                   r.PARM(3) = " 0" : r.PARM(10) = "  0"         ' no MRA value
+                   r.PARM(6) = " 1" : r.PARM(13) = "  9"         ' weighted estimate on
+                   setField("MaxDist", 999.0F)
+                   setField("WGT_ESTIM", 250.0F)
+                   setField("Init", -1)
+                   r.MARKET(1) = 999999                          ' left from the parcel before
+                   For a = 1 To 5
+                       r.ADJ_SALE(a) = If(a <= 3, a * 100, 0)
+                       r.S_DIST(a) = 10
+                   Next
+                   r.compmkt()
+                   ' 100, 200, 250 (weighted) and 300: the mean of the middle two
+                   Assert.Equal(225.0F, CSng(Ui.FieldOf(r, "MKT_ESTIM")))
                End Sub)
     End Sub
 End Class

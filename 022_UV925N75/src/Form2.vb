@@ -458,7 +458,7 @@ Public Class Form2
                         count += 1
                     End If
                     ud += 1
-                    If ud = univers_data_max_tables Then
+                    If ud > univers_data_max_tables Then
                         line = Nothing
                         Exit While
                     End If

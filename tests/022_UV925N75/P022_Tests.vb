@@ -155,7 +155,7 @@ Public Class P022_Tests
         Assert.Equal({"00000301.JPG", "00000302.JPG", "00000401.JPG", "00000501.JPG", "00000601.JPG", "00000701.JPG", "00000801.JPG", "00000802.JPG", "00000901.JPG", "00001001.JPG", "00001101.JPG", "00001201.JPG"}, listed)
     End Sub
 
-    ''' <summary>Find Next searches down to the file's last line.</summary>
+    ''' <summary>Find Next searches down to the file's last line, and the listing prints it.</summary>
     <Fact>
     Public Sub Fatal_error_file_is_listed_and_Find_reaches_the_last_line()
         Dim work = SampleData.NewWorkFolder()
@@ -171,6 +171,9 @@ Public Class P022_Tests
                    f2.ListBox1.SelectedIndex = 0
                    Ui.CallOn(MyProject.Forms.Form4, "Button_Find_Next_Click")
                    Assert.Equal(lines.Length - 1, f2.ListBox1.SelectedIndex)
+                   f2.PrintDocument1.PrintController = New Drawing.Printing.PreviewPrintController
+                   Ui.CallOn(f2, "Button_Print_Click")
+                   Assert.Equal(lines.Length + 1, f2.ud)    ' the listing went past the last line
                End Sub)
     End Sub
 End Class

@@ -74,7 +74,7 @@ Public Class P002_Tests
                End Sub)
     End Sub
     <Fact>
-    Public Sub Quit_writes_the_common_block_and_unlocks_the_index()
+    Public Sub Load_shows_the_report_name_and_quit_writes_the_common_block_and_unlocks_the_index()
         Ui.Run(Sub()
                    Dim dir = SampleData.NewWorkFolder()
                    UV472N75.My.MyProject.Forms.Form2 = Nothing
@@ -82,6 +82,7 @@ Public Class P002_Tests
                    Dim f = UV472N75.My.MyProject.Forms.Form1
                    Ui.CallOn(f, "Form1_Load")
                    Assert.Equal(1, File.ReadAllBytes(Path.Combine(dir, "U471NX70.USR"))(0))
+                   Assert.Equal("Sales Ratio Report Selection = 001 Sales Ratio Study 2005", RTrim(f.gb_sales_ratio_report_selection.Text))
                    Ui.CallOn(f, "Button_Quit_Click")
                    Assert.Equal(0, File.ReadAllBytes(Path.Combine(dir, "U471NX70.USR"))(0))
                    Assert.Equal("000", File.ReadAllLines(Path.Combine(dir, "U000N1"))(1))

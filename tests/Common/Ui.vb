@@ -80,7 +80,10 @@ Public Module Ui
             If box IsNot Nothing Then text &= " | " & box.Text
             Messages.Add(text)
             Dim result As DialogResult = If(TypeOf answer Is DialogResult, CType(answer, DialogResult), DialogResult.OK)
-            If result = DialogResult.OK AndAlso HasButton(f, DialogResult.Yes) AndAlso Not HasButton(f, DialogResult.OK) Then result = DialogResult.Yes
+            Dim buttons = f.GetType().GetField("msgbox_buttons", BindingFlags.Instance Or BindingFlags.NonPublic)
+            Dim yes_no = If(buttons Is Nothing, HasButton(f, DialogResult.Yes) AndAlso Not HasButton(f, DialogResult.OK),
+                            CType(buttons.GetValue(f), MessageBoxButtons) = MessageBoxButtons.YesNo OrElse CType(buttons.GetValue(f), MessageBoxButtons) = MessageBoxButtons.YesNoCancel)
+            If result = DialogResult.OK AndAlso yes_no Then result = DialogResult.Yes
             f.DialogResult = result
         Next
     End Sub

@@ -83,7 +83,7 @@ Public Class Form1
         FileOpen(1, data_path & rtn.m020tbl1 & rtn.z_ver & rtn.z_user, OpenMode.Binary, OpenAccess.Read)
         FileGet(1, nc_total_card_types_created, 41)
         For ctr = 0 To 8
-            FileGet(1, nc_max_card_factors(ctr), 49 + ctr * 16 + 2)
+            FileGet(1, nc_max_card_factors(ctr), 49 + ctr * 16 + 9)
         Next
         FileClose(1)
 

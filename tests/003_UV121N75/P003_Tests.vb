@@ -55,7 +55,9 @@ Public Class P003_Tests
                    Assert.Equal(48 * 4, File.ReadAllBytes(Path.Combine(CurDir(), "U121N005")).Length)
                    Assert.Equal(" 01  010  Total Acres          ##0.##                 07   026", c.ListBox1.Items(2).ToString)
 
+                   f.u011_chain_selfil = 2
                    Dim v = Run_On_Screen(f, False)
+                   Assert.Equal(f.selfil_line(2), UV121N75.My.MyProject.Forms.Form4.temp_chain_selfil_line)
                    Assert.Equal("01-001-0001      160,500    0.25", RTrim(v.txt_line_01.Text))
                    Assert.Equal("03-021-0002      189,600    5.20", RTrim(v.txt_line_12.Text))
                    Assert.Equal("", Trim(v.txt_line_13.Text))

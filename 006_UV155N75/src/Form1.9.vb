@@ -130,8 +130,9 @@ Partial Public Class Form1
         add_in_progress = False
         copy_in_progress = False
         Add_Canceled()
+        ' Populate_List_Box leaves ul at 1000; Button_Modify_Click sets it from the selection.
         Populate_List_Box()
-        ListBox1.SelectedIndex = ListBox1.FindString(" " & Format(ul, "000"))
+        ListBox1.SelectedIndex = ListBox1.FindString(" " & Format(add_table_nr, "000"))
         Button_Modify_Click(Nothing, Nothing)
     End Sub
 
@@ -142,7 +143,6 @@ Partial Public Class Form1
             univers_index_line(add_table_nr) = New_Index_Line(txt_add_table_description.Text)
             univers_index_max_tables = univers_index_max_tables + 1
             Unload_Table()
-            ul = add_table_nr
             Close_Add_Boxes_And_Show_Form2()
         Catch ex As Exception
             MsgBox("Process_Add_Table rtn failed: " & ex.ToString)
@@ -163,7 +163,6 @@ Partial Public Class Form1
             If System.IO.File.Exists(source_pathfile) Then
                 System.IO.File.Copy(source_pathfile, data_path & rtn.m155dat & Format(add_table_nr, "000"), True)
             End If
-            ul = add_table_nr
             Close_Add_Boxes_And_Show_Form2()
         Catch ex As Exception
             MsgBox("Process_Copy_Table rtn failed: " & ex.ToString)
@@ -180,8 +179,9 @@ Partial Public Class Form1
             Unload_Table()
             rename_in_progress = False
             Add_Canceled()
+            Dim renamed As Integer = ul
             Populate_List_Box()
-            ListBox1.SelectedIndex = ListBox1.FindString(" " & Format(ul, "000"))
+            ListBox1.SelectedIndex = ListBox1.FindString(" " & Format(renamed, "000"))
         Catch ex As Exception
             MsgBox("Process_Rename_Table rtn failed: " & ex.ToString)
         End Try

@@ -39,7 +39,7 @@ Partial Public Class Form2
                 ' raises SelectedIndexChanged, so any handler on this combobox also runs during
                 ' the refresh.
                 If ud_card_type1 > 0 And ud_card_type1 < 10 Then
-                    cb_srch_card_type1.Select(ud_card_type1, -1)
+                    cb_srch_card_type1.Select(ud_card_type1, 0)
                     cb_srch_card_type1.SelectedIndex() = ud_card_type1 - 1
                     cb_srch_item_nr1.Visible = True
                 Else
@@ -68,7 +68,7 @@ Partial Public Class Form2
                 cb_srch_card_type2.Items.Add("9 " & Form1.nc_card_name(8))
                 cb_srch_card_type2.EndUpdate()
                 If ud_card_type2 > 0 And ud_card_type2 < 10 Then
-                    cb_srch_card_type2.Select(ud_card_type2, -1)
+                    cb_srch_card_type2.Select(ud_card_type2, 0)
                     cb_srch_card_type2.SelectedIndex() = ud_card_type2 - 1
                     cb_srch_item_nr2.Visible = True
                 Else
@@ -93,7 +93,7 @@ Partial Public Class Form2
                 cb_srch_card_type3.Items.Add("9 " & Form1.nc_card_name(8))
                 cb_srch_card_type3.EndUpdate()
                 If ud_card_type3 > 0 And ud_card_type3 < 10 Then
-                    cb_srch_card_type3.Select(ud_card_type3, -1)
+                    cb_srch_card_type3.Select(ud_card_type3, 0)
                     cb_srch_card_type3.SelectedIndex() = ud_card_type3 - 1
                     cb_srch_item_nr3.Visible = True
                 Else
@@ -118,7 +118,7 @@ Partial Public Class Form2
                 cb_srch_card_type4.Items.Add("9 " & Form1.nc_card_name(8))
                 cb_srch_card_type4.EndUpdate()
                 If ud_card_type4 > 0 And ud_card_type4 < 10 Then
-                    cb_srch_card_type4.Select(ud_card_type4, -1)
+                    cb_srch_card_type4.Select(ud_card_type4, 0)
                     cb_srch_card_type4.SelectedIndex() = ud_card_type4 - 1
                     cb_srch_item_nr4.Visible = True
                 Else
@@ -143,7 +143,7 @@ Partial Public Class Form2
                 cb_srch_card_type5.Items.Add("9 " & Form1.nc_card_name(8))
                 cb_srch_card_type5.EndUpdate()
                 If ud_card_type5 > 0 And ud_card_type5 < 10 Then
-                    cb_srch_card_type5.Select(ud_card_type5, -1)
+                    cb_srch_card_type5.Select(ud_card_type5, 0)
                     cb_srch_card_type5.SelectedIndex() = ud_card_type5 - 1
                     cb_srch_item_nr5.Visible = True
                 Else

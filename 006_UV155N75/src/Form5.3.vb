@@ -32,7 +32,7 @@ Partial Public Class Form5
                 ' Only card types 1 to 9 match an item. A value of 0 or anything outside that
                 ' range clears the selection and hides the item-number dropdown.
                 If Form2.ud_card_type1 > 0 And Form2.ud_card_type1 < 10 Then
-                    cb_srch_card_type1.Select(Form2.ud_card_type1, -1)
+                    cb_srch_card_type1.Select(Form2.ud_card_type1, 0)
                     ' Card type 3, for example, selects index 2, the item "3 " followed by that
                     ' card's name.
                     cb_srch_card_type1.SelectedIndex = Form2.ud_card_type1 - 1
@@ -62,7 +62,7 @@ Partial Public Class Form5
                 cb_srch_card_type2.Items.Add("9 " & Form1.nc_card_name(8))
                 cb_srch_card_type2.EndUpdate()
                 If Form2.ud_card_type2 > 0 And Form2.ud_card_type2 < 10 Then
-                    cb_srch_card_type2.Select(Form2.ud_card_type2, -1)
+                    cb_srch_card_type2.Select(Form2.ud_card_type2, 0)
                     cb_srch_card_type2.SelectedIndex = Form2.ud_card_type2 - 1
                     cb_srch_item_nr2.Visible = True
                 Else
@@ -88,7 +88,7 @@ Partial Public Class Form5
                 cb_srch_card_type3.Items.Add("9 " & Form1.nc_card_name(8))
                 cb_srch_card_type3.EndUpdate()
                 If Form2.ud_card_type3 > 0 And Form2.ud_card_type3 < 10 Then
-                    cb_srch_card_type3.Select(Form2.ud_card_type3, -1)
+                    cb_srch_card_type3.Select(Form2.ud_card_type3, 0)
                     cb_srch_card_type3.SelectedIndex = Form2.ud_card_type3 - 1
                     cb_srch_item_nr3.Visible = True
                 Else
@@ -114,7 +114,7 @@ Partial Public Class Form5
                 cb_srch_card_type4.Items.Add("9 " & Form1.nc_card_name(8))
                 cb_srch_card_type4.EndUpdate()
                 If Form2.ud_card_type4 > 0 And Form2.ud_card_type4 < 10 Then
-                    cb_srch_card_type4.Select(Form2.ud_card_type4, -1)
+                    cb_srch_card_type4.Select(Form2.ud_card_type4, 0)
                     cb_srch_card_type4.SelectedIndex = Form2.ud_card_type4 - 1
                     cb_srch_item_nr4.Visible = True
                 Else
@@ -140,7 +140,7 @@ Partial Public Class Form5
                 cb_srch_card_type5.Items.Add("9 " & Form1.nc_card_name(8))
                 cb_srch_card_type5.EndUpdate()
                 If Form2.ud_card_type5 > 0 And Form2.ud_card_type5 < 10 Then
-                    cb_srch_card_type5.Select(Form2.ud_card_type5, -1)
+                    cb_srch_card_type5.Select(Form2.ud_card_type5, 0)
                     cb_srch_card_type5.SelectedIndex = Form2.ud_card_type5 - 1
                     cb_srch_item_nr5.Visible = True
                 Else

@@ -12,7 +12,7 @@ Public Class P004_Tests
         UV020N75.My.MyProject.Forms.Form4 = Nothing
         UV020N75.My.MyProject.Forms.Form1 = Nothing
         Dim f = UV020N75.My.MyProject.Forms.Form1
-        Ui.CallOn(f, "Form1_Load")
+        f.Show()
         Return f
     End Function
 
@@ -111,7 +111,7 @@ Public Class P004_Tests
     Private Shared Function Start2(folder As String) As Form1
         UV020N75.My.MyProject.Forms.Form1 = Nothing
         Dim g = UV020N75.My.MyProject.Forms.Form1
-        Ui.CallOn(g, "Form1_Load")
+        g.Show()
         Return g
     End Function
 

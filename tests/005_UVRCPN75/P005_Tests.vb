@@ -35,7 +35,7 @@ Public Class P005_Tests
         UVRCPN75.My.MyProject.Forms.Form2 = Nothing
         UVRCPN75.My.MyProject.Forms.Form1 = Nothing
         Dim f = UVRCPN75.My.MyProject.Forms.Form1
-        Ui.CallOn(f, "Form1_Load")
+        f.Show()
         Return f
     End Function
 

@@ -1,3 +1,4 @@
+Imports System.Drawing.Printing
 Imports UV121N75
 
 Public Class P003_Tests
@@ -24,12 +25,14 @@ Public Class P003_Tests
     End Sub
 
     ''' <summary>Runs table 5 from Form1 through Form4 to Form3's screen and returns Form3.</summary>
-    Private Shared Function Run_On_Screen(f As Form1, medians As Boolean) As Form3
+    Private Shared Function Run_On_Screen(f As Form1, medians As Boolean, Optional view As Boolean = True) As Form3
         f.ListBox1.SelectedIndex = 0
         Ui.CallOn(f, "Button_Run_Click")
         Ui.CallOn(UV121N75.My.MyProject.Forms.Form4, "Button_Start_Click")
         Dim v = UV121N75.My.MyProject.Forms.Form3
-        v.rb_view_results_yes.Checked = True
+        v.PrintDocument1.PrintController = New PreviewPrintController
+        v.rb_view_results_yes.Checked = view
+        v.rb_view_results_no.Checked = Not view
         v.rb_medians_yes.Checked = medians
         v.rb_medians_no.Checked = Not medians
         v.rb_continue_yes.Checked = True
@@ -67,6 +70,10 @@ Public Class P003_Tests
                    v = Run_On_Screen(f, True)
                    Assert.Equal(LSet("Assessed Value", 25) & RSet("4,326,200.000", 25) & RSet("360,516.667", 25), RTrim(v.txt_line_02.Text))
                    Assert.Equal(LSet("Total Acres", 25) & RSet("113.450", 25) & RSet("9.454", 25), RTrim(v.txt_line_03.Text))
+                   Ui.CallOn(v, "Button_Quit_Click")
+
+                   v = Run_On_Screen(f, True, False)
+                   Assert.Equal(2, CType(v.PrintDocument1.PrintController, PreviewPrintController).GetPreviewPageInfo().Length)
                    Ui.CallOn(v, "Button_Quit_Click")
                End Sub)
     End Sub

@@ -4,7 +4,7 @@ Imports UV241N75
 
 Public Class P001_Tests
     ''' <summary>A fresh work folder and Form1 loaded as My.Application starts it.</summary>
-    Private Shared Function Start() As Form1
+    Friend Shared Function Start() As Form1
         SampleData.NewWorkFolder()
         UV241N75.My.MyProject.Forms.Form2 = Nothing
         UV241N75.My.MyProject.Forms.Form4 = Nothing
@@ -177,6 +177,70 @@ Public Class P001_Tests
                    Assert.Equal({2, 8, 1}, {CInt(BitConverter.ToInt16(ndx, 20)), BitConverter.ToInt32(ndx, 22), BitConverter.ToInt32(ndx, 26)})
                    Assert.Equal({2, 3, 4, 6, 5}, Enumerable.Range(3, 5).Select(Function(r) BitConverter.ToInt32(ndx, r * 10 + 2)).ToArray())
                    Assert.False(File.Exists(f.data_path & "U241N001.NDR"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Generate_without_a_neighbourhood_card_writes_the_sales_set_alone()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   AddTable(f, "5", "Ids only")
+                   Ui.CallOn(UV241N75.My.MyProject.Forms.Form2, "Button_Quit_Click")
+                   Ui.CallOn(f, "Button_Parms_Click")
+                   Dim p = UV241N75.My.MyProject.Forms.Form4
+                   p.ud_parm_parcel_id_card_type = 1 : p.ud_parm_parcel_id_item_nr = 2
+                   Ui.CallOn(p, "Button_Save_Click")
+                   Ui.CallOn(p, "Button_Quit_Click")
+                   SetRange(f.data_path, "01-001-0001", "01-001-0002")
+                   Ui.CallOn(f, "Button_Generate_Click")
+                   Ui.CallOn(UV241N75.My.MyProject.Forms.Form5, "Button_Start_Click")
+                   Assert.Equal("", Failures())
+                   Dim dat = File.ReadAllBytes(f.data_path & "U241N005.DAT")
+                   Assert.Equal(3 * 20, dat.Length)
+                   Assert.Equal("01-001-0002", Text.Encoding.ASCII.GetString(dat, 40, 11))
+                   Assert.False(File.Exists(f.data_path & "U241N005.NDX"))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Print_detail_of_a_table_and_summary_of_all()
+        Ui.Run(Sub()
+                   Dim f = MakeSampleTable()
+                   Dim preview As New PreviewPrintController
+                   f.PrintDocument1.PrintController = preview
+                   f.ListBox1.SelectedIndex = 0
+                   Ui.Answers.Enqueue(DialogResult.Yes)          ' entry 001 to be printed
+                   Ui.CallOn(f, "Button_Print_Click")
+                   Assert.Equal("d", f.which_to_print)
+                   Assert.Equal(1, preview.GetPreviewPageInfo().Length)
+                   f.ListBox1.SelectedItem = Nothing
+                   Ui.Answers.Enqueue(DialogResult.Yes)          ' all table listings
+                   Ui.CallOn(f, "Button_Print_Click")
+                   Assert.Equal("s", f.which_to_print)
+                   Assert.Equal(1, preview.GetPreviewPageInfo().Length)
+                   Assert.Equal("", Failures())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Run_and_Select_hand_the_table_to_the_runtime_and_the_selfil_editor()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   ' stand-ins for the two programs: each notes it was started
+                   For Each pgm In {"UV242N75.EXE", "UV095N75.EXE"}
+                       Dim exe = Path.Combine(f.exe_path.TrimEnd("\"c), pgm)
+                       File.WriteAllText(exe, "#!/bin/sh" & vbLf & "touch " & pgm & ".ran" & vbLf)
+                       Process.Start("chmod", "+x " & exe).WaitForExit()
+                   Next
+                   AddTable(f, "5", "Town sales")
+                   Ui.CallOn(UV241N75.My.MyProject.Forms.Form2, "Button_Quit_Click")
+                   f.ListBox1.SelectedIndex = 0
+                   Ui.CallOn(f, "Button_Run_Click")
+                   Assert.True(File.Exists("UV242N75.EXE.ran"))
+                   Assert.Equal(5, CInt(BitConverter.ToInt16(File.ReadAllBytes(f.data_path & "U011NS70.USR"), 401)))
+                   Ui.CallOn(f, "Button_Select_Click")
+                   Assert.True(File.Exists("UV095N75.EXE.ran"))
+                   Assert.Equal("", Failures())
                End Sub)
     End Sub
 End Class

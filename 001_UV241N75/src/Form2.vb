@@ -181,6 +181,14 @@ Public Class Form2
         MsgBox("Comparable Sales Factors Saved")
     End Sub
 
+    ''' <summary>Closing the window quits as the Quit button does and keeps the form for the next table.</summary>
+    Private Sub Form2_FormClosing(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
+        If e.CloseReason = CloseReason.UserClosing Then
+            e.Cancel = True
+            Button_Quit_Click(sender, e)
+        End If
+    End Sub
+
     Private Sub Button_Quit_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Quit.Click
         If something_changed = True Then
             If MsgBox("Something has changed and you didnt do a save.  If you click YES all changes will be lost", MsgBoxStyle.YesNo, "Quit without Saving?") = MsgBoxResult.No Then Exit Sub

@@ -413,7 +413,7 @@ Partial Public Class Form1
             Next i
             FileOpen(3, data_path & rtn.sysparfile & rtn.z_ver & rtn.z_user, OpenMode.Binary, OpenAccess.Read)
             Seek(3, ((lsn * 50) + 50) * 4 + 1)
-            bypass_buffer = Space(3)
+            bypass_buffer = Space(5)
             FileGet(3, bypass_buffer, , False)
             FileGet(3, u011_sample_rate)
             If u011_sample_rate < 1 Then u011_sample_rate = 1

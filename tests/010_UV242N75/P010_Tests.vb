@@ -23,6 +23,41 @@ Public Class P010_Tests
         Return f
     End Function
 
+    ''' <summary>Runs the two subjects on screen, continuous after the first; returns each parcel's screen.</summary>
+    Private Shared Function RunOnScreen(work As String) As List(Of String())
+        Dim f = Start("01-002-0001", "01-002-0003", work)
+        Ui.CallOn(f, "Button_Start_Click")
+        Dim r = UV242N75.My.MyProject.Forms.Form3
+        Dim screens As New List(Of String())
+        AddHandler r.txt_line_24.TextChanged,
+            Sub()
+                Dim lines = CType(Ui.FieldOf(r, "disp_line"), String())
+                If lines(24).Contains("Searched") And Not lines(24).Contains("Searching") Then screens.Add(CType(lines.Clone(), String()))
+            End Sub
+        Ui.Answers.Enqueue(DialogResult.OK)        ' Click OK to Continue
+        Ui.Answers.Enqueue(DialogResult.Yes)       ' continuous after the first parcel
+        Ui.CallOn(r, "Button_Pause_Click")
+        Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("failed"))
+        Assert.Equal(2, screens.Count)
+        Ui.CallOn(r, "Button_Quit_Click")
+        f.Close()
+        Return screens
+    End Function
+
+    <Fact>
+    Public Sub Without_groups_the_run_searches_the_whole_sales_set()
+        Ui.Run(Sub()
+                   Dim work = SampleData.NewWorkFolder()
+                   Dim table = File.ReadAllBytes(Path.Combine(work, "U241N001.USR"))
+                   table(4 * 429 + 3) = 0                       ' no neighbourhood group card
+                   File.WriteAllBytes(Path.Combine(work, "U241N001.USR"), table)
+                   Dim screens = RunOnScreen(work)
+                   Assert.Equal("Parcel ID:  01-002-0001   02-010-0007   02-010-0005   02-011-0002   03-020-0004", screens(0)(3).TrimEnd())
+                   Assert.Equal("Parcel ID:  01-002-0003   02-010-0005   02-010-0007   03-020-0004   03-020-0001", screens(1)(3).TrimEnd())
+                   Assert.Contains("Searched File", screens(1)(24))
+               End Sub)
+    End Sub
+
     ''' <summary>
     ''' Table 1 and its sales set (data/U241N001.*, made by 001_UV241N75): acres (weight 10, 20,000 an
     ''' acre) and building value (weight 0.001), Minkowski 2, distance 999; sale price is the
@@ -35,20 +70,7 @@ Public Class P010_Tests
     <Fact>
     Public Sub Screen_run_over_two_subjects_picks_the_nearest_sales_and_estimates()
         Ui.Run(Sub()
-                   Dim f = Start("01-002-0001", "01-002-0003")
-                   Ui.CallOn(f, "Button_Start_Click")
-                   Dim r = UV242N75.My.MyProject.Forms.Form3
-                   Dim screens As New List(Of String())
-                   AddHandler r.txt_line_24.TextChanged,
-                       Sub()
-                           Dim lines = CType(Ui.FieldOf(r, "disp_line"), String())
-                           If lines(24).Contains("Searched") Then screens.Add(CType(lines.Clone(), String()))
-                       End Sub
-                   Ui.Answers.Enqueue(DialogResult.OK)        ' Click OK to Continue
-                   Ui.Answers.Enqueue(DialogResult.Yes)       ' continuous after the first parcel
-                   Ui.CallOn(r, "Button_Pause_Click")
-                   Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("failed"))
-                   Assert.Equal(2, screens.Count)
+                   Dim screens = RunOnScreen(SampleData.NewWorkFolder())
 
                    Dim first = screens(0)
                    Assert.Equal("Parcel ID:  01-002-0001   02-010-0007   02-010-0005   02-011-0002   03-020-0004", first(3).TrimEnd())
@@ -96,6 +118,8 @@ Public Class P010_Tests
                    Ui.CallOn(r, "Button_Pause_Click")
                    Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("failed"))
                    Assert.Equal(2, preview.GetPreviewPageInfo().Length)
+                   Ui.CallOn(r, "Button_Quit_Click")
+                   f.Close()
                End Sub)
     End Sub
 
@@ -135,6 +159,7 @@ Public Class P010_Tests
                    Assert.Equal({374200.0, 374200.0}, {BitConverter.ToDouble(second, 96), BitConverter.ToDouble(second, 104)})
                    Ui.CallOn(r, "Button_Quit_Click")
                    Assert.True(f.Visible)
+                   f.Close()
                End Sub)
     End Sub
 

@@ -149,8 +149,14 @@ Public Class P001_Tests
                    Assert.Equal({1, 9}, {CInt(table(429 + 13)), CInt(table(430 + 13))})   ' line 2
                    Assert.Equal({1, 1, 1, 1, 1, 1, 2, 7, 8, 11, 8, 9}, table.Skip(4 * 429).Take(12).Select(Function(b) CInt(b)).ToArray())
 
-                   SetRange(f.data_path, "02-010-0005", "03-020-0004")
                    f.ListBox1.SelectedIndex = 0
+                   Ui.CallOn(f, "Button_Modify_Click")                         ' the editor reads the lines back
+                   Dim t = UV241N75.My.MyProject.Forms.Form2
+                   Assert.Equal(3, t.ListBox1.Items.Count)                       ' two lines and a new one
+                   Assert.StartsWith("01  01-010    10.000  20000.000", t.ListBox1.Items(0).ToString())
+                   Ui.CallOn(t, "Button_Quit_Click")
+
+                   SetRange(f.data_path, "02-010-0005", "03-020-0004")
                    Ui.CallOn(f, "Button_Generate_Click")
                    Ui.CallOn(UV241N75.My.MyProject.Forms.Form5, "Button_Start_Click")
                    Assert.Equal("", Failures())

@@ -25,10 +25,10 @@ Partial Public Class Form2
         Me.num_ab1 = New_Num("Difference Breaks", 10, 140, 1000000000, 2)
         Me.num_ab2 = New_Num("", 250, 140, 1000000000, 2)
         Me.num_ab3 = New_Num("", 340, 140, 1000000000, 2)
-        Me.num_pb1 = New_Num("Percentage Breaks", 10, 170, 100000, 2)
-        Me.num_pb2 = New_Num("", 250, 170, 100000, 2)
-        Me.num_pb3 = New_Num("", 340, 170, 100000, 2)
-        Me.num_print_pct = New_Num("Print Percentage", 10, 200, 100000, 2)
+        Me.num_pb1 = New_Num("Percentage Breaks", 10, 170, 100, 2)
+        Me.num_pb2 = New_Num("", 250, 170, 100, 2)
+        Me.num_pb3 = New_Num("", 340, 170, 100, 2)
+        Me.num_print_pct = New_Num("Print Percentage", 10, 200, 100, 2)
         Me.cb_valid1_zero = New System.Windows.Forms.CheckBox
         Me.cb_valid1_zero.Text = "Zero is valid for Factor 1"
         Me.cb_valid1_zero.Location = New System.Drawing.Point(10, 235)

@@ -112,4 +112,30 @@ Public Class P012_Tests
                    Assert.Equal(CShort(27), t.ud_col_hdr_value(26))
                End Sub)
     End Sub
+    <Fact>
+    Public Sub Cell_chosen_in_the_matrix_is_edited_and_saved()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Add_Table(f, 1, 1)
+                   f.ListBox1.SelectedIndex = 0
+                   Ui.CallOn(f, "Button_Modify_Click")
+                   Dim t = UV204N75.My.MyProject.Forms.Form2
+                   t.rb_r2c3.Checked = True
+                   Ui.CallOn(t, "rb_r1c1_Click")
+                   Assert.Equal({"20", "3"}, {t.lbl_row_value.Text, t.lbl_col_value.Text})
+                   Assert.Equal(2, t.ListBox1.Items.Count)
+                   Assert.Equal("6", t.txt_element_value.Text)
+                   Assert.False(t.rb_r3c1.Enabled)
+                   t.ListBox1.SelectedIndex = 1
+                   Assert.Equal("3.5", t.txt_element_value.Text)
+                   t.ListBox1.SelectedIndex = 0
+                   t.txt_element_value.Text = "9"
+                   Ui.CallOn(t, "txt_element_value_Leave")
+                   Ui.CallOn(t, "Button_Save_Click")
+                   t.ud_element(1, 2, 0) = Nothing
+                   t.Load_Table()
+                   Assert.Equal(CShort(9), t.ud_element(1, 2, 0))
+                   Assert.Equal(3.5F, t.ud_element(1, 2, 1))
+               End Sub)
+    End Sub
 End Class

@@ -138,4 +138,19 @@ Public Class P012_Tests
                    Assert.Equal(3.5F, t.ud_element(1, 2, 1))
                End Sub)
     End Sub
+    <Fact>
+    Public Sub One_table_prints_without_a_failure()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Add_Table(f, 1, 1)
+                   f.ListBox1.SelectedIndex = 0
+                   Dim preview As New System.Drawing.Printing.PreviewPrintController
+                   f.PrintDocument1.PrintController = preview
+                   Ui.Messages.Clear()
+                   Ui.Answers.Enqueue(System.Windows.Forms.DialogResult.Yes)
+                   Ui.CallOn(f, "Button_Print_Click")
+                   Assert.NotEmpty(preview.GetPreviewPageInfo())
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("failed"))
+               End Sub)
+    End Sub
 End Class

@@ -298,7 +298,7 @@ Partial Public Class Form1
     End Sub
 
     Private Function Security_Refused() As Boolean
-        If rtn.security_is_on AndAlso rtn.user_rw Mod 16 < rtn.sys_par_100(25, 2) Mod 16 Then
+        If rtn.security_is_on AndAlso rtn.user_rw Mod 16 < rtn.sys_par_100(24, 2) Mod 16 Then
             MsgBox("You have insufficient rights." & vbCr & "Action Cancelled.", MsgBoxStyle.Exclamation, "Security Check")
             Return True
         End If

@@ -2,40 +2,31 @@ Imports System.Drawing.Printing
 Imports UV472N75
 
 Public Class P002_Tests
-    ''' <summary>Base record keys and assessed values of the sample parcels in parcel id order.</summary>
-    Private Shared ReadOnly Keys As Integer() = {1, 2, 3, 4, 11, 12, 5, 6, 7, 8, 9, 10}
-    Private Shared ReadOnly Assessed As Double() = {160500, 136800, 795000, 248400, 109200, 198400, 400000, 498300, 1250000, 305000, 35000, 189600}
-    ''' <summary>Assessed value over sale price per parcel; 0 = sold for 0 (02-010-0007).</summary>
-    Private Shared ReadOnly Ratios As Double() = {0.9, 1.0, 0.95, 1.05, 1.1, 0.8, 1.0, 0, 1.2, 0.9, 1.0, 0.85}
-
-
     ''' <summary>
-    ''' A work folder whose SALE.DAT gives every sample parcel one sale (card 7) at the price that
-    ''' makes the ratio above, Form1 loaded on it with selfil 1 taking card 7 as well, the assessed
-    ''' value (card 1 item 7) and sale price (card 7 item 5) chosen, and the report run into a
-    ''' print preview. Without breaks the break table is left empty.
+    ''' A fresh work folder whose station block names selfil 3 (every parcel with its sale card,
+    ''' card 7) and a find count of 999 (with 0, SelFil stops after as many lines as there are
+    ''' base cards, 12, and parcel 5's second sale takes one of them), Form1 loaded on it, the
+    ''' assessed value (card 1 item 7) and sale price (card 7 item 5) chosen, and the report run
+    ''' into a print preview with no error box. Without breaks the break table is left empty.
     ''' </summary>
     Private Shared Function Run_Report(breaks As Boolean) As Form1
         Dim dir = SampleData.NewWorkFolder()
-        Dim sale = Path.Combine(dir, "SALE.DAT")
-        Dim text = File.ReadAllText(sale)
-        text = text.Substring(0, text.IndexOf("records" & vbLf) + 8)
-        For i = 0 To 11
-            Dim price = If(Ratios(i) = 0, 0, Assessed(i) / Ratios(i))
-            Dim rec = New Byte() {1, 0, 0, CByte(Keys(i)), 1, 7, 0, 0, 0, 0, 0, 0}.Concat(BitConverter.GetBytes(20050101.0)).Concat(BitConverter.GetBytes(price)).Concat(New Byte(11) {})
-            text &= "|" & String.Concat(rec.Select(Function(b) If(b >= 32 AndAlso b <= 126 AndAlso b <> 92, ChrW(b).ToString(), "\" & Hex(b).PadLeft(2, "0"c)))) & "|" & vbLf
-        Next
-        File.WriteAllText(sale, text)
+        Dim u011 = Path.Combine(dir, "U011NS70.USR")
+        Dim block = File.ReadAllBytes(u011)
+        BitConverter.GetBytes(CShort(3)).CopyTo(block, (1 * 50 + 50) * 4 + 20)
+        BitConverter.GetBytes(CShort(999)).CopyTo(block, (1 * 50 + 50) * 4 + 50)
+        File.WriteAllBytes(u011, block)
         If Not breaks Then File.WriteAllBytes(Path.Combine(dir, "U471T001"), New Byte(4) {})
         UV472N75.My.MyProject.Forms.Form2 = Nothing
         UV472N75.My.MyProject.Forms.Form1 = Nothing
         Dim f = UV472N75.My.MyProject.Forms.Form1
+        Ui.Messages.Clear()
         Ui.CallOn(f, "Form1_Load")
-        Mid(f.temp_selfil_line, 106, 1) = Chr(7)
         f.lb_srch_item_nr1.SelectedIndex = 6
         f.lb_srch_item_nr2.SelectedIndex = 4
         f.PrintDocument1.PrintController = New PreviewPrintController
         f.Process_Start_Button()
+        Assert.Equal({"Print | 0"}, Ui.Messages.ToArray())    ' the print dialog alone, no error box
         Return f
     End Function
 
@@ -47,15 +38,23 @@ Public Class P002_Tests
                    Assert.False(File.Exists(f.sales_ratio_temp_pathfile))
                    Assert.False(File.Exists(f.sales_ratio_temp_break_pathfile))
                    Assert.False(File.Exists(f.sales_ratio_chi_pathfile))
-                   Assert.Equal(11, Ui.FieldOf(f, "SalesInStudy"))
-                   ' mean 10.75 / 11; median the 6th of the 11 sorted ratios
-                   Assert.Equal(97.73, Math.Round(Ui.FieldOf(f, "MeanRatio") * 100, 2))
-                   Assert.Equal(100.0, Math.Round(Ui.FieldOf(f, "Median") * 100, 2))
-                   ' As the code keeps them, the unsold parcel stays in the assessed total (4,326,200
-                   ' over 3,774,433.97 of prices) and its ratio of 0 in the dispersion (1.95 / 12).
+                   ' The sales in parcel id order, assessed value / sale price (parcel 5 twice: its
+                   ' series 2 sale of 1999 follows the 2005 one; parcel 6 sold for 0):
+                   ' 160,500/152,000 = 1.0559  136,800/144,000 = .95  795,000/710,000 = 1.1197
+                   ' 248,400/230,000 = 1.08  109,200/120,000 = .91  198,400/199,900 = .9925
+                   ' 400,000/389,500 = 1.0270  400,000/255,000 = 1.5686  498,300/0
+                   ' 1,250,000/1,395,000 = .8961  305,000/320,000 = .9531  35,000/40,000 = .875
+                   ' 189,600/168,000 = 1.1286
+                   Assert.Equal(12, Ui.FieldOf(f, "SalesInStudy"))
+                   ' mean 12.5565 / 12; median halfway between the 6th and 7th of the 12 sorted
+                   ' ratios, (.9925 + 1.0270) / 2
+                   Assert.Equal(104.64, Math.Round(Ui.FieldOf(f, "MeanRatio") * 100, 2))
+                   Assert.Equal(100.97, Math.Round(Ui.FieldOf(f, "Median") * 100, 2))
+                   ' As the code keeps them, the unsold parcel stays in the assessed total (4,726,200
+                   ' over 4,123,400 of prices) and its ratio of 0 in the dispersion (2.4128 / 13).
                    Assert.Equal(114.62, Math.Round(Ui.FieldOf(f, "WgtMean"), 2))
-                   Assert.Equal(16.25, Math.Round(Ui.FieldOf(f, "MeanStandardDeviation") / Ui.FieldOf(f, "Median") * 100, 2))
-                   Assert.Equal(85.26, Math.Round(Ui.FieldOf(f, "MeanRatio") / Ui.FieldOf(f, "WgtMean") * 10000, 2))
+                   Assert.Equal(18.38, Math.Round(Ui.FieldOf(f, "MeanStandardDeviation") / Ui.FieldOf(f, "Median") * 100, 2))
+                   Assert.Equal(91.29, Math.Round(Ui.FieldOf(f, "MeanRatio") / Ui.FieldOf(f, "WgtMean") * 10000, 2))
                End Sub)
     End Sub
 
@@ -64,13 +63,14 @@ Public Class P002_Tests
         Ui.Run(Sub()
                    Dim f = Run_Report(True)
                    Assert.Equal(3, CType(f.PrintDocument1.PrintController, PreviewPrintController).GetPreviewPageInfo().Length)
-                   ' groups 0 to 3 printed; group 3 (printed last): .90 1.00 .85
+                   ' groups 0 to 3 printed; group 3 (printed last): parcels 8, 9 and 10 with ratios
+                   ' .9531 .875 1.1286; deviations from the median .0781 + 0 + .1754 over 3
                    Assert.Equal(4, Ui.FieldOf(f, "ppcnt"))
                    Assert.Equal(3, Ui.FieldOf(f, "SalesInStudy"))
                    Assert.Equal(529600.0, Ui.FieldOf(f, "BASS"))
-                   Assert.Equal(596947.71, Math.Round(Ui.FieldOf(f, "BSP"), 2))
-                   Assert.Equal(90.0, Math.Round(Ui.FieldOf(f, "Median") * 100, 2))
-                   Assert.Equal(5.0, Math.Round(Ui.FieldOf(f, "CODM") * 100, 2))
+                   Assert.Equal(528000.0, Ui.FieldOf(f, "BSP"))
+                   Assert.Equal(95.31, Math.Round(Ui.FieldOf(f, "Median") * 100, 2))
+                   Assert.Equal(8.45, Math.Round(Ui.FieldOf(f, "CODM") * 100, 2))
                End Sub)
     End Sub
     <Fact>

@@ -10,56 +10,8 @@ Imports UV925N75.My
 Public Class P022_Tests
     Private Shared ReadOnly Latin1 As Encoding = Encoding.GetEncoding(28591)
 
-    ''' <summary>
-    ''' Brings the work folder to what the utilities take for granted and the sample data lacks so
-    ''' far: records of at least 64 bytes (the STAT answer of three keys), LCI a text factor
-    ''' holding R or C (parcel 3 commercial), [CARD_1] PPN naming the card key (item 1),
-    ''' MAX_SUB_CARD naming a factor of at least 1 (LAND CARDS), and the five graphics folders.
-    ''' </summary>
-    Private Shared Sub Prepare_Database(work As String)
-        Dim nc = IO.File.ReadAllBytes(Path.Combine(work, "U020NC70.USR"))
-        For c = 0 To 8
-            Dim file = Path.Combine(work, Latin1.GetString(nc, 60 + c * 16, 4).Trim() & ".DAT")
-            Dim lines = IO.File.ReadAllLines(file, Latin1)
-            Dim len = CInt(lines(1).Split(" "c)(1))
-            If len >= 64 Then Continue For
-            nc(48 + c * 16) = 64
-            lines(1) = "record_length 64"
-            For i = 0 To lines.Length - 1
-                If lines(i).StartsWith("|") Then lines(i) = lines(i).TrimEnd("|"c) & String.Concat(Enumerable.Repeat("\00", 64 - len)) & "|"
-            Next
-            IO.File.WriteAllLines(file, lines, Latin1)
-        Next
-        IO.File.WriteAllBytes(Path.Combine(work, "U020NC70.USR"), nc)
-        For Each name In {"U020NF70.USR", "u020nf70.usr"}
-            Dim nf = IO.File.ReadAllBytes(Path.Combine(work, name))
-            For r = 0 To nf.Length \ 33 - 1
-                If Latin1.GetString(nf, r * 33 + 13, 4) = "LCI " OrElse Latin1.GetString(nf, r * 33 + 13, 4) = "LCI" & ChrW(0) Then nf(r * 33 + 2) = 1
-            Next
-            IO.File.WriteAllBytes(Path.Combine(work, name), nf)
-        Next
-        Dim base = IO.File.ReadAllLines(Path.Combine(work, "BASE.DAT"), Latin1)
-        For i = 0 To base.Length - 1
-            If base(i).StartsWith("|") Then
-                Dim rec = Unescape(base(i))
-                rec = rec.Substring(0, 148) & If(rec.Substring(0, 3) = ChrW(0) & ChrW(0) & ChrW(3), "C", "R") & rec.Substring(149)
-                base(i) = Escape(rec)
-            End If
-        Next
-        IO.File.WriteAllLines(Path.Combine(work, "BASE.DAT"), base, Latin1)
-        Dim ini = Path.Combine(work, "exe", "SYSTEM.INI")
-        IO.File.WriteAllText(ini, IO.File.ReadAllText(ini).Replace(vbLf & "PPN=3", vbLf & "PPN=1").Replace("MAX_SUB_CARD=16", "MAX_SUB_CARD=11"))
-        For Each folder In {"GIS", "HPGL", "PICTURE", "SKETCH", "SNAP"}
-            IO.Directory.CreateDirectory(Path.Combine(work, folder))
-        Next
-    End Sub
-
     Private Shared Function Unescape(line As String) As String
         Return Text.RegularExpressions.Regex.Replace(line.Substring(1, line.Length - 2), "\\([0-9A-F]{2})", Function(m) ChrW(Convert.ToInt32(m.Groups(1).Value, 16)))
-    End Function
-
-    Private Shared Function Escape(rec As String) As String
-        Return "|" & String.Concat(rec.Select(Function(ch) If(AscW(ch) >= 32 AndAlso AscW(ch) <= 126 AndAlso ch <> "\"c, CStr(ch), "\" & AscW(ch).ToString("X2")))) & "|"
     End Function
 
     ''' <summary>Fresh default instances of every form; the menu shown.</summary>
@@ -79,11 +31,12 @@ Public Class P022_Tests
     <Fact>
     Public Sub Statistics_show_each_sample_table_and_its_record_count()
         Dim work = SampleData.NewWorkFolder()
-        Prepare_Database(work)
         Ui.Run(Sub()
                    Dim f1 = Start()
                    f1.ListBox1.SelectedIndex = 2
+                   Ui.Messages.Clear()
                    Ui.CallOn(f1, "Button_Select_Click")
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.StartsWith("bstat="))
                    Dim rows = MyProject.Forms.Form7.ListBox1.Items.Cast(Of String).Select(Function(r) r.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)).ToArray()
                    Assert.Equal({"BASE", "LAND", "RBLD", "ROBY", "CBLD", "COBY", "SALE", "NOTE", "VALU"}, rows.Select(Function(r) r(0)).ToArray())
                    Assert.Equal(rows.Select(Function(r) Records(Path.Combine(work, r(0) & ".DAT")).Length.ToString()).ToArray(), rows.Select(Function(r) r(3)).ToArray())
@@ -99,7 +52,6 @@ Public Class P022_Tests
     <Fact>
     Public Sub Check_reports_a_ghost_record_and_Delete_Ghost_Records_removes_it()
         Dim work = SampleData.NewWorkFolder()
-        Prepare_Database(work)
         For Each table In {"BASE", "NOTE"}
             Dim file = Path.Combine(work, table & ".DAT")
             IO.File.WriteAllLines(file, IO.File.ReadAllLines(file, Latin1).Where(Function(l) Not l.StartsWith("|\00\00\09") AndAlso Not l.StartsWith("|\01\00\00\09")), Latin1)
@@ -133,14 +85,11 @@ Public Class P022_Tests
         Assert.Contains("   ===End ODBC Key Updates", report)
     End Sub
 
-    ''' <summary>Pictures stand for parcels 1 and 2; every other parcel's series (1 to its land
-    ''' card count; parcels 3 and 8 have two) is listed in PICTURE\MISSING.TXT.</summary>
+    ''' <summary>The sample data's pictures stand for parcels 1 and 2; every other parcel's series
+    ''' (1 to its land card count; parcels 3 and 8 have two) is listed in PICTURE\MISSING.TXT.</summary>
     <Fact>
     Public Sub Missing_graphics_lists_the_parcels_with_no_picture()
         Dim work = SampleData.NewWorkFolder()
-        Prepare_Database(work)
-        IO.File.WriteAllText(Path.Combine(work, "PICTURE", "00000101.JPG"), "")
-        IO.File.WriteAllText(Path.Combine(work, "PICTURE", "00000201.JPG"), "")
         Ui.Run(Sub()
                    Dim f1 = Start()
                    f1.ListBox1.SelectedIndex = 2

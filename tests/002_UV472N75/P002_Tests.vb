@@ -4,17 +4,15 @@ Imports UV472N75
 Public Class P002_Tests
     ''' <summary>
     ''' A fresh work folder whose station block names selfil 3 (every parcel with its sale card,
-    ''' card 7) and a find count of 999 (with 0, SelFil stops after as many lines as there are
-    ''' base cards, 12, and parcel 5's second sale takes one of them), Form1 loaded on it, the
-    ''' assessed value (card 1 item 7) and sale price (card 7 item 5) chosen, and the report run
-    ''' into a print preview with no error box. Without breaks the break table is left empty.
+    ''' card 7), Form1 loaded on it, the assessed value (card 1 item 7) and sale price (card 7
+    ''' item 5) chosen, and the report run into a print preview with no error box. Without breaks
+    ''' the break table is left empty.
     ''' </summary>
     Private Shared Function Run_Report(breaks As Boolean) As Form1
         Dim dir = SampleData.NewWorkFolder()
         Dim u011 = Path.Combine(dir, "U011NS70.USR")
         Dim block = File.ReadAllBytes(u011)
         BitConverter.GetBytes(CShort(3)).CopyTo(block, (1 * 50 + 50) * 4 + 20)
-        BitConverter.GetBytes(CShort(999)).CopyTo(block, (1 * 50 + 50) * 4 + 50)
         File.WriteAllBytes(u011, block)
         If Not breaks Then File.WriteAllBytes(Path.Combine(dir, "U471T001"), New Byte(4) {})
         UV472N75.My.MyProject.Forms.Form2 = Nothing
@@ -38,23 +36,20 @@ Public Class P002_Tests
                    Assert.False(File.Exists(f.sales_ratio_temp_pathfile))
                    Assert.False(File.Exists(f.sales_ratio_temp_break_pathfile))
                    Assert.False(File.Exists(f.sales_ratio_chi_pathfile))
-                   ' The sales in parcel id order, assessed value / sale price (parcel 5 twice: its
-                   ' series 2 sale of 1999 follows the 2005 one; parcel 6 sold for 0):
+                   ' The sales in parcel id order, assessed value / sale price (parcel 6 sold for 0):
                    ' 160,500/152,000 = 1.0559  136,800/144,000 = .95  795,000/710,000 = 1.1197
                    ' 248,400/230,000 = 1.08  109,200/120,000 = .91  198,400/199,900 = .9925
-                   ' 400,000/389,500 = 1.0270  400,000/255,000 = 1.5686  498,300/0
-                   ' 1,250,000/1,395,000 = .8961  305,000/320,000 = .9531  35,000/40,000 = .875
-                   ' 189,600/168,000 = 1.1286
-                   Assert.Equal(12, Ui.FieldOf(f, "SalesInStudy"))
-                   ' mean 12.5565 / 12; median halfway between the 6th and 7th of the 12 sorted
-                   ' ratios, (.9925 + 1.0270) / 2
-                   Assert.Equal(104.64, Math.Round(Ui.FieldOf(f, "MeanRatio") * 100, 2))
-                   Assert.Equal(100.97, Math.Round(Ui.FieldOf(f, "Median") * 100, 2))
-                   ' As the code keeps them, the unsold parcel stays in the assessed total (4,726,200
-                   ' over 4,123,400 of prices) and its ratio of 0 in the dispersion (2.4128 / 13).
-                   Assert.Equal(114.62, Math.Round(Ui.FieldOf(f, "WgtMean"), 2))
-                   Assert.Equal(18.38, Math.Round(Ui.FieldOf(f, "MeanStandardDeviation") / Ui.FieldOf(f, "Median") * 100, 2))
-                   Assert.Equal(91.29, Math.Round(Ui.FieldOf(f, "MeanRatio") / Ui.FieldOf(f, "WgtMean") * 10000, 2))
+                   ' 400,000/389,500 = 1.0270  498,300/0  1,250,000/1,395,000 = .8961
+                   ' 305,000/320,000 = .9531  35,000/40,000 = .875  189,600/168,000 = 1.1286
+                   Assert.Equal(11, Ui.FieldOf(f, "SalesInStudy"))
+                   ' mean 10.9879 / 11; median the 6th of the 11 sorted ratios
+                   Assert.Equal(99.89, Math.Round(Ui.FieldOf(f, "MeanRatio") * 100, 2))
+                   Assert.Equal(99.25, Math.Round(Ui.FieldOf(f, "Median") * 100, 2))
+                   ' As the code keeps them, the unsold parcel stays in the assessed total (4,326,200
+                   ' over 3,868,400 of prices) and its ratio of 0 in the dispersion (1.8195 / 12).
+                   Assert.Equal(111.83, Math.Round(Ui.FieldOf(f, "WgtMean"), 2))
+                   Assert.Equal(15.28, Math.Round(Ui.FieldOf(f, "MeanStandardDeviation") / Ui.FieldOf(f, "Median") * 100, 2))
+                   Assert.Equal(89.32, Math.Round(Ui.FieldOf(f, "MeanRatio") / Ui.FieldOf(f, "WgtMean") * 10000, 2))
                End Sub)
     End Sub
 

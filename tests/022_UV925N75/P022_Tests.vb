@@ -81,6 +81,7 @@ Public Class P022_Tests
         Assert.Contains("             9    1           PPN not found in base card", report)
         Assert.Equal("1", report.First(Function(l) l.Contains("Record Not Found")).Split({" "c}, StringSplitOptions.RemoveEmptyEntries)(3))
         Assert.Contains(report, Function(l) l.EndsWith("No corresponding base card entry for PPN = 9"))
+        Assert.DoesNotContain(report, Function(l) l.Contains("higher than allowed"))    ' the other parcels' cards stay
         Assert.DoesNotContain(Records(Path.Combine(work, "LAND.DAT")), Function(r) r.StartsWith(ghost))
         Assert.Contains("   ===End ODBC Key Updates", report)
     End Sub

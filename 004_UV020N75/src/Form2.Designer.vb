@@ -46,10 +46,10 @@ Partial Class Form2
         'Label2
         '
         Me.Label2.AutoSize = True
-        Me.Label2.Font = New System.Drawing.Font("Courier New", 8.25!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.Label2.Location = New System.Drawing.Point(22, 40)
+        Me.Label2.Font = New System.Drawing.Font("Courier New", 9.75!, System.Drawing.FontStyle.Bold, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.Label2.Location = New System.Drawing.Point(24, 40)
         Me.Label2.Name = "Label2"
-        Me.Label2.Text = "ITEM  NAME                  TYPE SIZE  POS  SEG LEVELS FORMAT"
+        Me.Label2.Text = "   #  NAME                  TYPE SIZE  POS  SEG LEVELS FORMAT"
         '
         'ListBox1
         '
@@ -83,9 +83,10 @@ Partial Class Form2
         'Label3
         '
         Me.Label3.AutoSize = True
+        Me.Label3.Font = New System.Drawing.Font("Courier New", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
         Me.Label3.Location = New System.Drawing.Point(6, 18)
         Me.Label3.Name = "Label3"
-        Me.Label3.Text = "Name                                        Type    Size    Pos     Seg     Levels  Format"
+        Me.Label3.Text = "Name                            Type   Size   Pos    Seg    Levels Format"
         '
         'txt_name ... txt_format
         '

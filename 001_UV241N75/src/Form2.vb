@@ -1,4 +1,3 @@
-Imports System.IO
 
 ''' <summary>
 ''' Factor lines of one comparable sales table (U241Nnnn.USR). The file is a run of records of

@@ -1,4 +1,3 @@
-Imports System.IO
 
 ''' <summary>
 ''' Quick print table list. U121NX holds a lock byte, the table count and 43 header bytes, then

@@ -1,4 +1,3 @@
-Imports System.IO
 
 ''' <summary>
 ''' Column list of one quick print table. U121Nnnn holds a 48-byte first buffer, then one 48-byte

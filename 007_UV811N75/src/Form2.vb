@@ -1,4 +1,3 @@
-Imports System.IO
 
 ''' <summary>
 ''' Field layout of one import definition (U811Nnnn): a 36-character header, then one 36-character

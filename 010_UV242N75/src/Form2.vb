@@ -1,4 +1,3 @@
-Imports System.IO
 
 ''' <summary>
 ''' The comparable sales table (U241Nnnn.USR, written by 001_UV241N75 Form2): a run of records of

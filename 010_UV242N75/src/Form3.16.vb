@@ -1,4 +1,3 @@
-Imports VB = Microsoft.VisualBasic
 
 Partial Public Class Form3
     Inherits System.Windows.Forms.Form

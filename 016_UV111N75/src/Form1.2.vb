@@ -1,4 +1,3 @@
-Imports System.IO
 
 ''' <summary>
 ''' The list of quick-data screens (index U111NX70.USR), in the sibling list programs' pattern:

@@ -1,4 +1,3 @@
-Imports System.IO
 
 ''' <summary>
 ''' Template line editor. U133Nnnn holds a 48-byte first buffer, then the 48-byte template lines

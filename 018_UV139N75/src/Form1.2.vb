@@ -1,4 +1,3 @@
-Imports System.IO
 
 ''' <summary>
 ''' The list of two-factor comparison tables (index U139NX70.USR), in the sibling list programs'

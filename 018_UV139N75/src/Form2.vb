@@ -1,4 +1,3 @@
-Imports System.IO
 
 ''' <summary>
 ''' A comparison table's settings, file U139Nnnn (128 bytes): card and item of the parcel

@@ -1,6 +1,4 @@
-Imports System.Drawing.Printing
-Imports System.Windows.Forms
-Imports UV241N75
+Namespace Global.UV241N75
 
 Public Class P001_Tests
     ''' <summary>A fresh work folder and Form1 loaded as My.Application starts it.</summary>
@@ -250,3 +248,5 @@ Public Class P001_Tests
                End Sub)
     End Sub
 End Class
+
+End Namespace

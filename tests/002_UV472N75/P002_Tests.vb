@@ -1,5 +1,4 @@
-Imports System.Drawing.Printing
-Imports UV472N75
+Namespace Global.UV472N75
 
 Public Class P002_Tests
     ''' <summary>
@@ -84,3 +83,5 @@ Public Class P002_Tests
                End Sub)
     End Sub
 End Class
+
+End Namespace

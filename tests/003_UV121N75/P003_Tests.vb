@@ -1,5 +1,4 @@
-Imports System.Drawing.Printing
-Imports UV121N75
+Namespace Global.UV121N75
 
 Public Class P003_Tests
     ''' <summary>A fresh work folder and a new Form1 loaded as My.Application would start it.</summary>
@@ -101,3 +100,5 @@ Public Class P003_Tests
                End Sub)
     End Sub
 End Class
+
+End Namespace

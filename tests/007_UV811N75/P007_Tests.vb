@@ -1,7 +1,4 @@
-Imports System.Diagnostics
-Imports System.Linq
-Imports System.Windows.Forms
-Imports UV811N75.My
+Namespace Global.UV811N75
 
 Public Class P007_Tests
 
@@ -39,10 +36,10 @@ Public Class P007_Tests
         Process.Start("chmod", "+x """ & standIn & """").WaitForExit()
         Dim before2 As String = Nothing
         Ui.Run(Sub()
-                   MyProject.Forms.Form1 = Nothing
-                   MyProject.Forms.Form2 = Nothing
-                   MyProject.Forms.Form3 = Nothing
-                   Dim f1 = MyProject.Forms.Form1
+                   My.MyProject.Forms.Form1 = Nothing
+                   My.MyProject.Forms.Form2 = Nothing
+                   My.MyProject.Forms.Form3 = Nothing
+                   Dim f1 = My.MyProject.Forms.Form1
                    f1.Show()
                    before2 = Parcel(f1.rtn, 2)
                    Ui.CallOn(f1, "Button_Add_Click")
@@ -52,7 +49,7 @@ Public Class P007_Tests
                    Ui.Answers.Enqueue(DialogResult.Yes)
                    Ui.CallOn(f1, "txt_add_table_description_KeyPress", f1.txt_add_table_description, New KeyPressEventArgs(ChrW(13)))
 
-                   Dim f2 = MyProject.Forms.Form2
+                   Dim f2 = My.MyProject.Forms.Form2
                    Assert.Equal(1, f2.ListBox1.Items.Count)        ' the field a new definition starts with
                    Ui.CallOn(f2, "Button_Delete_Click", Nothing, EventArgs.Empty) ' nothing selected: refused
                    f2.ListBox1.SelectedIndex = 0
@@ -64,7 +61,7 @@ Public Class P007_Tests
 
                    f1.ListBox1.SelectedIndex = f1.ListBox1.Items.Cast(Of Object).ToList().FindIndex(Function(i) i.ToString().StartsWith(" 005"))
                    Ui.CallOn(f1, "Button_Run_Click")
-                   Dim f3 = MyProject.Forms.Form3
+                   Dim f3 = My.MyProject.Forms.Form3
                    Assert.Equal(3, f3.ListBox1.Items.Count)
                    Assert.True(f3.rb_comma.Checked)
                    f3.txt_import_pathfile.Text = csv
@@ -88,3 +85,5 @@ Public Class P007_Tests
         Assert.Contains("/YES /VALGEN=" & work & "\UVBP811.001", IO.File.ReadAllText(Path.Combine(work, "printed.txt")))
     End Sub
 End Class
+
+End Namespace

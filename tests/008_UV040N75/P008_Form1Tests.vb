@@ -1,7 +1,3 @@
-Imports System.Drawing
-Imports System.Drawing.Printing
-Imports System.Windows.Forms
-
 ''' <summary>The record viewer started as start.sh starts it, on a fresh copy of the sample data.</summary>
 Public Class P008_Form1Tests
     Private Shared Function Start() As UV040N75.Form1

@@ -1,5 +1,4 @@
-Imports System.Windows.Forms
-Imports UV242N75
+Namespace Global.UV242N75
 
 Public Class P010_Tests
     ''' <summary>A fresh work folder with the station's key range set, and Form1 shown as My.Application starts it.</summary>
@@ -185,3 +184,5 @@ Public Class P010_Tests
                End Sub)
     End Sub
 End Class
+
+End Namespace

@@ -1,8 +1,4 @@
-Imports System.Drawing
-Imports System.Drawing.Imaging
-Imports System.Drawing.Printing
-Imports System.Windows.Forms
-Imports UV134N75
+Namespace Global.UV134N75
 
 Public Class P011_Tests
     ''' <summary>
@@ -114,3 +110,5 @@ Public Class P011_Tests
                End Sub)
     End Sub
 End Class
+
+End Namespace

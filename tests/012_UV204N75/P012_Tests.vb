@@ -1,4 +1,4 @@
-Imports UV204N75
+Namespace Global.UV204N75
 
 Public Class P012_Tests
     ''' <summary>A fresh work folder with an empty value-table index, and Form1 loaded as My.Application starts it.</summary>
@@ -154,3 +154,5 @@ Public Class P012_Tests
                End Sub)
     End Sub
 End Class
+
+End Namespace

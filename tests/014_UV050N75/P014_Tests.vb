@@ -1,7 +1,4 @@
-Imports System.Linq
-Imports System.Diagnostics
-Imports System.Text
-Imports UV050N75.My
+Namespace Global.UV050N75
 
 Public Class P014_Tests
     Private Shared ReadOnly Latin1 As Encoding = Encoding.GetEncoding(28591)
@@ -34,9 +31,9 @@ Public Class P014_Tests
         Process.Start("chmod", "+x """ & standIn & """").WaitForExit()
         Dim failure As Exception = Nothing
         Ui.Run(Sub()
-                   MyProject.Forms.Form1 = Nothing
+                   My.MyProject.Forms.Form1 = Nothing
                    Try
-                       Dim f = MyProject.Forms.Form1
+                       Dim f = My.MyProject.Forms.Form1
                    Catch ex As Exception
                        failure = ex
                    End Try
@@ -56,12 +53,12 @@ Public Class P014_Tests
         Dim work = SampleData.NewWorkFolder()
         Write_Selfil(work)
         Ui.Run(Sub()
-                   MyProject.Forms.Form1 = Nothing
-                   MyProject.Forms.Form2 = Nothing
-                   Dim f1 = MyProject.Forms.Form1
+                   My.MyProject.Forms.Form1 = Nothing
+                   My.MyProject.Forms.Form2 = Nothing
+                   Dim f1 = My.MyProject.Forms.Form1
                    f1.ListBox1.SelectedIndex = 0
                    Ui.CallOn(f1, "Button_Modify_Click")
-                   Dim f2 = MyProject.Forms.Form2
+                   Dim f2 = My.MyProject.Forms.Form2
                    Assert.Equal("100", f2.txt_selfil_low_value.Text)
                    Assert.Equal("200", f2.txt_selfil_high_value.Text)
                    Assert.Equal("7", f2.txt_selfil_nr_of_finds.Text)
@@ -96,12 +93,12 @@ Public Class P014_Tests
         Write_Selfil(work)
         Dim before = Block(work)
         Ui.Run(Sub()
-                   MyProject.Forms.Form1 = Nothing
-                   MyProject.Forms.Form2 = Nothing
-                   Dim f1 = MyProject.Forms.Form1
+                   My.MyProject.Forms.Form1 = Nothing
+                   My.MyProject.Forms.Form2 = Nothing
+                   Dim f1 = My.MyProject.Forms.Form1
                    f1.ListBox1.SelectedIndex = 0
                    Ui.CallOn(f1, "Button_Modify_Click")
-                   Dim f2 = MyProject.Forms.Form2
+                   Dim f2 = My.MyProject.Forms.Form2
                    f2.rb_sample_rate_2_32767.Checked = True
                    f2.txt_sample_rate_2_32767.Text = "1"
                    Ui.Messages.Clear()
@@ -111,3 +108,5 @@ Public Class P014_Tests
         Assert.Equal(before, Block(work))
     End Sub
 End Class
+
+End Namespace

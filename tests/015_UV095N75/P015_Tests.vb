@@ -1,7 +1,4 @@
-Imports System.Linq
-Imports System.Text
-Imports System.Windows.Forms
-Imports UV095N75.My
+Namespace Global.UV095N75
 
 Public Class P015_Tests
     Private Shared ReadOnly Latin1 As Encoding = Encoding.GetEncoding(28591)
@@ -18,9 +15,9 @@ Public Class P015_Tests
 
     ''' <summary>Form1's add job: number, description, Enter (the confirmation is answered Yes); it opens Form2c.</summary>
     Private Shared Function Add_Table(nr As String, description As String) As UV095N75.Form1
-        MyProject.Forms.Form1 = Nothing
-        MyProject.Forms.Form2c = Nothing
-        Dim f1 = MyProject.Forms.Form1
+        My.MyProject.Forms.Form1 = Nothing
+        My.MyProject.Forms.Form2c = Nothing
+        Dim f1 = My.MyProject.Forms.Form1
         Ui.CallOn(f1, "Form1_Load")
         Ui.CallOn(f1, "Button_Add_Click")
         f1.txt_add_table_nr.Text = nr
@@ -36,7 +33,7 @@ Public Class P015_Tests
         Dim work = SampleData.NewWorkFolder()
         Ui.Run(Sub()
                    Dim f1 = Add_Table("950", "TWO LINES")
-                   Dim f2 = MyProject.Forms.Form2c
+                   Dim f2 = My.MyProject.Forms.Form2c
                    f2.cbo_srch_card_type1.SelectedIndex = 1
                    f2.cbo_srch_item_nr1.SelectedIndex = 2
                    f2.cbo_srch_condition1.SelectedIndex = 0
@@ -56,7 +53,7 @@ Public Class P015_Tests
         Assert.Equal(ChrW(12) & ChrW(0), line.Substring(300, 2))
 
         Ui.Run(Sub()
-                   Dim f1 = MyProject.Forms.Form1
+                   Dim f1 = My.MyProject.Forms.Form1
                    f1.ListBox1.SelectedIndex = f1.ListBox1.Items.Cast(Of Object).ToList().FindIndex(Function(i) i.ToString().StartsWith(" 950"))
                    Ui.Answers.Enqueue(DialogResult.Yes)
                    Ui.CallOn(f1, "Button_Delete_Click")
@@ -69,7 +66,7 @@ Public Class P015_Tests
         Dim work = SampleData.NewWorkFolder()
         Ui.Run(Sub()
                    Dim f1 = Add_Table("951", "DISPLAY ME")
-                   Dim f2 = MyProject.Forms.Form2c
+                   Dim f2 = My.MyProject.Forms.Form2c
                    f2.cbo_srch_card_type1.SelectedIndex = 1
                    f2.cbo_srch_item_nr1.SelectedIndex = 0
                    f2.cbo_srch_condition1.SelectedIndex = 0
@@ -82,7 +79,7 @@ Public Class P015_Tests
 
         Ui.Run(Sub()
                    Ui.Messages.Clear()
-                   Dim f1 = MyProject.Forms.Form1
+                   Dim f1 = My.MyProject.Forms.Form1
                    Ui.CallOn(f1, "Button_Add_Click")
                    f1.txt_add_table_nr.Text = "951"
                    Ui.CallOn(f1, "txt_add_table_nr_KeyPress", f1.txt_add_table_nr, New KeyPressEventArgs(ChrW(13)))
@@ -93,3 +90,5 @@ Public Class P015_Tests
         Assert.Contains(Ui.Messages, Function(m) m.Contains("Table already exists."))
     End Sub
 End Class
+
+End Namespace

@@ -1,5 +1,4 @@
-Imports System.Windows.Forms
-Imports UV111N75
+Namespace Global.UV111N75
 
 Public Class P016_Tests
     ''' <summary>
@@ -89,3 +88,5 @@ Public Class P016_Tests
                End Sub)
     End Sub
 End Class
+
+End Namespace

@@ -1,8 +1,4 @@
-Imports System.Drawing
-Imports System.Drawing.Imaging
-Imports System.Drawing.Printing
-Imports System.Windows.Forms
-Imports UV133N75
+Namespace Global.UV133N75
 
 Public Class P017_Tests
     ''' <summary>A fresh work folder and Form1 loaded as My.Application would start it.</summary>
@@ -164,3 +160,5 @@ Public Class P017_Tests
                End Sub)
     End Sub
 End Class
+
+End Namespace

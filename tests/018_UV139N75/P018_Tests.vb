@@ -1,7 +1,4 @@
-Imports System.Drawing
-Imports System.Drawing.Imaging
-Imports System.Drawing.Printing
-Imports UV139N75
+Namespace Global.UV139N75
 
 Public Class P018_Tests
     ''' <summary>
@@ -107,3 +104,5 @@ Public Class P018_Tests
                End Sub)
     End Sub
 End Class
+
+End Namespace

@@ -1,5 +1,4 @@
-Imports System.Windows.Forms
-Imports UV200N75
+Namespace Global.UV200N75
 
 Public Class P019_Tests
     ''' <summary>
@@ -100,3 +99,5 @@ Public Class P019_Tests
                End Sub)
     End Sub
 End Class
+
+End Namespace

@@ -1,7 +1,4 @@
-Imports System.Linq
-Imports System.Windows.Forms
-Imports System.Drawing.Printing
-Imports UV401N75.My
+Namespace Global.UV401N75
 
 ''' <summary>
 ''' Cross tabs on the sample data (12 parcels in BASE). The sample data holds no cross-tab index,
@@ -13,13 +10,13 @@ Public Class P021_Tests
     ''' (card 1 item 7) by total acres (card 1 item 10), breaks 0/150000/300000 .. 2000000 and
     ''' 0/1 .. 100, no statistics factor, counts and row percentages; then saves.</summary>
     Private Shared Function Add_Table_3() As UV401N75.Form1
-        Dim f1 = MyProject.Forms.Form1
+        Dim f1 = My.MyProject.Forms.Form1
         Ui.CallOn(f1, "Button_Add_Click")
         f1.txt_add_table_nr.Text = "3"
         Ui.CallOn(f1, "txt_add_table_nr_Leave")
         f1.txt_add_table_description.Text = "VALUE BY ACRES"
         Ui.CallOn(f1, "txt_add_table_description_Leave")
-        Dim f2 = MyProject.Forms.Form2
+        Dim f2 = My.MyProject.Forms.Form2
         Assert.True(f2.Visible)
         f2.cbo_card_type1.SelectedIndex = 1 : f2.cbo_item_nr1.SelectedIndex = 6
         f2.cbo_card_type2.SelectedIndex = 1 : f2.cbo_item_nr2.SelectedIndex = 9
@@ -32,10 +29,10 @@ Public Class P021_Tests
 
     ''' <summary>Fresh default instances; Form1 shown as My.Application shows its main form.</summary>
     Private Shared Sub New_Forms()
-        MyProject.Forms.Form1 = Nothing
-        MyProject.Forms.Form2 = Nothing
-        MyProject.Forms.Form4 = Nothing
-        MyProject.Forms.Form1.Show()
+        My.MyProject.Forms.Form1 = Nothing
+        My.MyProject.Forms.Form2 = Nothing
+        My.MyProject.Forms.Form4 = Nothing
+        My.MyProject.Forms.Form1.Show()
     End Sub
 
     <Fact>
@@ -43,7 +40,7 @@ Public Class P021_Tests
         Dim work = SampleData.NewWorkFolder()
         Ui.Run(Sub()
                    New_Forms()
-                   Dim f1 = MyProject.Forms.Form1
+                   Dim f1 = My.MyProject.Forms.Form1
                    Assert.Equal(0, f1.ListBox1.Items.Count)    ' empty slots are not listed
                    ' A table number out of 1-15 is refused.
                    Ui.CallOn(f1, "Button_Add_Click")
@@ -55,10 +52,10 @@ Public Class P021_Tests
                    Add_Table_3()
 
                    New_Forms()
-                   f1 = MyProject.Forms.Form1
+                   f1 = My.MyProject.Forms.Form1
                    Assert.Equal({" 003      VALUE BY ACRES"}, f1.ListBox1.Items.Cast(Of String).Select(Function(s) s.TrimEnd()).ToArray())
                    f1.ul = 3
-                   Dim f2 = MyProject.Forms.Form2
+                   Dim f2 = My.MyProject.Forms.Form2
                    f2.Update_UD_Items_From_Table()
                    Assert.Equal({1, 7, 1, 10, 0}, {f2.ud_vertical_card_type, f2.ud_vertical_item_nr, f2.ud_horizontal_card_type, f2.ud_horizontal_item_nr, f2.ud_statistics_card_type})
                    Assert.Equal({"0", "150000", "300000", "", "", "", "2000000"}, f2.ud_vertical_break)
@@ -81,7 +78,7 @@ Public Class P021_Tests
                    Dim f1 = Add_Table_3()
                    f1.ListBox1.SelectedIndex = 0
                    Ui.CallOn(f1, "Button_Run_Click")
-                   Dim f4 = MyProject.Forms.Form4
+                   Dim f4 = My.MyProject.Forms.Form4
                    Assert.Equal(9, f4.cbo_srch_item_nr2.SelectedIndex)
                    Dim preview As New PreviewPrintController
                    f4.PrintDocument1.PrintController = preview
@@ -95,3 +92,5 @@ Public Class P021_Tests
                End Sub)
     End Sub
 End Class
+
+End Namespace

@@ -1,7 +1,4 @@
-Imports System.Linq
-Imports System.Text
-Imports System.Windows.Forms
-Imports UV925N75.My
+Namespace Global.UV925N75
 
 ''' <summary>
 ''' System utilities on the sample data. Each test prepares its own work folder (Prepare_Database)
@@ -16,7 +13,7 @@ Public Class P022_Tests
 
     ''' <summary>Fresh default instances of every form; the menu shown.</summary>
     Private Shared Function Start() As UV925N75.Form1
-        With MyProject.Forms
+        With My.MyProject.Forms
             .Form1 = Nothing : .Form2 = Nothing : .Form4 = Nothing : .Form5 = Nothing : .Form7 = Nothing
             .Form8 = Nothing : .Form10 = Nothing : .Form11 = Nothing : .Form13 = Nothing
             .Form1.Show()
@@ -37,10 +34,10 @@ Public Class P022_Tests
                    Ui.Messages.Clear()
                    Ui.CallOn(f1, "Button_Select_Click")
                    Assert.DoesNotContain(Ui.Messages, Function(m) m.StartsWith("bstat="))
-                   Dim rows = MyProject.Forms.Form7.ListBox1.Items.Cast(Of String).Select(Function(r) r.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)).ToArray()
+                   Dim rows = My.MyProject.Forms.Form7.ListBox1.Items.Cast(Of String).Select(Function(r) r.Split({" "c}, StringSplitOptions.RemoveEmptyEntries)).ToArray()
                    Assert.Equal({"BASE", "LAND", "RBLD", "ROBY", "CBLD", "COBY", "SALE", "NOTE", "VALU"}, rows.Select(Function(r) r(0)).ToArray())
                    Assert.Equal(rows.Select(Function(r) Records(Path.Combine(work, r(0) & ".DAT")).Length.ToString()).ToArray(), rows.Select(Function(r) r(3)).ToArray())
-                   Ui.CallOn(MyProject.Forms.Form7, "Button_Quit_Click")
+                   Ui.CallOn(My.MyProject.Forms.Form7, "Button_Quit_Click")
                End Sub)
     End Sub
 
@@ -62,19 +59,19 @@ Public Class P022_Tests
                    Dim f1 = Start()
                    f1.ListBox1.SelectedIndex = 2
                    Ui.CallOn(f1, "Button_Select_Click")
-                   Dim f7 = MyProject.Forms.Form7
+                   Dim f7 = My.MyProject.Forms.Form7
                    Ui.Messages.Clear()
                    Ui.CallOn(f7, "Button_RepairDB_Click")
                    Assert.Contains(Ui.Messages, Function(m) m.Contains("CheckDb must be run first"))
                    Ui.CallOn(f7, "Button_CheckDB_Click")
-                   Ui.CallOn(MyProject.Forms.Form8, "Button_Start_Click")
+                   Ui.CallOn(My.MyProject.Forms.Form8, "Button_Start_Click")
                    Assert.True(f1.DbCheckFlag)
-                   Ui.CallOn(MyProject.Forms.Form8, "Button_Quit_Click")
+                   Ui.CallOn(My.MyProject.Forms.Form8, "Button_Quit_Click")
                    Ui.CallOn(f7, "Button_RepairDB_Click")
-                   Ui.CallOn(MyProject.Forms.Form11, "Button_Do4_Click")
-                   Ui.CallOn(MyProject.Forms.Form11, "Button_Do5_Click")    ' series numbers have format 0
+                   Ui.CallOn(My.MyProject.Forms.Form11, "Button_Do4_Click")
+                   Ui.CallOn(My.MyProject.Forms.Form11, "Button_Do5_Click")    ' series numbers have format 0
                    Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("failed"))
-                   Ui.CallOn(MyProject.Forms.Form11, "Button_Quit_Click")
+                   Ui.CallOn(My.MyProject.Forms.Form11, "Button_Quit_Click")
                    Ui.CallOn(f7, "Button_Quit_Click")
                End Sub)
         Dim report = IO.File.ReadAllLines(Path.Combine(work, "DBCHECK.TXT"))
@@ -95,11 +92,11 @@ Public Class P022_Tests
                    Dim f1 = Start()
                    f1.ListBox1.SelectedIndex = 2
                    Ui.CallOn(f1, "Button_Select_Click")
-                   Ui.CallOn(MyProject.Forms.Form7, "Button_Missing_Click")
+                   Ui.CallOn(My.MyProject.Forms.Form7, "Button_Missing_Click")
                    Ui.Answers.Enqueue(DialogResult.Yes)    ' all parcels, not only improved ones
-                   Ui.CallOn(MyProject.Forms.Form10, "Button_Start_Click")
-                   Ui.CallOn(MyProject.Forms.Form10, "Button_Quit_Click")
-                   Ui.CallOn(MyProject.Forms.Form7, "Button_Quit_Click")
+                   Ui.CallOn(My.MyProject.Forms.Form10, "Button_Start_Click")
+                   Ui.CallOn(My.MyProject.Forms.Form10, "Button_Quit_Click")
+                   Ui.CallOn(My.MyProject.Forms.Form7, "Button_Quit_Click")
                End Sub)
         Dim listed = IO.File.ReadAllLines(Path.Combine(work, "PICTURE", "MISSING.TXT")).Skip(1).Select(Function(l) l.Split(","c)(0).Trim(""""c)).ToArray()
         Assert.Equal({"00000301.JPG", "00000302.JPG", "00000401.JPG", "00000501.JPG", "00000601.JPG", "00000701.JPG", "00000801.JPG", "00000802.JPG", "00000901.JPG", "00001001.JPG", "00001101.JPG", "00001201.JPG"}, listed)
@@ -113,13 +110,13 @@ Public Class P022_Tests
                    Dim f1 = Start()
                    f1.ListBox1.SelectedIndex = 0
                    Ui.CallOn(f1, "Button_Select_Click")
-                   Dim f2 = MyProject.Forms.Form2
+                   Dim f2 = My.MyProject.Forms.Form2
                    Dim lines = IO.File.ReadAllLines(Path.Combine(work, "FATAL.ERR"))
                    Assert.Equal(lines.Length, f2.ListBox1.Items.Count)
                    Ui.CallOn(f2, "FindAndReplaceToolStripMenuItem_Click")
-                   MyProject.Forms.Form4.cmb_find_what.Text = lines.Last().Substring(lines.Last().Length - 8)
+                   My.MyProject.Forms.Form4.cmb_find_what.Text = lines.Last().Substring(lines.Last().Length - 8)
                    f2.ListBox1.SelectedIndex = 0
-                   Ui.CallOn(MyProject.Forms.Form4, "Button_Find_Next_Click")
+                   Ui.CallOn(My.MyProject.Forms.Form4, "Button_Find_Next_Click")
                    Assert.Equal(lines.Length - 1, f2.ListBox1.SelectedIndex)
                    f2.PrintDocument1.PrintController = New Drawing.Printing.PreviewPrintController
                    Ui.CallOn(f2, "Button_Print_Click")
@@ -127,3 +124,5 @@ Public Class P022_Tests
                End Sub)
     End Sub
 End Class
+
+End Namespace

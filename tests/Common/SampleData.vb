@@ -1,5 +1,3 @@
-Imports System.IO
-
 ''' <summary>
 ''' A fresh copy of the shipped sample data (data/ at the root) for one test, laid out the way
 ''' start.sh lays it out: a work folder holding the data and the UVGUILNK file the launcher writes.

@@ -1,8 +1,3 @@
-Imports System.Collections.Concurrent
-Imports System.Reflection
-Imports System.Threading
-Imports System.Windows.Forms
-
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
 ''' <summary>

@@ -1,7 +1,4 @@
-Imports System.Drawing
-Imports System.Drawing.Printing
-Imports System.Reflection
-Imports UV020N75
+Namespace Global.UV020N75
 
 Public Class P004_Tests
     ''' <summary>A fresh work folder and a new Form1 loaded as My.Application would start it.</summary>
@@ -144,3 +141,5 @@ Public Class P004_Tests
                End Sub)
     End Sub
 End Class
+
+End Namespace

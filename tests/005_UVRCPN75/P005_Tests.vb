@@ -1,7 +1,4 @@
-Imports System.Drawing
-Imports System.Drawing.Printing
-Imports System.Reflection
-Imports UVRCPN75
+Namespace Global.UVRCPN75
 
 Public Class P005_Tests
     ''' <summary>
@@ -88,3 +85,5 @@ Public Class P005_Tests
                End Sub)
     End Sub
 End Class
+
+End Namespace

@@ -1,5 +1,4 @@
-Imports System.Windows.Forms
-Imports UV155N75
+Namespace Global.UV155N75
 
 Public Class P006_Tests
     Private Shared Function Start() As Form1
@@ -74,3 +73,5 @@ Public Class P006_Tests
                End Sub)
     End Sub
 End Class
+
+End Namespace

@@ -25,6 +25,22 @@ Public Class P022_Tests
         Return IO.File.ReadAllLines(file, Latin1).Where(Function(l) l.StartsWith("|")).Select(AddressOf Unescape).ToArray()
     End Function
 
+    ''' <summary>The launcher leaves line 1 of the common block negative; a program started any
+    ''' other way (line 1 not negative) refuses to run.</summary>
+    <Fact>
+    Public Sub A_common_block_whose_line_1_is_not_negative_is_refused()
+        Dim work = SampleData.NewWorkFolder()
+        Dim block = IO.File.ReadAllLines(Path.Combine(work, "U000N1"))
+        block(0) = "5"
+        IO.File.WriteAllLines(Path.Combine(work, "U000N1"), block)
+        Ui.Run(Sub()
+                   Ui.Messages.Clear()
+                   My.MyProject.Forms.Form1 = Nothing
+                   Assert.Null(My.MyProject.Forms.Form1.data_path)
+                   Assert.Contains(Ui.Messages, Function(m) m.Contains("You cant run this Application from the DOS Prompt"))
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub Statistics_show_each_sample_table_and_its_record_count()
         Dim work = SampleData.NewWorkFolder()

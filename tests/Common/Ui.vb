@@ -21,6 +21,8 @@ Public Module Ui
             uiThread.IsBackground = True
             uiThread.SetApartmentState(ApartmentState.STA)
             uiThread.Start()
+            AddHandler AppDomain.CurrentDomain.DomainUnload, AddressOf Stop_Ui
+            AddHandler AppDomain.CurrentDomain.ProcessExit, AddressOf Stop_Ui
         End If
         Dim failure As Exception = Nothing
         Dim finished As New ManualResetEventSlim(False)
@@ -35,6 +37,20 @@ Public Module Ui
                  End Sub)
         finished.Wait()
         If failure IsNot Nothing Then Throw New Exception("UI thread: " & failure.Message, failure)
+    End Sub
+
+    ''' <summary>At the end of the run the forms are closed on the UI thread and the thread ends,
+    ''' so nothing of Windows Forms is left running while the runtime shuts down.</summary>
+    Private Sub Stop_Ui(sender As Object, e As EventArgs)
+        If work.IsAddingCompleted Then Return
+        work.Add(Sub()
+                     watcher.Stop()
+                     For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+                         f.Dispose()
+                     Next
+                 End Sub)
+        work.CompleteAdding()
+        uiThread.Join(5000)
     End Sub
 
     Private Sub Loop_Work()

@@ -51,13 +51,7 @@ printf '%s\r\n' "VERSION=70" "USER_NAME=SAMPLE TOWN" "USER_EXT=.USR" "EXE_PATH=$
 printf '%s\r\n' "DATA_PATH=$work\\" "EXE_PATH=$exe\\" "USER_NAME=SAMPLE TOWN" "USER_EXT=.USR" > "$work/univers.ini"
 
 # 3. a PDF printer (cups-pdf) as the default printer; Print jobs then write PDFs into ~/PDF/
-if ! lpstat -d 2>/dev/null | grep -q "destination:"; then
-  pgrep -x cupsd >/dev/null || cupsd || true
-  sleep 1
-  lpadmin -p PDF -v cups-pdf:/ -E -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd 2>/dev/null \
-    && lpadmin -d PDF 2>/dev/null \
-    || echo "note: no PDF printer could be set up (cups, printer-driver-cups-pdf); Preview still works" >&2
-fi
+bash "$repo/printer.sh"
 
 # 4. run it from the work folder
 cd "$work"

@@ -46,9 +46,9 @@ for bin in "$repo"/[0-9][0-9][0-9]_*/src/bin/Debug/net48 "$repo"/stubs/*/bin/Deb
   done
 done
 cp "$repo/data/SYSTEM.INI" "$exe/SYSTEM.INI"   # the programs read SYSTEM.INI from EXE_PATH
-printf '%s\r\n' "VERSION=70" "USER_NAME=SAMPLE TOWN" "USER_EXT=.USR" "EXE_PATH=$exe\\" \
+printf '%s\r\n' "VERSION=70" "USER_NAME=SAMPLE TOWN" "USER_EXT=.USR" "EXE_PATH=$exe/" \
   "DATA_PATH=$work\\" "SECURITY=N" "CLT=1" "UVLINKDIR=$work" > "$work/UVGUILNK"
-printf '%s\r\n' "DATA_PATH=$work\\" "EXE_PATH=$exe\\" "USER_NAME=SAMPLE TOWN" "USER_EXT=.USR" > "$work/univers.ini"
+printf '%s\r\n' "DATA_PATH=$work\\" "EXE_PATH=$exe/" "USER_NAME=SAMPLE TOWN" "USER_EXT=.USR" > "$work/univers.ini"
 
 # 3. a PDF printer (cups-pdf) as the default printer; Print jobs then write PDFs into ~/PDF/
 bash "$repo/printer.sh"

@@ -167,7 +167,15 @@ Partial Public Class Form2
             If Val(prog) <> 0 Then
                 If prog = "201" Then prog = "200"
                 Mid(temp_exe, 3, 3) = Mid(prog, 1, 3)
+                ' The started program reads the selfil index, so it is left unlocked (as Quit
+                ' leaves it) while that program runs, and this station's again when it returns.
+                FileOpen(1, Form1.selfil_pathfile, OpenMode.Binary)
+                FilePut(1, CByte(0), 1)
+                FileClose(1)
                 Shell(Form1.exe_path & temp_exe, AppWinStyle.NormalFocus, True)
+                FileOpen(1, Form1.selfil_pathfile, OpenMode.Binary)
+                FilePut(1, Form1.selfil_index_lock, 1)
+                FileClose(1)
             End If
             Button_Quit_Click(sender, e)
         Catch ex As Exception

@@ -23,12 +23,15 @@ Public Class P014_Tests
     <Fact>
     Public Sub Batch_file_writes_the_station_block_and_starts_the_named_program()
         Dim work = SampleData.NewWorkFolder()
-        Write_Selfil(work)
-        IO.File.WriteAllLines(Path.Combine(work, "U040NDAT.001"), {"BATCH", "", "201", "70000", "", "5", "3"})
+        ' selfil 2, procedure 1 over record 70000 (no parcel): the real value procedure program
+        ' (201 starts 200) runs it unattended and ends by itself
+        IO.File.WriteAllLines(Path.Combine(work, "U040NDAT.001"), {"BATCH", "", "201", "70000", "", "2", "1"})
         IO.File.WriteAllText(Path.Combine(work, "UVB_PARM"), "x")
-        Dim standIn = Path.Combine(work, "exe", "UV200N75.EXE")
-        IO.File.WriteAllText(standIn, "#!/bin/sh" & vbLf & "echo started > """ & Path.Combine(work, "started.txt") & """" & vbLf)
-        Process.Start("chmod", "+x """ & standIn & """").WaitForExit()
+        Dim bin = Path.Combine(SampleData.RepoRoot(), "019_UV200N75", "src", "bin", "Debug", "net48")
+        For Each f In Directory.GetFiles(bin)
+            IO.File.Copy(f, Path.Combine(work, "exe", Path.GetFileName(f)))
+        Next
+        IO.File.Copy(Path.Combine(bin, "UV200N75.exe"), Path.Combine(work, "exe", "UV200N75.EXE"))
         Dim failure As Exception = Nothing
         Ui.Run(Sub()
                    My.MyProject.Forms.Form1 = Nothing
@@ -38,20 +41,28 @@ Public Class P014_Tests
                        failure = ex
                    End Try
                End Sub)
-        Assert.True(IO.File.Exists(Path.Combine(work, "started.txt")), "UV200N75.EXE not started: " & If(failure Is Nothing, "", failure.ToString()))
+        ' UV200N75 deletes the batch file and frees the selfil index at the end of its batch run
+        Assert.False(IO.File.Exists(Path.Combine(work, "U040NDAT.001")), "UV200N75.EXE not run: " & If(failure Is Nothing, "", failure.ToString()))
+        Assert.Equal(0, IO.File.ReadAllBytes(Path.Combine(work, "U095NX70.USR"))(0))
         Dim b = Block(work)
         Assert.Equal(1, b(0))
-        Assert.Equal(3, b(1) + b(2) * 256)          ' report number, line 7
-        Assert.Equal(5, b(20) + b(21) * 256)        ' selfil, line 6
+        Assert.Equal(1, b(1) + b(2) * 256)          ' report number, line 7
+        Assert.Equal(2, b(20) + b(21) * 256)        ' selfil, line 6
         Assert.Equal({CByte(1), CByte(&H11), CByte(&H70)}, b.Skip(52).Take(3).ToArray()) ' 70000 high byte first, line 4
         Assert.False(IO.File.Exists(Path.Combine(work, "UVB_PARM")))
-        Assert.Equal(1, IO.File.ReadAllBytes(Path.Combine(work, "U095NX70.USR"))(0))  ' selfil locked by station 1
     End Sub
 
     <Fact>
     Public Sub Form2_shows_the_stored_values_and_Run_writes_the_changed_ones()
         Dim work = SampleData.NewWorkFolder()
         Write_Selfil(work)
+        ' common block line 2 names the program to run: a stand-in that keeps the selfil index it sees
+        Dim common = IO.File.ReadAllLines(Path.Combine(work, "U000N1"))
+        common(1) = "472"
+        IO.File.WriteAllLines(Path.Combine(work, "U000N1"), common)
+        Dim standIn = Path.Combine(work, "exe", "UV472N75.EXE")
+        IO.File.WriteAllText(standIn, "#!/bin/sh" & vbLf & "cp U095NX70.USR seen.usr" & vbLf)
+        Process.Start("chmod", "+x """ & standIn & """").WaitForExit()
         Ui.Run(Sub()
                    My.MyProject.Forms.Form1 = Nothing
                    My.MyProject.Forms.Form2 = Nothing
@@ -85,6 +96,8 @@ Public Class P014_Tests
         Assert.Equal(9, b(50) + b(51) * 256)        ' finds
         Assert.Equal("150" & New String(ChrW(0), 27), Latin1.GetString(b, 52, 30))
         Assert.Equal("200" & New String(ChrW(0), 27), Latin1.GetString(b, 82, 30))
+        Assert.Equal(0, IO.File.ReadAllBytes(Path.Combine(work, "seen.usr"))(0))   ' free while it runs
+        Assert.Equal(1, IO.File.ReadAllBytes(Path.Combine(work, "U095NX70.USR"))(0))  ' station 1's again
     End Sub
 
     <Fact>

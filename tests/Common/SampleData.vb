@@ -27,14 +27,14 @@ Public Module SampleData
             "VERSION=70" & vbCrLf &
             "USER_NAME=" & UserName & vbCrLf &
             "USER_EXT=.USR" & vbCrLf &
-            "EXE_PATH=" & exe & "\" & vbCrLf &
+            "EXE_PATH=" & exe & "/" & vbCrLf &
             "DATA_PATH=" & work & "\" & vbCrLf &
             "SECURITY=N" & vbCrLf &
             "CLT=1" & vbCrLf &
             "UVLINKDIR=" & work & vbCrLf)
         File.WriteAllText(Path.Combine(work, "univers.ini"),
             "DATA_PATH=" & work & "\" & vbCrLf &
-            "EXE_PATH=" & exe & "\" & vbCrLf &
+            "EXE_PATH=" & exe & "/" & vbCrLf &
             "USER_NAME=" & UserName & vbCrLf &
             "USER_EXT=.USR" & vbCrLf)
         Environment.CurrentDirectory = work

@@ -1459,8 +1459,8 @@ normal_scan_exit:
 
     End Sub
     ''' <summary>
-    ''' Closes only the tables that Btrieve_Call has used, known by a nonzero BFCB entry. The
-    ''' buffers themselves stay allocated, and Btrieve_Call reuses a nonzero entry as it is.
+    ''' Closes every one of the nine tables that is open (has a position block), whoever opened it.
+    ''' The buffers stay allocated, and Btrieve_Call reuses a nonzero entry as it is.
     ''' </summary>
     Public Sub Btrieve_Stat_Close()
         Dim i As Integer
@@ -1472,7 +1472,7 @@ normal_scan_exit:
             End If
 
             For i = 1 To 9
-                If BFCB(i) = 0 Then
+                If Not Gl_DB.PB.ContainsKey(b_univers_table(i)) Then
                 Else
                     BStat = Gl_DB.Close(b_univers_table(i))
                     If BStat Then
@@ -1721,7 +1721,7 @@ normal_scan_exit:
     End Sub
     ''' <summary>
     ''' Works like Btrieve_Normal_Read, but reads only the one table b_which_card and no related
-    ''' cards.
+    ''' cards, and sets b_max_base_rcds whenever it comes in as 0.
     ''' </summary>
     Public Sub Btrieve_Direct_Read(ByRef op_code As Object, ByRef Abort As Object, ByRef EOFile As Object, ByRef u011_key_nr As Object, ByRef u011_low_value As Object, ByRef b_max_base_rcds As Object, ByRef record_not_found As Object, ByRef b_which_card As Object)
         Dim i As Integer
@@ -1760,6 +1760,9 @@ normal_scan_exit:
                     End If
                 Next
                 b_opened = True
+            End If
+            ' The base count is taken also when the tables were opened elsewhere (the statistics).
+            If b_max_base_rcds = 0 Then
                 b_which_table = 1
                 b_which_key = u011_key_nr
                 BTable = b_univers_table(b_which_table)

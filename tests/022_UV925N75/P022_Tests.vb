@@ -59,8 +59,9 @@ Public Class P022_Tests
 
     ''' <summary>
     ''' The ghost: parcel 9's base card (and its note) are removed, leaving its land card behind.
-    ''' The check reports the parcel; Delete Ghost Records, allowed only after a check, removes
-    ''' the land card; the ODBC key update then runs through.
+    ''' The check reports the parcel and 11 base records; Delete Ghost Records, allowed only after a
+    ''' check, removes the land card; the ODBC key update then runs through. After the missing
+    ''' graphics list the statistics open again.
     ''' </summary>
     <Fact>
     Public Sub Check_reports_a_ghost_record_and_Delete_Ghost_Records_removes_it()
@@ -82,13 +83,21 @@ Public Class P022_Tests
                    Ui.CallOn(f7, "Button_CheckDB_Click")
                    Ui.CallOn(My.MyProject.Forms.Form8, "Button_Start_Click")
                    Assert.True(f1.DbCheckFlag)
+                   Assert.Equal("11", My.MyProject.Forms.Form8.Lbl_Max_Base_Rcds.Text)
                    Ui.CallOn(My.MyProject.Forms.Form8, "Button_Quit_Click")
                    Ui.CallOn(f7, "Button_RepairDB_Click")
                    Ui.CallOn(My.MyProject.Forms.Form11, "Button_Do4_Click")
                    Ui.CallOn(My.MyProject.Forms.Form11, "Button_Do5_Click")    ' series numbers have format 0
                    Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("failed"))
                    Ui.CallOn(My.MyProject.Forms.Form11, "Button_Quit_Click")
+                   Ui.CallOn(f7, "Button_Missing_Click")    ' opens the nine tables anew, reads the base card only
+                   Ui.CallOn(My.MyProject.Forms.Form10, "Button_Start_Click")
+                   Ui.CallOn(My.MyProject.Forms.Form10, "Button_Quit_Click")
                    Ui.CallOn(f7, "Button_Quit_Click")
+                   Ui.Messages.Clear()
+                   Ui.CallOn(f1, "Button_Select_Click")    ' the statistics again
+                   Assert.Empty(Ui.Messages)
+                   Assert.Equal("11", My.MyProject.Forms.Form7.ListBox1.Items(0).ToString().Split({" "c}, StringSplitOptions.RemoveEmptyEntries)(3))
                End Sub)
         Dim report = IO.File.ReadAllLines(Path.Combine(work, "DBCHECK.TXT"))
         Assert.Contains("             9    1           PPN not found in base card", report)
@@ -99,15 +108,26 @@ Public Class P022_Tests
         Assert.Contains("   ===End ODBC Key Updates", report)
     End Sub
 
-    ''' <summary>The sample data's pictures stand for parcels 1 and 2; every other parcel's series
-    ''' (1 to its land card count; parcels 3 and 8 have two) is listed in PICTURE\MISSING.TXT.</summary>
+    ''' <summary>The sample data's pictures stand for parcels 1 and 2; the pictures import brings in
+    ''' those of parcels 4 and 5, named by photo index and series (P00004-1.JPG); every other
+    ''' parcel's series (1 to its land card count; parcels 3 and 8 have two) is listed in
+    ''' PICTURE\MISSING.TXT.</summary>
     <Fact>
     Public Sub Missing_graphics_lists_the_parcels_with_no_picture()
         Dim work = SampleData.NewWorkFolder()
+        Dim extrapolator = Directory.CreateDirectory(Path.Combine(work, "EXTRAPOLATOR")).FullName
+        For Each name In {"P00004-1.JPG", "P00005-1.JPG", "P00099-1.JPG", "other.jpg"}
+            File.Copy(Path.Combine(work, "PICTURE", "00000101.JPG"), Path.Combine(extrapolator, name))
+        Next
         Ui.Run(Sub()
                    Dim f1 = Start()
                    f1.ListBox1.SelectedIndex = 2
                    Ui.CallOn(f1, "Button_Select_Click")
+                   Ui.CallOn(My.MyProject.Forms.Form7, "Button_Pictures_Click")
+                   My.MyProject.Forms.Form13.Txt_Extrapolator_Path.Text = extrapolator
+                   Ui.CallOn(My.MyProject.Forms.Form13, "Button_Start_Click")
+                   Assert.Equal("2", My.MyProject.Forms.Form13.Lbl_Pictures_Imported.Text)
+                   Ui.CallOn(My.MyProject.Forms.Form13, "Button_Quit_Click")
                    Ui.CallOn(My.MyProject.Forms.Form7, "Button_Missing_Click")
                    Ui.Answers.Enqueue(DialogResult.Yes)    ' all parcels, not only improved ones
                    Ui.CallOn(My.MyProject.Forms.Form10, "Button_Start_Click")
@@ -115,7 +135,7 @@ Public Class P022_Tests
                    Ui.CallOn(My.MyProject.Forms.Form7, "Button_Quit_Click")
                End Sub)
         Dim listed = IO.File.ReadAllLines(Path.Combine(work, "PICTURE", "MISSING.TXT")).Skip(1).Select(Function(l) l.Split(","c)(0).Trim(""""c)).ToArray()
-        Assert.Equal({"00000301.JPG", "00000302.JPG", "00000401.JPG", "00000501.JPG", "00000601.JPG", "00000701.JPG", "00000801.JPG", "00000802.JPG", "00000901.JPG", "00001001.JPG", "00001101.JPG", "00001201.JPG"}, listed)
+        Assert.Equal({"00000301.JPG", "00000302.JPG", "00000601.JPG", "00000701.JPG", "00000801.JPG", "00000802.JPG", "00000901.JPG", "00001001.JPG", "00001101.JPG", "00001201.JPG"}, listed)
     End Sub
 
     ''' <summary>Find Next searches down to the file's last line, and the listing prints it.</summary>

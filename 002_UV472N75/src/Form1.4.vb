@@ -122,7 +122,10 @@ Partial Public Class Form1
                 progress_bar_max_set = False
                 PrintPreviewDialog1.Document = PrintDocument1
                 PrintPreviewDialog1.SetDesktopLocation(0, 0)
+                ' Mono's preview keeps a controller the print dialog left, and leaves its own for the next Print.
+                PrintDocument1.PrintController = New StandardPrintController
                 PrintPreviewDialog1.ShowDialog()
+                PrintDocument1.PrintController = New StandardPrintController
                 Form2.ProgressBar1.Visible = False
                 Form2.Close()
             Else

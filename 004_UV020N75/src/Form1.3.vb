@@ -164,7 +164,10 @@ Partial Public Class Form1
                 'portrait or landscape.
                 PrintPreviewDialog1.Document = PrintDocument1
                 PrintPreviewDialog1.SetDesktopLocation(0, 0)    '6JE2000
+                ' Mono's preview keeps a controller the print dialog left, and leaves its own for the next Print.
+                PrintDocument1.PrintController = New System.Drawing.Printing.StandardPrintController
                 PrintPreviewDialog1.ShowDialog()
+                PrintDocument1.PrintController = New System.Drawing.Printing.StandardPrintController
 
                 '6JE2000 instruction uncommented
                 '2001-05-07 change comments to allow Form2 to handle this.

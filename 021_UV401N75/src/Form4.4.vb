@@ -92,7 +92,10 @@ Partial Public Class Form4 : Inherits System.Windows.Forms.Form
                 Call Form1.rtn.Btrieve_Close(Abort, EOFile)
                 PrintPreviewDialog1.Document = PrintDocument1
                 PrintPreviewDialog1.SetDesktopLocation(0, 0)
+                ' Mono's preview keeps a controller the print dialog left, and leaves its own for the next Print.
+                PrintDocument1.PrintController = New StandardPrintController
                 PrintPreviewDialog1.ShowDialog()
+                PrintDocument1.PrintController = New StandardPrintController
             Else
                 Dim z As System.Windows.Forms.DialogResult
                 z = PrintDialog1.ShowDialog

@@ -108,4 +108,25 @@ Public Class P008_Form1Tests
                    f.Close()
                End Sub)
     End Sub
+
+    ' Preview, Print, and a preview after Mono's print dialog has wrapped the document's controller
+    ' (its OK does so): each goes where it was asked. BeginPrint stops every job before a page.
+    <Fact>
+    Public Sub Preview_Print_And_Preview_Again_In_One_Session()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Ui.CallOn(f, "Button_Get_First_Click")
+                   Dim jobs = ""
+                   AddHandler f.PrintDocument1.BeginPrint, Sub(s, e)
+                                                               jobs &= If(f.PrintDocument1.PrintController.IsPreview, "v", "p")
+                                                               e.Cancel = True
+                                                           End Sub
+                   Ui.CallOn(f, "Button_Print_MouseDown", Nothing, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
+                   Ui.CallOn(f, "Button_Print_Click")
+                   f.PrintDocument1.PrintController = New PrintControllerWithStatusDialog(f.PrintDocument1.PrintController)
+                   Ui.CallOn(f, "Button_Print_MouseDown", Nothing, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0))
+                   Assert.Matches("^v+pv+$", jobs)
+                   f.Close()
+               End Sub)
+    End Sub
 End Class

@@ -77,7 +77,8 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Hands the selected table to the runtime: the table number goes into this station's block in
-    ''' U011NS, the common block is written, and the runtime runs until it closes.
+    ''' U011NS, the common block is written, and the runtime runs until it closes, with the index
+    ''' unlocked (the runtime opens only an unlocked one) and taken back by Load_Table after.
     ''' </summary>
     Private Sub Button_Run_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Run.Click
         Try
@@ -89,7 +90,9 @@ Partial Public Class Form1
                 Exit Sub
             End If
             ul = CInt(Mid(ListBox1.SelectedItem.ToString, 2, 3))
+            Unlock_univers_index_Index()
             Run_Program(rtn.comparable_sales_runtime_exe)
+            Load_Table()
         Catch ex As Exception
             MsgBox("Button_Run_Click rtn failed: " & ex.ToString)
         End Try

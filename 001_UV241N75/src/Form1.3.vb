@@ -510,6 +510,9 @@ Partial Public Class Form1
             End If
             '
             ul = CInt(Mid(ListBox1.SelectedItem.ToString, 2, 3))
+            ' A new Form5 loads this table's lines and parameters (Quit only hides the old one).
+            Form2.univers_data_pathfile = Nothing
+            My.Forms.Form5 = Nothing
 
             Form5.SetDesktopLocation(0, 0)
             '

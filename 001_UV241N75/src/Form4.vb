@@ -1372,7 +1372,7 @@ Public Class Form4
                 ' The first three characters of the decimal text become the stored field, then get
                 ' padded. "0.5" becomes " .5". "2.0" becomes "  2", because a zero third character
                 ' drops the decimals and right-aligns the digit. "1.5" is kept as is.
-                ud_parm_minkowski = Mid(num_minkowski.Value.ToString, 1, 3)
+                ud_parm_minkowski = Mid(num_minkowski.Value.ToString("0.0"), 1, 3)
 
                 If Mid(ud_parm_minkowski, 1, 1) = "0" Then
                     Mid(ud_parm_minkowski, 1, 1) = " "

@@ -152,8 +152,8 @@ Partial Public Class Form1
             End If
             ' The number is padded to three digits and followed by the first 40 characters of the
             ' selfil line in proper case.
-            gb_selfil_selection.Text = "Selfil Selection = " & Format(u011_current_selfil, "000 " & RTrim(StrConv(rtn.WipeOut(Mid(selfil_line(u011_current_selfil), 1, 40)), VbStrConv.ProperCase)))
-            gb_report_generator_selection.Text = display_program_name & " Factors, Selection = " & Format(ul, "000 " & RTrim(StrConv(rtn.WipeOut(Mid(univers_index_line(ul), 1, 39)), VbStrConv.ProperCase)))
+            gb_selfil_selection.Text = "Selfil Selection = " & Format(u011_current_selfil, "000") & " " & RTrim(StrConv(rtn.WipeOut(Mid(selfil_line(u011_current_selfil), 1, 40)), VbStrConv.ProperCase))
+            gb_report_generator_selection.Text = display_program_name & " Factors, Selection = " & Format(ul, "000") & " " & RTrim(StrConv(rtn.WipeOut(Mid(univers_index_line(ul), 1, 39)), VbStrConv.ProperCase))
         Catch ex As Exception
             MsgBox("Form1_Load rtn failed: " & ex.ToString(), MsgBoxStyle.OkOnly)
         End Try

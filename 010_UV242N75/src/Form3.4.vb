@@ -290,8 +290,6 @@ Partial Public Class Form3
                 End If
 913:
 
-                ' Byte 123 is cleared before the next fetch, so a Chr(1) card flag set by
-                ' Process_Update does not carry into the following parcel.
                 Mid(temp_selfil_line, 123, 1) = Chr(0)
                 Form1.rtn.SelFil(Abort, ErStat, ErMsg, EOFile, Eoc, temp_selfil_line, temp_chain_selfil_line, Form1.u011_key_nr, Form1.u011_low_value, Form1.u011_high_value, Form1.u011_find_nr, Form1.u011_sample_rate, b_max_base_rcds, b_processed_count, Form1.nf_size, Form1.nf_pos, Form1.nf_type)
                 If EOFile = -1 Or Abort = -1 Then
@@ -388,16 +386,17 @@ Partial Public Class Form3
             EOFile = 0
 
 
-            ' The update buffer is 305 NUL characters. Only byte 123 carries the card-1 flag.
-            temp_selfil_line = StrDup(305, Chr(0))
+            ' The update buffer is 305 NUL characters. Only byte 123 carries the card-1 flag. It is
+            ' its own line, so the run's selfil line keeps its criteria for the next fetch.
+            Dim update_line As String = StrDup(305, Chr(0))
 
             If which_card = 1 Then
-                Mid(temp_selfil_line, 123, 1) = Chr(1)
+                Mid(update_line, 123, 1) = Chr(1)
             End If
             ' special for multicard update
             b_series_card_present = False
 
-            Form1.rtn.Btrieve_Update(Abort, EOFile, Form1.u011_key_nr, Form1.u011_low_value, temp_selfil_line, 1, b_series_card_present)
+            Form1.rtn.Btrieve_Update(Abort, EOFile, Form1.u011_key_nr, Form1.u011_low_value, update_line, 1, b_series_card_present)
 
             ' An abort is reported. End of file returns silently.
             If Abort <> 0 Then

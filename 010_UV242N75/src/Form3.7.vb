@@ -445,7 +445,7 @@ Partial Public Class Form3
                 If WritMode = 0 Then
                     row_value = 16
                     col_value = 1
-                    display_string = "Current SelFil Table (" & Tbl & ") not Specified Read/Write"
+                    display_string = "Current SelFil Table (" & Format(Form1.u011_current_selfil, "000") & ") not Specified Read/Write"
                     Cmd_Display()
 
                 End If

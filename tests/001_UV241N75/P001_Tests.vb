@@ -59,6 +59,8 @@ Public Class P001_Tests
     ''' </summary>
     Friend Shared Function MakeSampleTable() As Form1
         Dim f = Start()
+        Ui.Answers.Enqueue(DialogResult.Yes)
+        Ui.CallOn(f, "Button_Delete_Click")                     ' the shipped table 1, made again
         AddTable(f, "1", "Comp sales sample")
         Dim t = UV241N75.My.MyProject.Forms.Form2
         SetLine(t, 0, "1", "10", "10", "20000", "1", "1", "1")
@@ -79,12 +81,13 @@ Public Class P001_Tests
     End Function
 
     <Fact>
-    Public Sub Load_creates_the_index_locked_by_the_station_and_quit_unlocks_it()
+    Public Sub Load_locks_the_shipped_index_lists_table_1_and_quit_unlocks_it()
         Ui.Run(Sub()
                    Dim f = Start()
                    Dim index = f.data_path & "U241NX70.USR"
                    Assert.Equal(1, File.ReadAllBytes(index)(0))
-                   Assert.Equal(0, f.ListBox1.Items.Count)
+                   Assert.StartsWith(" 001      Comp sales sample ", f.ListBox1.Items(0).ToString())
+                   Assert.EndsWith("12/14/2026", f.ListBox1.Items(0).ToString())
                    Ui.CallOn(f, "Button_Quit_Click")
                    Assert.Equal(0, File.ReadAllBytes(index)(0))
                    Assert.Equal("000", File.ReadAllLines(f.data_path & "U000N1")(1))
@@ -105,7 +108,7 @@ Public Class P001_Tests
                    Assert.Equal("  2", Text.Encoding.ASCII.GetString(bytes, 4 * 429 + 23, 3))
                    Ui.CallOn(UV241N75.My.MyProject.Forms.Form2, "Button_Quit_Click")
 
-                   f.ListBox1.SelectedIndex = 0
+                   f.ListBox1.SelectedIndex = 1
                    Ui.CallOn(f, "Button_Copy_Click")
                    Enter(f.txt_add_table_nr, f, "txt_add_table_nr_KeyPress", "7")
                    Enter(f.txt_add_table_description, f, "txt_add_table_description_KeyPress", "Copy")
@@ -115,24 +118,24 @@ Public Class P001_Tests
                    AddTable(f, "7", "Again")
                    Assert.Contains(Ui.Messages, Function(m) m.Contains("Table already exists."))
 
-                   f.ListBox1.SelectedIndex = 1
+                   f.ListBox1.SelectedIndex = 2
                    Ui.CallOn(f, "Button_Rename_Click")
                    Enter(f.txt_add_table_description, f, "txt_add_table_description_KeyPress", "Renamed")
-                   Assert.StartsWith(" 007      Renamed", f.ListBox1.Items(1).ToString())
+                   Assert.StartsWith(" 007      Renamed", f.ListBox1.Items(2).ToString())
 
-                   f.ListBox1.SelectedIndex = 0
+                   f.ListBox1.SelectedIndex = 1
                    Ui.Answers.Enqueue(DialogResult.Yes)
                    Ui.CallOn(f, "Button_Delete_Click")
                    Assert.False(File.Exists(table5))
-                   Assert.Equal(1, f.ListBox1.Items.Count)
+                   Assert.Equal(2, f.ListBox1.Items.Count)
 
                    ' the index on disk lists what the screen lists
                    f.Unlock_univers_index_Index()
                    Array.Clear(f.univers_index_line, 0, 1000)
                    f.Load_Table()
                    f.Populate_List_Box()
-                   Assert.Equal(1, f.ListBox1.Items.Count)
-                   Assert.StartsWith(" 007      Renamed", f.ListBox1.Items(0).ToString())
+                   Assert.Equal(2, f.ListBox1.Items.Count)
+                   Assert.StartsWith(" 007      Renamed", f.ListBox1.Items(1).ToString())
                    Assert.Equal("", Failures())
                End Sub)
     End Sub
@@ -196,6 +199,12 @@ Public Class P001_Tests
                    Ui.CallOn(p, "Button_Save_Click")
                    Ui.CallOn(p, "Button_Quit_Click")
                    SetRange(f.data_path, "01-001-0001", "01-001-0002")
+                   f.ListBox1.SelectedIndex = 0                      ' table 1 first, then 5 in the same session
+                   Ui.CallOn(f, "Button_Generate_Click")
+                   Ui.CallOn(UV241N75.My.MyProject.Forms.Form5, "Button_Start_Click")
+                   Assert.Equal(3 * 48, File.ReadAllBytes(f.data_path & "U241N001.DAT").Length)
+                   Ui.CallOn(UV241N75.My.MyProject.Forms.Form5, "Button_Quit_Click")
+                   f.ListBox1.SelectedIndex = 1
                    Ui.CallOn(f, "Button_Generate_Click")
                    Ui.CallOn(UV241N75.My.MyProject.Forms.Form5, "Button_Start_Click")
                    Assert.Equal("", Failures())
@@ -210,6 +219,15 @@ Public Class P001_Tests
     Public Sub Print_detail_of_a_table_and_summary_of_all()
         Ui.Run(Sub()
                    Dim f = MakeSampleTable()
+                   Ui.CallOn(f, "Button_Parms_Click")
+                   Dim p = UV241N75.My.MyProject.Forms.Form4
+                   p.num_minkowski.Value = 1
+                   Ui.CallOn(p, "num_minkowski_Leave")
+                   Ui.CallOn(p, "Button_Save_Click")
+                   Ui.CallOn(p, "Button_Quit_Click")
+                   Assert.Equal("  1", Text.Encoding.ASCII.GetString(File.ReadAllBytes(f.data_path & "U241N001.USR"), 4 * 429 + 23, 3))
+                   Ui.CallOn(f, "Button_Parms_Click")
+                   Ui.CallOn(UV241N75.My.MyProject.Forms.Form4, "Button_Quit_Click")
                    Dim preview As New PreviewPrintController
                    f.PrintDocument1.PrintController = preview
                    f.ListBox1.SelectedIndex = 0
@@ -230,17 +248,18 @@ Public Class P001_Tests
     Public Sub Run_and_Select_hand_the_table_to_the_runtime_and_the_selfil_editor()
         Ui.Run(Sub()
                    Dim f = Start()
-                   ' stand-ins for the two programs: each notes it was started
+                   ' stand-ins for the two programs: each copies the table index aside as it starts
                    For Each pgm In {"UV242N75.EXE", "UV095N75.EXE"}
                        Dim exe = Path.Combine(f.exe_path.TrimEnd("\"c), pgm)
-                       File.WriteAllText(exe, "#!/bin/sh" & vbLf & "touch " & pgm & ".ran" & vbLf)
+                       File.WriteAllText(exe, "#!/bin/sh" & vbLf & "cp U241NX70.USR " & pgm & ".ran" & vbLf)
                        Process.Start("chmod", "+x " & exe).WaitForExit()
                    Next
                    AddTable(f, "5", "Town sales")
                    Ui.CallOn(UV241N75.My.MyProject.Forms.Form2, "Button_Quit_Click")
-                   f.ListBox1.SelectedIndex = 0
+                   f.ListBox1.SelectedIndex = 1
                    Ui.CallOn(f, "Button_Run_Click")
-                   Assert.True(File.Exists("UV242N75.EXE.ran"))
+                   Assert.Equal(0, File.ReadAllBytes("UV242N75.EXE.ran")(0))   ' unlocked for the runtime
+                   Assert.Equal(1, File.ReadAllBytes(f.data_path & "U241NX70.USR")(0))
                    Assert.Equal(5, CInt(BitConverter.ToInt16(File.ReadAllBytes(f.data_path & "U011NS70.USR"), 401)))
                    Ui.CallOn(f, "Button_Select_Click")
                    Assert.True(File.Exists("UV095N75.EXE.ran"))

@@ -144,13 +144,17 @@ Public Class P010_Tests
                    Dim u = File.ReadAllBytes(Path.Combine(work, "U011NS70.USR"))
                    u(400 + 20) = 2                              ' current selfil 2: read/write, cards 1 and 3
                    File.WriteAllBytes(Path.Combine(work, "U011NS70.USR"), u)
-                   Dim f = Start("01-002-0001", "01-002-0003", work)
+                   ' 01-003-0010 and 01-003-0012 are in the range, but assessed under the selfil's 200,000
+                   Dim excluded = Function() {"01-003-0010", "01-003-0012"}.Select(Function(id) BaseRecord(work, id)).ToArray()
+                   Dim before = excluded()
+                   Dim f = Start("01-002-0001", "01-003-0012", work)
                    Ui.CallOn(f, "Button_Start_Click")
                    Dim r = UV242N75.My.MyProject.Forms.Form3
                    Ui.Answers.Enqueue(DialogResult.OK)
                    Ui.Answers.Enqueue(DialogResult.Yes)
                    Ui.CallOn(r, "Button_Pause_Click")
                    Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("failed"))
+                   Assert.Equal(before, excluded())
                    ' market estimate into land value (1-8), weighted estimate into building value (1-9)
                    Dim first = BaseRecord(work, "01-002-0001")
                    Assert.Equal({574800.0, 583400.0}, {BitConverter.ToDouble(first, 96), BitConverter.ToDouble(first, 104)})

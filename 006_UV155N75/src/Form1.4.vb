@@ -69,10 +69,10 @@ Partial Public Class Form1
                 ' Exit Try and Exit Sub statements below.
                 finished_detail = False
 
-                ' A slot whose card type starts with Chr(0) takes no rows. Card type and item
+                ' A slot whose card type is 0 takes no rows. Card type and item
                 ' number are 1-based, while nf_type is indexed from 0. A value outside its bounds
                 ' throws and ends in the Catch.
-                If Mid(Form2.ud_card_type1, 1, 1) <> Chr(0) Then
+                If Form2.ud_card_type1 <> 0 Then
 
                     processed_ctypes = Form2.ud_factor_types(Form2.ud_factor_type1)
                     ' Where nf_type is 1 the format column names the justification: format 0 is
@@ -114,7 +114,7 @@ Partial Public Class Form1
 
                 End If
 
-                If Mid(Form2.ud_card_type2, 1, 1) <> Chr(0) Then
+                If Form2.ud_card_type2 <> 0 Then
 
                     processed_ctypes = Form2.ud_factor_types(Form2.ud_factor_type2)
                     If nf_type(Form2.ud_card_type2 - 1, Form2.ud_item_nr2 - 1) = 1 Then
@@ -145,7 +145,7 @@ Partial Public Class Form1
 
                 End If
 
-                If Mid(Form2.ud_card_type3, 1, 1) <> Chr(0) Then
+                If Form2.ud_card_type3 <> 0 Then
 
                     processed_ctypes = Form2.ud_factor_types(Form2.ud_factor_type3)
                     If nf_type(Form2.ud_card_type3 - 1, Form2.ud_item_nr3 - 1) = 1 Then
@@ -175,7 +175,7 @@ Partial Public Class Form1
                     '=======================================================================================================================
 
                 End If
-                If Mid(Form2.ud_card_type4, 1, 1) <> Chr(0) Then
+                If Form2.ud_card_type4 <> 0 Then
 
 
                     processed_ctypes = Form2.ud_factor_types(Form2.ud_factor_type4)
@@ -206,7 +206,7 @@ Partial Public Class Form1
                     '=======================================================================================================================
 
                 End If
-                If Mid(Form2.ud_card_type5, 1, 1) <> Chr(0) Then
+                If Form2.ud_card_type5 <> 0 Then
 
                     processed_ctypes = Form2.ud_factor_types(Form2.ud_factor_type5)
                     If nf_type(Form2.ud_card_type5 - 1, Form2.ud_item_nr5 - 1) = 1 Then

@@ -53,7 +53,7 @@ BEGIN_PRINT_SUMMARY:
                     ' bit, and en2 holds the low three month bits times 32 plus the day. For
                     ' example, en1 = 3 and en2 = 45 give year 1901, month 9 and day 13.
                     univers_index_date_yr = CInt(1900 + Int(en1 / 2))
-                    univers_index_date_mo = CInt(en1 Mod 2 * 8 + Int(en2 / 32))
+                    univers_index_date_mo = CInt((en1 Mod 2) * 8 + Int(en2 / 32))
                     univers_index_date_da = en2 Mod 32
 
                     line = " " + Format(ul, "000").ToString + "  " + _

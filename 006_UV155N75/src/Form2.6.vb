@@ -29,7 +29,7 @@ Partial Public Class Form2
                 Populate_cb_srch_card_type(i)
             Next
             Populate_txt_fields()
-            If ud_static_set > 0 Then num_static_set.Value = ud_static_set
+            If ud_static_set > 0 Then num_static_set.Value = ud_static_set Else ud_static_set = num_static_set.Value
             Populate_Selfil_Info()
             Me.SetDesktopLocation(0, 0)
         Catch ex As Exception

@@ -122,7 +122,7 @@ Partial Public Class Form2
     End Function
 
     Private Function Limit_Text(ByVal raw As String) As String
-        If Mid(raw, 1, 1) = Chr(0) Or Mid(raw, 1, 1) = Chr(255) Then Return ""
+        If raw = StrDup(10, Chr(0)) Or raw = StrDup(10, Chr(255)) Then Return ""
         Return RTrim(CStr(Decode_Limit(raw)))
     End Function
 
@@ -165,7 +165,7 @@ Partial Public Class Form2
         Try
             ud_card_type = CInt(txt_card_type.Text)
             ud_item_nr = CInt(txt_item_nr.Text)
-            If ud_card_type < 1 Or ud_card_type > 9 OrElse ud_item_nr < 1 Or ud_item_nr > Form1.nc_max_card_factors(ud_card_type - 1) Then
+            If ud_card_type < 1 Or ud_card_type > 9 OrElse ud_item_nr < 1 OrElse ud_item_nr > Form1.nc_max_card_factors(ud_card_type - 1) Then
                 MsgBox("Card type or item number out of range")
                 Exit Sub
             End If

@@ -203,7 +203,7 @@ Partial Public Class Form3
             If txt_import_pathfile.Text = Nothing Then
                 dlg.InitialDirectory = InitialDirectory
             Else
-                dlg.InitialDirectory = txt_import_pathfile.Text
+                dlg.InitialDirectory = Filename
             End If
             If dlg.ShowDialog() = DialogResult.OK Then
                 txt_import_pathfile.Text = dlg.FileName
@@ -245,13 +245,13 @@ Partial Public Class Form3
             ' The path is stored in columns 51 to 200 of the control buffer. LSet pads it with
             ' spaces to 150 characters or cuts it to 150.
             Mid(univers_control_data_buffer, 51, 150) = LSet(txt_import_pathfile.Text, 150)
-            If IO.File.Exists((txt_import_pathfile.Text)) Then
+            If IO.File.Exists((Filename)) Then
             Else
                 lb_sample_data.Items.Add(" File not Found")
                 lb_sample_data.EndUpdate()
                 Exit Sub
             End If
-            FileOpen(2, txt_import_pathfile.Text, OpenMode.Binary)
+            FileOpen(2, Filename, OpenMode.Binary)
             ' This stays True if an exception skips the FileClose below.
             import_file_opened = True
             import_bytes_read = 0

@@ -4,7 +4,7 @@ Partial Public Class Form3
 
     Public ReadOnly Property Filename() As String
         Get
-            Return txt_import_pathfile.Text
+            Return Trim(txt_import_pathfile.Text)
         End Get
     End Property
 
@@ -85,7 +85,7 @@ Partial Public Class Form3
         Dim records_read, errors As Integer
         Dim c As Integer
         Try
-            If Not File.Exists(txt_import_pathfile.Text) Then
+            If Not File.Exists(Filename) Then
                 MsgBox("Import file " & txt_import_pathfile.Text & " not found")
                 Exit Sub
             End If
@@ -123,11 +123,11 @@ Partial Public Class Form3
             temp_selfil_line = StrDup(305, Chr(0))
             Dim not_found As Boolean
             Form1.rtn.Btrieve_Normal_Read(btrnet.Cnst.OC.GETFIRST, Abort, EOFile, 1, StrDup(3, Chr(0)), b_max_base_rcds, not_found, 1, b_series_card_present)
-            import_file_size = FileLen(txt_import_pathfile.Text)
+            import_file_size = FileLen(Filename)
             ProgressBar1.Maximum = Math.Max(CInt(import_file_size), 1)
             ProgressBar1.Value = 0
             ProgressBar1.Visible = True
-            FileOpen(2, txt_import_pathfile.Text, OpenMode.Binary)
+            FileOpen(2, Filename, OpenMode.Binary)
             import_file_opened = True
             import_bytes_read = 0
             Do Until EOF(2) Or user_abort

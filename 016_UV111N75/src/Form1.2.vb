@@ -343,6 +343,7 @@ Partial Public Class Form1
             Unload_Table()
             Add_Canceled()
             ul = nr
+            Form2.Dispose()   ' a Run leaves its table in Form2: the new table starts from a fresh one
             Form2.univers_data_first_buffer = StrDup(48, Chr(0))
             Form2.univers_data_file_id = rtn.m111dat & Format(ul, "000")
             Form2.univers_data_pathfile = data_path & Form2.univers_data_file_id

@@ -67,8 +67,8 @@ Partial Public Class Form2
         num.Location = New System.Drawing.Point(x, y)
         num.Size = New System.Drawing.Size(80, 20)
         num.Maximum = max
+        num.Text = ""   ' Mono takes typing only after the text has once changed: DecimalPlaces puts the 0 back
         num.DecimalPlaces = places
-        num.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         Me.Controls.Add(num)
         Return num
     End Function

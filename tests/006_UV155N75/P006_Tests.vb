@@ -53,6 +53,13 @@ Public Class P006_Tests
                    Assert.Equal(3D, d.num_static_set.Value)
                    Ui.CallOn(d, "Button_Quit_Click")
 
+                   ' Print of the table (slots 2 to 5 unused): the question, the print dialog, no error box.
+                   f.PrintDocument1.PrintController = New PreviewPrintController
+                   Ui.Messages.Clear()
+                   Ui.CallOn(f, "Button_Print_Click")
+                   Assert.Equal(2, Ui.Messages.Count)
+                   Assert.Single(CType(f.PrintDocument1.PrintController, PreviewPrintController).GetPreviewPageInfo())
+
                    ' Selfil 1 (all parcels, key 2): one record per parcel in parcel id order, each
                    ' the 3-byte record key and the set number, after a count and the set.
                    f.ListBox1.SelectedIndex = f.ListBox1.FindString(" 007")

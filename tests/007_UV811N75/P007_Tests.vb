@@ -57,6 +57,9 @@ Public Class P007_Tests
                    Add_Field(f2, "1", "1", "3")
                    Add_Field(f2, "2", "1", "4")
                    Add_Field(f2, "3", "1", "7", "0", "500000")
+                   f2.ListBox1.SelectedIndex = 2                   ' changed as read back: the limit stays
+                   Assert.Equal("500000", f2.txt_high_limit.Text)
+                   Ui.CallOn(f2, "Button_Add_Click")
                    Ui.CallOn(f2, "Button_Save_Click")
 
                    f1.ListBox1.SelectedIndex = f1.ListBox1.Items.Cast(Of Object).ToList().FindIndex(Function(i) i.ToString().StartsWith(" 005"))

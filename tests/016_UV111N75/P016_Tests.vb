@@ -85,6 +85,10 @@ Public Class P016_Tests
                    Assert.Equal("01-001-0002", RTrim(r.Panel1_Textbox1.Text))
                    Assert.Equal(20.0, Val(r.Panel1_Textbox2.Text))
                    Ui.CallOn(r, "Button_Quit_Click")
+                   ' A table added after the Run starts empty.
+                   f.txt_add_table_nr.Text = "2"
+                   f.Process_Add_Table()
+                   Assert.Equal(CByte(0), UV111N75.My.MyProject.Forms.Form2.ud_card_type(1))
                End Sub)
     End Sub
 End Class

@@ -443,12 +443,12 @@ Partial Public Class Form1
 
             '///////////////////////   SECTION 7  ///////////////////////////////////////
 
-            gb_selfil_selection.Text = "Selfil Selection = " & Format(u011_current_selfil, "000 " & _
-                                                    RTrim(StrConv(rtn.WipeOut(Mid(selfil_line(u011_current_selfil), 1, 40)), VbStrConv.ProperCase)))
+            gb_selfil_selection.Text = "Selfil Selection = " & Format(u011_current_selfil, "000") & " " & _
+                                                    RTrim(StrConv(rtn.WipeOut(Mid(selfil_line(u011_current_selfil), 1, 40)), VbStrConv.ProperCase))
 
             gb_report_generator_selection.Text = display_program_name & " Data, Selection = " & _
-                                    Format(u011_univers_index_report, "000 " & _
-                                    RTrim(StrConv(rtn.WipeOut(Mid(univers_index_line(u011_univers_index_report), 1, 39)), VbStrConv.ProperCase)))
+                                    Format(u011_univers_index_report, "000") & " " & _
+                                    RTrim(StrConv(rtn.WipeOut(Mid(univers_index_line(u011_univers_index_report), 1, 39)), VbStrConv.ProperCase))
 
 
         Catch ex As System.Exception

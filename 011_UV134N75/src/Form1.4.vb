@@ -406,10 +406,10 @@ Partial Public Class Form1
             txt_sketch_lines.Text = ud_opt_sketch_lines
             txt_addition_lines.Text = ud_opt_addition_lines
 
-            txt_sketch_card.Text = ud_opt_sketch_card & " " & nc_card_name(ud_opt_sketch_card)
+            txt_sketch_card.Text = ud_opt_sketch_card & " " & nc_card_name(ud_opt_sketch_card - 1)
             txt_sketch_item.Text = ud_opt_sketch_item
 
-            txt_addition_card.Text = ud_opt_addition_card & " " & nc_card_name(ud_opt_addition_card)
+            txt_addition_card.Text = ud_opt_addition_card & " " & nc_card_name(ud_opt_addition_card - 1)
             txt_addition_item.Text = ud_opt_addition_item
         Catch ex As Exception
             MsgBox("Populate_Options_Info rtn failed: " & ex.ToString)

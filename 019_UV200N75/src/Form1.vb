@@ -394,10 +394,10 @@ Public Class Form1
                 Return
             End If
 
-            gb_selfil_selection.Text = "Selfil Selection = " & Format(u011_current_selfil, "000 " & StrConv(Mid(selfil_line(u011_current_selfil), 1, 40), 3))
+            gb_selfil_selection.Text = "Selfil Selection = " & Format(u011_current_selfil, "000") & " " & StrConv(Mid(selfil_line(u011_current_selfil), 1, 40), 3)
             gb_value_procedure_selection.Text = display_program_name & _
                                                 " Selection = " & _
-                                                Format(u011_univers_index_report, "000 " & StrConv(Mid(univers_index_line(u011_univers_index_report), 1, 40), 3))
+                                                Format(u011_univers_index_report, "000") & " " & StrConv(Mid(univers_index_line(u011_univers_index_report), 1, 40), 3)
 
         Catch ex As Exception
             MsgBox("Form1_Load rtn failed: " & ex.ToString)

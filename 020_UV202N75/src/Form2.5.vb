@@ -149,7 +149,7 @@ Partial Public Class Form2
                             FilePut(1, CSng(ud_element(row, col, ele)))
                         Else
                             temp_buffer = Mid(CStr(ud_element(row, col, ele)), 1, ud_cell_element_type(ele) - 100)
-                            FilePut(1, Form1.rtn.Pad_With_Nulls(temp_buffer, ud_cell_element_type(ele) - 100), , False)
+                            FilePut(1, CStr(Form1.rtn.Pad_With_Nulls(temp_buffer, ud_cell_element_type(ele) - 100)), , False)
                         End If
                     Next ele
                 Next col

@@ -1,34 +1,8 @@
 Namespace Global.UVRCPN75
 
 Public Class P005_Tests
-    ''' <summary>
-    ''' Card 2 (LAND) of the sample dictionary laid out as the recap reads it: 127 fields, field 33
-    ''' the land use (its byte at 13, segment 2), field 69 the land value (its double at 20), every
-    ''' other field one empty character at 30.
-    ''' </summary>
-    Private Shared Sub Recap_Layout(work As String)
-        Dim nc = File.ReadAllBytes(Path.Combine(work, "U020NC70.USR"))
-        nc(48 + 16 + 9) = 127
-        File.WriteAllBytes(Path.Combine(work, "U020NC70.USR"), nc)
-        Dim nf As New List(Of Byte)(File.ReadAllBytes(Path.Combine(work, "U020NF70.USR")))
-        Dim na = File.ReadAllBytes(Path.Combine(work, "U020NA70.USR"))
-        Dim filler = nf.GetRange(20 * 33, 33).ToArray()
-        filler(2) = 1 : filler(3) = 1 : filler(4) = 30 : filler(5) = 0 : filler(9) = 0
-        Dim land_use = nf.GetRange(23 * 33, 33).ToArray()
-        Dim land_value = nf.GetRange(26 * 33, 33).ToArray()
-        Dim first = nf.Count \ 33 + 1
-        For field = 1 To 127
-            nf.AddRange(If(field = 33, land_use, If(field = 69, land_value, filler)))
-            BitConverter.GetBytes(CShort(first + field - 1)).CopyTo(na, 128 + (256 + field - 1) * 2)
-        Next
-        File.WriteAllBytes(Path.Combine(work, "U020NA70.USR"), na)
-        File.WriteAllBytes(Path.Combine(work, "U020NF70.USR"), nf.ToArray())
-        File.WriteAllBytes(Path.Combine(work, "u020nf70.usr"), nf.ToArray())
-    End Sub
-
     Private Shared Function Start() As Form1
-        Dim work = SampleData.NewWorkFolder()
-        Recap_Layout(work)
+        SampleData.NewWorkFolder()
         UVRCPN75.My.MyProject.Forms.Form2 = Nothing
         UVRCPN75.My.MyProject.Forms.Form1 = Nothing
         Dim f = UVRCPN75.My.MyProject.Forms.Form1
@@ -64,24 +38,32 @@ Public Class P005_Tests
                    Ui.CallOn(f, "Button_Start_Recap_Click")
                    Assert.Equal({"UVRCPN75 | Recap Collection/Sorting Finished"}, Ui.Messages)
 
-                   ' Parcels 3 and 8 each have two land cards of one use, merged into one line.
+                   ' Parcel 8's two adjacent tillable lines (100,000 and 50,000) are merged into one;
+                   ' map/block/lot is BASE item 26, the owner column BASE item 3 (the PPN).
                    Dim lines = File.ReadAllLines("UVRECAP.S00").Skip(1).ToArray()
-                   Dim line = Function(code As String, account As String, owner As String, qty As String, value As String) _
-                       "ALND" & LSet(code, 5) & LSet(account, 20) & Space(20) & LSet(owner, 20) & RSet(qty, 10) & RSet(value, 12)
-                   Assert.Equal({line("01", "01-002-0001", "3", "2.0", "155,000"),
-                                 line("02", "03-021-0002", "10", "1.0", "47,000"),
-                                 line("02", "03-020-0001", "8", "2.0", "210,000"),
-                                 line("03", "03-020-0004", "9", "1.0", "35,000")}, lines)
+                   Dim line = Function(l As String)
+                                  Dim p = l.Split(" "c), a = p(1).Split("-"c)
+                                  Return LSet(p(0), 9) & LSet(p(1), 20) & RSet("M" & a(0) & " B" & a(1) & " L" & a(2), 20) & LSet(p(2), 20) & RSet(p(3), 10) & RSet(p(4), 12)
+                              End Function
+                   Assert.Equal(53, lines.Length)
+                   Assert.Equal({"ALND01 01-001-0001 1 1.0 42,000", "ALND01 03-021-0002 10 1.0 35,000", "ALND01 01-003-0010 11 1.0 38,000",
+                                 "ALND01 01-003-0012 12 1.0 39,500", "ALND01 01-001-0002 2 1.0 40,500", "ALND01 01-002-0003 4 1.0 61,000",
+                                 "ALND01 02-010-0005 5 1.0 88,000", "ALND01 02-010-0007 6 1.0 92,500", "ALND01 02-011-0002 7 1.0 100,000",
+                                 "ALND01 03-020-0001 8 1.0 30,000", "ALND02 03-021-0002 10 1.0 12,000", "ALND02 02-011-0002 7 1.0 20,000",
+                                 "ALND03 01-002-0001 3 1.0 120,000", "ALND03 01-002-0001 3 1.0 35,000", "ALND04 03-020-0001 8 2.0 150,000",
+                                 "ALND05 03-020-0001 8 1.0 30,000", "ALND05 03-020-0004 9 1.0 35,000", "BLDG101 01-001-0001 1 1.0 118,500"}.Select(line), lines.Take(18))
+                   Assert.Equal(line("BLDGR010 02-010-0007 6 1.0 18,500"), lines(35))
 
                    Print(f, "d")
-                   Assert.Equal({"ALND01   ", "ALND02   ", "ALND03   "}, CType(Ui.FieldOf(f, "code_total_code"), String()).Take(3))
-                   Assert.Equal({1, 2, 1}, CType(Ui.FieldOf(f, "code_total_count"), Integer()).Take(3))
-                   Assert.Equal({155000, 257000, 35000}, CType(Ui.FieldOf(f, "code_total_value"), Integer()).Take(3))
+                   Assert.Equal({"ALND01   ", "ALND02   ", "ALND03   ", "ALND04   ", "ALND05   ", "BLDG101  "}, CType(Ui.FieldOf(f, "code_total_code"), String()).Take(6))
+                   Assert.Equal({10, 2, 2, 1, 2, 10}, CType(Ui.FieldOf(f, "code_total_count"), Integer()).Take(6))
+                   Assert.Equal({566500, 32000, 155000, 150000, 65000, 2717700}, CType(Ui.FieldOf(f, "code_total_value"), Integer()).Take(6))
+                   Assert.Equal({"Homesite", "Excess Acres", "Commercial", "Tillable", "Woodland", "DWELLING"}, CType(Ui.FieldOf(f, "code_total_cat"), String()).Take(6).Select(Function(c) RTrim(c)))
 
                    Print(f, "s")
-                   Assert.Equal({4, 0}, CType(Ui.FieldOf(f, "grand_total_count"), Integer()))
-                   Assert.Equal({6.0F, 0.0F}, CType(Ui.FieldOf(f, "grand_total_qty"), Single()))
-                   Assert.Equal({447000, 0}, CType(Ui.FieldOf(f, "grand_total_value"), Integer()))
+                   Assert.Equal({17, 36}, CType(Ui.FieldOf(f, "grand_total_count"), Integer()))
+                   Assert.Equal({18.0F, 21.0F}, CType(Ui.FieldOf(f, "grand_total_qty"), Single()))
+                   Assert.Equal({968500, 3426200}, CType(Ui.FieldOf(f, "grand_total_value"), Integer()))
                End Sub)
     End Sub
 End Class

@@ -85,11 +85,13 @@ Public Class P008_Form1Tests
         Ui.Run(Sub()
                    Dim f = Start()
                    GetEqual(f, "02-010-0005")
+                   f.rb_card9.Checked = True
+                   Ui.CallOn(f, "rb_card9_Click")
                    Dim font As New Font("Courier New", 7)
                    Using bmp As New Bitmap(850, 400), g = Graphics.FromImage(bmp)
                        g.Clear(Color.White)
                        Dim h = font.GetHeight(g)
-                       ' 20 lines a page: body lines at rows 5 to 16, so 20 items give 12 + 8.
+                       ' 20 lines a page: the 15 VALU items leave the foot of page 2 blank.
                        Dim e As New PrintPageEventArgs(g, New Rectangle(10, 50, 800, CInt(Math.Floor(20.5 * h))), New Rectangle(0, 0, 850, 1100), Nothing)
                        GetType(UV040N75.Form1).GetField("printFont", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(f, font)
                        GetType(UV040N75.Form1).GetField("print_page_count", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(f, 1)

@@ -75,33 +75,12 @@ Public Class P011_Tests
                End Sub)
     End Sub
 
-    ''' <summary>
-    ''' Value table 1 as the value-table program writes it: U202N001.USR the headers (three text
-    ''' rows, the parcel ids, one column, one text element of 10), U202N001 the cells row by row.
-    ''' </summary>
-    Private Shared Sub Write_Value_Table(folder As String, ids As String(), names As String())
-        Dim ascii = System.Text.Encoding.ASCII
-        Using w As New BinaryWriter(File.Create(Path.Combine(folder, "U202N001.USR")))
-            w.Write(New Byte() {3, 3, 23, 2})
-            w.Write(ascii.GetBytes("PARCEL" & StrDup(2, Chr(0))))
-            w.Write(New Byte() {1, 1, 2, 0})
-            w.Write(ascii.GetBytes("COL" & StrDup(5, Chr(0))))
-            w.Write(New Byte() {10, 1, 1, 110})
-            w.Write(New Byte(18 + 2 + 120 - 1) {})
-            For Each id In ids
-                w.Write(ascii.GetBytes(id.PadRight(24, Chr(0))))
-            Next
-            w.Write(CShort(1)) : w.Write(New Byte(21) {})
-        End Using
-        File.WriteAllBytes(Path.Combine(folder, "U202N001"), ascii.GetBytes(String.Concat(names.Select(Function(n) n.PadRight(10, Chr(0))))))
-    End Sub
-
     <Fact>
     Public Sub Value_table_line_prints_the_element_of_the_matching_row()
         Ui.Run(Sub()
+                   ' The shipped value table 1: a NAME element for each parcel id.
                    Dim f = Start(2)
-                   Dim names = {"FIRST", "SECOND", "THIRD"}
-                   Write_Value_Table(f.data_path, {"01-001-0001", "01-001-0002", "01-002-0001"}, names)
+                   Dim names = {"ADAMS HOUSE", "BAKER HOUSE", "RIVER PLAZA"}
                    Dim pages = PrintedPages(f)
                    Assert.Equal(3, pages.Count)
                    For p = 0 To 2

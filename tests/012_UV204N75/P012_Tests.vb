@@ -1,11 +1,11 @@
 Namespace Global.UV204N75
 
 Public Class P012_Tests
-    ''' <summary>A fresh work folder with an empty value-table index, and Form1 loaded as My.Application starts it.</summary>
-    Private Shared Function Start() As Form1
+    ''' <summary>A fresh work folder with an empty value-table index (or the shipped one), and Form1 loaded as My.Application starts it.</summary>
+    Private Shared Function Start(Optional shipped As Boolean = False) As Form1
         Dim work = SampleData.NewWorkFolder()
         ' The index as a new installation holds it: free lock, no tables, 75-byte header.
-        File.WriteAllBytes(Path.Combine(work, "U202NX70.USR"), New Byte(77) {})
+        If Not shipped Then File.WriteAllBytes(Path.Combine(work, "U202NX70.USR"), New Byte(77) {})
         UV204N75.My.MyProject.Forms.Form2 = Nothing
         UV204N75.My.MyProject.Forms.Form3 = Nothing
         UV204N75.My.MyProject.Forms.Form1 = Nothing
@@ -136,6 +136,19 @@ Public Class P012_Tests
                    t.Load_Table()
                    Assert.Equal(CShort(9), t.ud_element(1, 2, 0))
                    Assert.Equal(3.5F, t.ud_element(1, 2, 1))
+                   ' The shipped table 1 lists; a cell of its text element is edited and saved too.
+                   f = Start(True)
+                   Assert.Equal({"001", "PARCEL", "NAMES", "12/14/2026"}, f.ListBox1.Items(0).ToString().Split({" "c}, StringSplitOptions.RemoveEmptyEntries))
+                   Ui.CallOn(f, "Button_Modify_Click")
+                   t = UV204N75.My.MyProject.Forms.Form2
+                   t.rb_r3c1.Checked = True
+                   Ui.CallOn(t, "rb_r1c1_Click")
+                   Assert.Equal({"01-002-0001", "RIVER PLAZA"}, {t.lbl_row_value.Text, t.txt_element_value.Text})
+                   t.txt_element_value.Text = "RIVER MALL"
+                   Ui.CallOn(t, "txt_element_value_Leave")
+                   Ui.CallOn(t, "Button_Save_Click")
+                   t.Load_Table()
+                   Assert.Equal("RIVER MALL", t.ud_element(2, 0, 0))
                End Sub)
     End Sub
     <Fact>

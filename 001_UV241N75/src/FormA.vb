@@ -115,7 +115,7 @@ Public Class FormA
 
         FormType.ShowDialog()
 
-        If Form2orig.which_type = "C" Then
+        If Form2orig.which_type = "A" Then
           'change of mind by user in other form
           rb_change_type_yes.Checked = False
           Exit Sub

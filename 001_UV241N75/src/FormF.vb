@@ -252,9 +252,9 @@ Public Class FormF
         Try
             If rb_change_type_yes.Checked Then
                 FormType.ShowDialog()
-                ' "D" keeps this dialog open and unchecks Yes. Any other type closes it.
+                ' "F" keeps this dialog open and unchecks Yes. Any other type closes it.
                 ' Unchecking raises this handler again, but it does nothing when Checked is False.
-                If Form2orig.which_type = "D" Then
+                If Form2orig.which_type = "F" Then
                     rb_change_type_yes.Checked = False
                 Else
                     Me.Close()

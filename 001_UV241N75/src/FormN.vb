@@ -307,10 +307,10 @@ Public Class FormN
 
             If rb_change_type_yes.Checked = True Then
                 FormType.ShowDialog()
-                ' If FormType leaves which_type as "D", this dialog stays open with No
+                ' If FormType leaves which_type as "N", this dialog stays open with No
                 ' re-selected. Any other value closes it. Setting Checked to False fires this
                 ' handler again, but the Checked test stops it there.
-                If Form2orig.which_type = "D" Then
+                If Form2orig.which_type = "N" Then
                     rb_change_type_yes.Checked = False
                 Else
                     Me.Close()

@@ -75,8 +75,8 @@ Public Class FormS
         Try
             If rb_change_type_yes.Checked = True Then
                 FormType.ShowDialog()
-                ' "C" unchecks Yes and keeps this dialog open. Any other value closes it.
-                If Form2orig.which_type = "C" Then
+                ' "S" unchecks Yes and keeps this dialog open. Any other value closes it.
+                If Form2orig.which_type = "S" Then
                     rb_change_type_yes.Checked = False
                     Exit Sub
                 Else

@@ -151,8 +151,8 @@ Public Class FormT
         Try
             If rb_change_type_yes.Checked Then
                 FormType.ShowDialog()
-                ' A type of "D" keeps this dialog open and unchecks Yes. Any other type closes it.
-                If My.Forms.Form2orig.which_type = "D" Then
+                ' A type of "T" keeps this dialog open and unchecks Yes. Any other type closes it.
+                If My.Forms.Form2orig.which_type = "T" Then
                     rb_change_type_yes.Checked = False
                     Exit Sub
                 End If

@@ -433,9 +433,9 @@ Public Class FormV
         Try
             If rb_change_type_yes.Checked = True Then
                 FormType.ShowDialog()
-                ' When which_type comes back "D", Yes is unchecked and this form stays open. Any
+                ' When which_type comes back "V", Yes is unchecked and this form stays open. Any
                 ' other result closes it.
-                If Form2orig.which_type = "D" Then
+                If Form2orig.which_type = "V" Then
                     rb_change_type_yes.Checked = False
                     Exit Sub
                 End If

@@ -110,7 +110,7 @@ Public Class FormZ
         Try
             If rb_change_type_yes.Checked = True Then
                 FormType.ShowDialog()
-                If Form2orig.which_type = "D" Then
+                If Form2orig.which_type = "Z" Then
                     ' Unchecking raises CheckedChanged again, but Checked is False then, so
                     ' FormType is not reopened.
                     rb_change_type_yes.Checked = False

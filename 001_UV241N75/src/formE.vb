@@ -49,9 +49,9 @@ Public Class FormE
         Try
             If rb_change_type_yes.Checked Then
                 FormType.ShowDialog()
-                ' Type "C" keeps this dialog open and clears Yes, so picking Yes again raises
+                ' Type "E" keeps this dialog open and clears Yes, so picking Yes again raises
                 ' CheckedChanged; any other type closes it.
-                If Form2orig.which_type = "C" Then
+                If Form2orig.which_type = "E" Then
                     rb_change_type_yes.Checked = False
                 Else
                     Me.Close()

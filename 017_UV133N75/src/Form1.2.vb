@@ -15,10 +15,10 @@ Partial Public Class Form1
     Dim nf_level_seg(8, 255) As Short
     Dim nf_cat_levels(8, 255) As Byte
     Friend nf_name(8, 255) As String
-    Dim nf_format(8, 255) As Byte
+    Friend nf_format(8, 255) As Byte
     Dim nf_size(8, 255) As Byte
-    Dim nf_type(8, 255) As Byte
-    Dim nr_format(255) As String
+    Friend nf_type(8, 255) As Byte
+    Friend nr_format(255) As String
     Dim word As String
     Friend univers_index_line(999) As String
     Friend nc_card_name(8) As String
@@ -423,7 +423,7 @@ Partial Public Class Form1
                     ' 1900 and the low five bits of the second are the day. With a first byte of
                     ' 190 and a second of 98 this gives 1995 and day 2.
                     univers_index_date_yr = CInt(1900 + (Int(first_chr / 2)))
-                    univers_index_date_mo = (first_chr Mod 2 * 8) + (Int(second_chr / 32))
+                    univers_index_date_mo = (first_chr Mod 2) * 8 + (Int(second_chr / 32))
                     univers_index_date_da = second_chr Mod 32
 
                     ListBox1.Items.Add(" " & Format(ul, "000").ToString & _

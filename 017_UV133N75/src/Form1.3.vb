@@ -261,7 +261,10 @@ Partial Public Class Form1
             If doing_preview Then
                 PrintPreviewDialog1.Document = PrintDocument1
                 PrintPreviewDialog1.SetDesktopLocation(0, 0)
+                ' Mono's preview keeps a controller the print dialog left, and leaves its own for the next Print.
+                PrintDocument1.PrintController = New Drawing.Printing.StandardPrintController
                 PrintPreviewDialog1.ShowDialog()
+                PrintDocument1.PrintController = New Drawing.Printing.StandardPrintController
             Else
                 DialogResult = PrintDialog1.ShowDialog()
                 If (DialogResult = Windows.Forms.DialogResult.OK) Then
@@ -433,13 +436,16 @@ Partial Public Class Form1
                 ' SelectedItem below.
                 ListBox1.SelectedIndex = ListBox1.Items.Count - 1
                 univers_index_max_tables = univers_index_max_tables + 1
-                ' Line layout: characters 1-39 hold the description, 41-42 the packed date, 75-76
-                ' the data record count and 77-78 the calc record count. Character 40 and the
-                ' others stay Chr(0). Character 75 starts as Chr(1).
+                ' Line layout: characters 1-39 hold the description, 41-42 the packed date, 43-67
+                ' the options a new table starts with (10 cpi, 6 lpi, 11.0 inches and 1 record a
+                ' page, N N N, sketch and addition card 1 item 1 one line, sketch size 00.0 by
+                ' 00.0, N), 75-76 the data record count and 77-78 the calc record count. Character
+                ' 40 and the others stay Chr(0). Character 75 starts as Chr(1).
                 univers_index_line(add_table_nr) = StrDup(78, Chr(0))
                 Mid(univers_index_line(add_table_nr), 1, 39) = bypass_buffer
                 Mid(univers_index_line(add_table_nr), 41, 1) = Chr(univers_index_date1)
                 Mid(univers_index_line(add_table_nr), 42, 1) = Chr(univers_index_date2)
+                Mid(univers_index_line(add_table_nr), 43, 25) = Chr(10) & Chr(6) & "11.0" & Chr(1) & "NNN" & Chr(1) & Chr(1) & Chr(1) & "00.000.0N" & Chr(1) & Chr(1) & Chr(1)
                 Mid(univers_index_line(add_table_nr), 75, 1) = Chr(1)
 
                 ' The index is written before the table's data file is created.

@@ -131,14 +131,12 @@ Partial Public Class Form1
                     New StringFormat)
             End If
             vert += 2
-            ' nc_card_name takes the card number as is, while nf_name takes card and item minus 1.
-            ' A card or item of 0 gives index -1, and the resulting exception goes to the handler
-            ' below.
+            ' nc_card_name and nf_name take card and item minus 1.
             line = LSet("8.  Card, Item and Lines for Sketch Vector", 55) + _
                                           "Card " + _
                                           Form4.ud_opt_sketch_card.ToString + _
                                           " (" + _
-                                          nc_card_name(CInt(Form4.ud_opt_sketch_card)) + _
+                                          nc_card_name(Form4.ud_opt_sketch_card - 1) + _
                                           "), " + _
                                           "Item " + _
                                           Form4.ud_opt_sketch_item.ToString + _
@@ -159,7 +157,7 @@ Partial Public Class Form1
                                           "Card " + _
                                           Form4.ud_opt_addition_card.ToString + _
                                           " (" + _
-                                          nc_card_name(CInt(Form4.ud_opt_addition_card)) + _
+                                          nc_card_name(Form4.ud_opt_addition_card - 1) + _
                                           "), " + _
                                           "Item " + _
                                           Form4.ud_opt_addition_item.ToString + _

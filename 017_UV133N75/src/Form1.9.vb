@@ -139,7 +139,8 @@ Partial Public Class Form1
     ''' <summary>
     ''' Hands the selected report over to the report run program: the table number goes into this
     ''' station's block of U011, the common block is written, and the run program is started and
-    ''' waited for.
+    ''' waited for. The run program locks the template index itself, so this station's lock is
+    ''' released for the run, as Button_Quit_Click does, and taken back when it returns.
     ''' </summary>
     Private Sub Button_Run_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Run.Click
         Try
@@ -154,10 +155,15 @@ Partial Public Class Form1
             FilePut(3, CShort(ul), (lsn * 50 + 50) * 4 + 2)
             FileClose(3)
             return_value = rtn.Put_Common_Block_File
+            Unlock_univers_index_Index()
             Shell(exe_path & Replace(rtn.exe_format, "xxx", rtn.report_generator_runtime_exe), AppWinStyle.NormalFocus, True)
         Catch ex As Exception
             MsgBox("Button_Run_Click rtn failed: " & ex.ToString)
         End Try
+        univers_index_index_lock = CByte(lsn)
+        FileOpen(1, univers_index_pathfile, OpenMode.Binary)
+        FilePut(1, univers_index_index_lock)
+        FileClose(1)
     End Sub
 
     Private Sub Button_Select_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button_Select.Click

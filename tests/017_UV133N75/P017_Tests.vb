@@ -27,29 +27,39 @@ Public Class P017_Tests
         f.ListBox1.SelectedIndex = f.ListBox1.FindString(" " & nr)
     End Sub
 
+    ''' <summary>Runs act once, when dialog d (shown with ShowDialog) has loaded.</summary>
+    Private Shared Sub OnLoad(d As Form, act As Action)
+        Dim h As EventHandler = Nothing
+        h = Sub(s, e)
+                RemoveHandler d.Load, h
+                act()
+            End Sub
+        AddHandler d.Load, h
+    End Sub
+
+    ''' <summary>Picks the line type starting with letter in FormType, when it opens.</summary>
+    Private Shared Sub PickType(letter As String)
+        Dim ft = UV133N75.My.MyProject.Forms.FormType
+        OnLoad(ft, Sub() ft.ListBox1.SelectedIndex = ft.ListBox1.FindString(letter))
+    End Sub
+
     <Fact>
-    Public Sub Added_table_with_C_D_T_lines_and_a_calc_is_saved_and_read_back()
+    Public Sub Added_table_gets_C_D_T_lines_through_the_dialogs_and_reads_them_back()
         Ui.Run(Sub()
+                   Dim forms = UV133N75.My.MyProject.Forms
                    Dim f = Start()
                    f.txt_add_table_nr.Text = "7"
                    Ui.CallOn(f, "txt_add_table_nr_Leave")
                    f.txt_add_table_description.Text = "Test Table"
                    Ui.Answers.Enqueue(DialogResult.Yes)
                    Ui.CallOn(f, "Process_Add_Table")
-                   Dim t = UV133N75.My.MyProject.Forms.Form2
+                   Dim t = forms.Form2
                    Assert.True(t.Visible)
                    Assert.Equal(1, t.ListBox1.Items.Count)
-                   For Each l In {({"2", "1", "D", "       01      007 ###,###"}), ({"3", "1", "T", "       001"})}
-                       t.txt_start_row.Text = l(0) : t.txt_start_col.Text = l(1) : t.txt_item_type.Text = l(2) : t.txt_data.Text = l(3)
-                       Ui.CallOn(t, "Button_Add_Click")
-                   Next
-                   t.txt_start_row.Text = "0"
-                   Ui.CallOn(t, "Button_Add_Click")
-                   Assert.Equal(3, t.ListBox1.Items.Count)
-                   Ui.CallOn(t, "Button_Save_Click")
                    Ui.CallOn(t, "Button_Quit_Click")
+                   ' a calculation, for the T line to pick
                    Ui.CallOn(f, "Button_Calc_Click")
-                   Dim c = UV133N75.My.MyProject.Forms.Form3
+                   Dim c = forms.Form3
                    Dim boxes = {"1", "DOUBLE", "###,###", "1", "7", "3", "C", "0", "2.5", "0", "-1"}
                    For i = 0 To 10
                        c.txt_calc(i).Text = boxes(i)
@@ -57,26 +67,57 @@ Public Class P017_Tests
                    Ui.CallOn(c, "Button_Add_Click")
                    Ui.CallOn(c, "Button_Save_Click")
                    Ui.CallOn(c, "Button_Quit_Click")
+                   Ui.CallOn(f, "Button_Modify_Click")
+                   ' Add Line: D in FormType, card 1 and item 7 in FormD (Done without an item is refused)
+                   PickType("D")
+                   Dim d = forms.FormD
+                   OnLoad(d, Sub()
+                                 d.num_row.Value = 2 : Ui.CallOn(d, "num_row_Leave")
+                                 d.cbo_srch_card_type1.SelectedIndex = 0
+                                 Ui.CallOn(d, "Button_Done_Click")
+                                 d.cbo_srch_item_nr1.SelectedIndex = 6
+                                 Ui.CallOn(d, "Button_Done_Click")
+                             End Sub)
+                   Ui.CallOn(t, "Button_Add_Click")
+                   ' Add Line: C typed, Change Type to T, a calculation picked, Repeat, Done on row 4
+                   PickType("C")
+                   Dim fc = forms.FormC
+                   Dim ft = forms.FormT
+                   OnLoad(fc, Sub()
+                                  fc.txt_constant.Text = "TOTAL" : Ui.CallOn(fc, "txt_constant_Leave")
+                                  PickType("T")
+                                  fc.rb_change_type_yes.Checked = True
+                              End Sub)
+                   OnLoad(ft, Sub()
+                                  ft.num_row.Value = 3 : Ui.CallOn(ft, "num_row_Leave")
+                                  ft.cbo_calculation.SelectedIndex = 0
+                                  Ui.CallOn(ft, "Button_Repeat_Click")
+                                  ft.num_row.Value = 4 : Ui.CallOn(ft, "num_row_Leave")
+                                  Ui.CallOn(ft, "Button_Done_Click")
+                              End Sub)
+                   Ui.CallOn(t, "Button_Add_Click")
+                   Assert.Equal(4, t.ListBox1.Items.Count)
+                   Ui.CallOn(t, "Button_Save_Click")
+                   Ui.CallOn(t, "Button_Quit_Click")
                    f = Reload()
                    Pick(f, "007")
                    Ui.CallOn(f, "Button_Modify_Click")
-                   t = UV133N75.My.MyProject.Forms.Form2
-                   Assert.Equal(3, t.univers_data_max_tables)
+                   t = forms.Form2
+                   Assert.Equal(4, t.univers_data_max_tables)
                    Assert.Equal(1, t.univers_calc_data_max_tables)
-                   t.ud = 1 : t.Update_UD_Items_From_Table()
-                   Assert.Equal({"1", "1", "C", "Report Generator"}, {CStr(t.ud_start_row), CStr(t.ud_start_col), t.ud_item_type, RTrim(t.ud_data)})
-                   t.ud = 2 : t.Update_UD_Items_From_Table()
-                   Assert.Equal({"2", "1", "D", "       01      007 ###,###"}, {CStr(t.ud_start_row), CStr(t.ud_start_col), t.ud_item_type, RTrim(t.ud_data)})
-                   t.ud = 3 : t.Update_UD_Items_From_Table()
-                   Assert.Equal("T", t.ud_item_type)
-                   Assert.Equal("       001", RTrim(t.ud_data))
-                   c = UV133N75.My.MyProject.Forms.Form3
+                   Dim lines = {({"1", "1", "C", "Report Generator"}), ({"2", "1", "D", "C-Type 01 Item 007 ###,###,###"}),
+                                ({"3", "1", "T", "T-Calc 001"}), ({"4", "1", "T", "T-Calc 001"})}
+                   For i = 1 To 4
+                       t.ud = i : t.Update_UD_Items_From_Table()
+                       Assert.Equal(lines(i - 1), {CStr(t.ud_start_row), CStr(t.ud_start_col), t.ud_item_type, RTrim(t.ud_data)})
+                   Next
+                   c = forms.Form3
                    t.udc = 1 : c.Update_UD_Calc_Items_From_Table()
                    Assert.Equal({"1", "DOUBLE    ", "###,###       ", "1", "7", "3", "67", "2.5", "-1"},
                                 {CStr(c.ud_calc_nr), c.ud_calc_desc, c.ud_calc_format, CStr(c.ud_calc_card_type1), CStr(c.ud_calc_item_nr1),
                                  CStr(c.ud_calc_op_code), CStr(c.ud_calc_card_type2), CStr(c.ud_calc_constant1), CStr(c.ud_calc_round)})
-                   ' the row 0 line was refused
-                   Assert.Contains(Ui.Messages, Function(m) m.Contains("Row and column must be between 1 and 99"))
+                   Assert.Contains(Ui.Messages, Function(m) m.Contains("Must select a search criteria"))
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("rtn failed"))
                End Sub)
     End Sub
 
@@ -100,6 +141,34 @@ Public Class P017_Tests
                    Assert.Equal("NNN", Mid(l, 50, 3))
                    ' the record counts beside the options are left as they were
                    Assert.Equal(8, f.rtn.Convert_String_to_Integer(Mid(l, 75, 2)))
+                   ' a table made by Add opens in Options, saves them untouched and prints them
+                   f.txt_add_table_nr.Text = "8"
+                   Ui.CallOn(f, "txt_add_table_nr_Leave")
+                   f.txt_add_table_description.Text = "New"
+                   Ui.Answers.Enqueue(DialogResult.Yes)
+                   Ui.CallOn(f, "Process_Add_Table")
+                   Ui.CallOn(UV133N75.My.MyProject.Forms.Form2, "Button_Quit_Click")
+                   ' a calculation, so that the print goes on to the options page
+                   Ui.CallOn(f, "Button_Calc_Click")
+                   Dim c = UV133N75.My.MyProject.Forms.Form3
+                   For i = 0 To 10
+                       c.txt_calc(i).Text = {"1", "DOUBLE", "###,###", "1", "7", "3", "C", "0", "2.5", "0", "-1"}(i)
+                   Next
+                   Ui.CallOn(c, "Button_Add_Click")
+                   Ui.CallOn(c, "Button_Save_Click")
+                   Ui.CallOn(c, "Button_Quit_Click")
+                   Ui.CallOn(f, "Button_Option_Click")
+                   o = UV133N75.My.MyProject.Forms.Form4
+                   Ui.CallOn(o, "Button_Save_Click")
+                   Ui.CallOn(o, "Button_Quit_Click")
+                   Assert.Equal(Chr(10) & Chr(6) & "11.0" & Chr(1) & "NNN", Mid(f.univers_index_line(8), 43, 10))
+                   Dim preview As New PreviewPrintController
+                   f.PrintDocument1.PrintController = preview
+                   Ui.Answers.Enqueue(DialogResult.Yes)
+                   Ui.CallOn(f, "Button_Print_Click")
+                   Assert.Equal(3, preview.GetPreviewPageInfo().Length)
+                   Assert.Contains(Ui.Messages, Function(m) m.Contains("Report Generator Options Saved"))
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("rtn failed"))
                End Sub)
     End Sub
 
@@ -154,9 +223,15 @@ Public Class P017_Tests
                    Dim before = File.ReadAllBytes(path)
                    before((f.lsn * 50 + 50) * 4 + 1) = 9
                    File.WriteAllBytes(path, before)
+                   ' a stand-in for the run program copies the template index aside as it starts
+                   Dim exe = f.exe_path & "UV134N75.EXE"
+                   File.WriteAllText(exe, "#!/bin/sh" & vbLf & "cp U133NX70.USR run.usr" & vbLf)
+                   Process.Start("chmod", "+x " & exe).WaitForExit()
                    Ui.CallOn(f, "Button_Run_Click")
                    Dim after = File.ReadAllBytes(path)
                    Assert.Equal(1, BitConverter.ToInt16(after, (f.lsn * 50 + 50) * 4 + 1))
+                   Assert.Equal(0, File.ReadAllBytes("run.usr")(0))   ' unlocked for the run
+                   Assert.Equal(1, File.ReadAllBytes(f.data_path & "U133NX70.USR")(0))
                End Sub)
     End Sub
 End Class

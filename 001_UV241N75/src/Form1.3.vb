@@ -472,7 +472,10 @@ Partial Public Class Form1
             If doing_preview = True Then
                 PrintPreviewDialog1.Document = PrintDocument1
                 PrintPreviewDialog1.SetDesktopLocation(0, 0)
+                ' Mono's preview keeps a controller the print dialog left, and leaves its own for the next Print.
+                PrintDocument1.PrintController = New StandardPrintController
                 PrintPreviewDialog1.ShowDialog()
+                PrintDocument1.PrintController = New StandardPrintController
             Else
                 Dim result As DialogResult = PrintDialog1.ShowDialog()
                 If (result = Windows.Forms.DialogResult.OK) Then

@@ -499,7 +499,10 @@ Partial Public Class Form1
             If doing_preview Then
                 PrintPreviewDialog1.Document = PrintDocument1
                 PrintPreviewDialog1.SetDesktopLocation(0, 0)
+                ' Mono's preview keeps a controller the print dialog left, and leaves its own for the next Print.
+                PrintDocument1.PrintController = New Drawing.Printing.StandardPrintController
                 PrintPreviewDialog1.ShowDialog()      'to show preview
+                PrintDocument1.PrintController = New Drawing.Printing.StandardPrintController
             Else
                 Dim temp_dialog_result As DialogResult
                 temp_dialog_result = PrintDialog1.ShowDialog

@@ -121,7 +121,10 @@ Partial Public Class Form1
                 ' show print preview
                 PrintPreviewDialog1.Document = PrintDocument1 ' assign the printdocument object to the dialog
                 PrintPreviewDialog1.SetDesktopLocation(0, 0)
+                ' Mono's preview keeps a controller the print dialog left, and leaves its own for the next Print.
+                PrintDocument1.PrintController = New StandardPrintController
                 PrintPreviewDialog1.ShowDialog()
+                PrintDocument1.PrintController = New StandardPrintController
 
             Else
                 Dim result As DialogResult = PrintDialog1.ShowDialog()

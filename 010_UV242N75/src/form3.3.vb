@@ -354,7 +354,10 @@ Partial Public Class Form3
                     If doing_preview = True Then
                         PrintPreviewDialog1.Document = PrintDocument1
                         PrintPreviewDialog1.SetDesktopLocation(0, 0)
+                        ' Mono's preview keeps a controller the print dialog left, and leaves its own for the next Print.
+                        PrintDocument1.PrintController = New Drawing.Printing.StandardPrintController
                         PrintPreviewDialog1.ShowDialog()
+                        PrintDocument1.PrintController = New Drawing.Printing.StandardPrintController
                     Else
                         exe_response_2 = PrintDialog1.ShowDialog
                         If exe_response_2 = Windows.Forms.DialogResult.OK Then

@@ -230,7 +230,10 @@ Partial Public Class Form1
             If doing_preview Then
                 PrintPreviewDialog1.Document = PrintDocument1
                 PrintPreviewDialog1.SetDesktopLocation(0, 0)
+                ' Mono's preview keeps a controller the print dialog left, and leaves its own for the next Print.
+                PrintDocument1.PrintController = New Drawing.Printing.StandardPrintController
                 PrintPreviewDialog1.ShowDialog()
+                PrintDocument1.PrintController = New Drawing.Printing.StandardPrintController
 
             Else
                 Dim result As DialogResult

@@ -327,7 +327,10 @@ Partial Public Class Form1
 
                 PrintPreviewDialog1.Document = PrintDocument1
                 PrintPreviewDialog1.SetDesktopLocation(0, 0)
+                ' Mono's preview keeps a controller the print dialog left, and leaves its own for the next Print.
+                PrintDocument1.PrintController = New Drawing.Printing.StandardPrintController
                 PrintPreviewDialog1.ShowDialog()
+                PrintDocument1.PrintController = New Drawing.Printing.StandardPrintController
             Else
                 printresult = PrintDialog1.ShowDialog()
                 ' Nothing is prepared or sent to the printer if the print dialog is dismissed.

@@ -354,7 +354,10 @@ Partial Public Class Form4  'DECL
                 PrintPreviewDialog1.SetDesktopLocation(0, 0)
                 ' ShowDialog blocks while the preview renders through PrintDocument1. Everything
                 ' set above must be ready before this call.
+                ' Mono's preview keeps a controller the print dialog left, and leaves its own for the next Print.
+                PrintDocument1.PrintController = New Drawing.Printing.StandardPrintController
                 PrintPreviewDialog1.ShowDialog()
+                PrintDocument1.PrintController = New Drawing.Printing.StandardPrintController
             Else
                 ' On Cancel nothing is printed and Btrieve_Close is not called.
                 dResult = PrintDialog1.ShowDialog

@@ -349,6 +349,8 @@ bypass_1st_selfil:
                     If user_abort Then GoTo partial_print
                     If processing_eject_command Then Exit Do
                 Loop
+                Call what_page_to_print()
+                If do_i_print_this_page And line <> Nothing Then e.Graphics.DrawString(line, printFont, System.Drawing.Brushes.Black, leftMargin, topMargin + (count * font_height), New StringFormat())
 
                 ' A finished command list always asks for another page. The document ends only
                 ' when SelFil reports end of file or abort.

@@ -60,16 +60,20 @@ Public Class P011_Tests
     <Fact>
     Public Sub Report_with_C_D_F_T_E_lines_prints_one_page_per_parcel()
         Ui.Run(Sub()
-                   Dim f = Start(1)
-                   Dim pages = PrintedPages(f)
-                   Dim parcels = {({"01-001-0001", "160,500", "321,000"}), ({"01-001-0002", "136,800", "273,600"}), ({"01-002-0001", "795,000", "1,590,000"})}
-                   Assert.Equal(3, pages.Count)
-                   For p = 0 To 2
-                       Dim rows = {"PARCEL REPORT",
-                                   "PARCEL ID          " & parcels(p)(0),
-                                   "ASSESSED VALUE     " & parcels(p)(1).PadLeft(11),
-                                   "TWICE ASSESSED     " & parcels(p)(2).PadLeft(11)}
-                       Assert.Equal(Expected(pages(p), rows), Pixels(pages(p)))
+                   ' Again without the closing E line (entry 8), as a template made in 017 may end.
+                   For Each e_line In {True, False}
+                       Dim f = Start(1)
+                       If Not e_line Then CType(Ui.FieldOf(f, "univers_data"), String())(8) = Nothing
+                       Dim pages = PrintedPages(f)
+                       Dim parcels = {({"01-001-0001", "160,500", "321,000"}), ({"01-001-0002", "136,800", "273,600"}), ({"01-002-0001", "795,000", "1,590,000"})}
+                       Assert.Equal(3, pages.Count)
+                       For p = 0 To 2
+                           Dim rows = {"PARCEL REPORT",
+                                       "PARCEL ID          " & parcels(p)(0),
+                                       "ASSESSED VALUE     " & parcels(p)(1).PadLeft(11),
+                                       "TWICE ASSESSED     " & parcels(p)(2).PadLeft(11)}
+                           Assert.Equal(Expected(pages(p), rows), Pixels(pages(p)))
+                       Next
                    Next
                    Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("rtn failed"))
                End Sub)

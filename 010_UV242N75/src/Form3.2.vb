@@ -284,9 +284,12 @@ Partial Public Class Form3
                 print_file_open = False
             End If
             FileClose(14, 15)
-            ' Form1 is shown again before this form is hidden and closed.
+            ' Form1 is shown again before this form is hidden and closed. Its Start is enabled
+            ' again, and after a run it asks before running again.
             Form1.SetDesktopLocation(0, 0)
             Form1.Visible = True
+            Form1.Button_Start.Enabled = True
+            Form1.processed_quit = processed_quit
             Form1.Activate()
             Me.Visible = False
 

@@ -139,6 +139,7 @@ Partial Public Class Form3
 
     Private Sub Button_Pause_Click(ByVal eventSender As System.Object, ByVal eventArgs As System.EventArgs) Handles Button_Pause.Click
         Try
+            doing_preview = False
             Process_Button_Pause()
 
         Catch excep As Exception
@@ -172,10 +173,11 @@ Partial Public Class Form3
                         Loop Until disp_index > 24
                         Call Display_Lines()
                         Call Form1.rtn.Btrieve_Close(Abort, EOFile)
-                        ' The command sequence restarts at 1, and processed_quit is cleared so the
-                        ' run loop below can enter again.
+                        ' The command sequence restarts at 1, and processed_quit and Exitrun are cleared
+                        ' so the run loop below can enter again.
                         current_command_seq_nr = 1
                         processed_quit = False
+                        Exitrun = 0
                     Else
                         Exit Sub
                     End If

@@ -67,6 +67,10 @@ Partial Public Class Form3
             Dim integer_year As Integer
             Dim work_value As String
 
+            ' No record is held before the first Next of a Run or after end of file: leaving a key
+            ' box (the Run puts the focus in the first one) then has nothing to split.
+            If Form1.rtn.DBuf(1) = Nothing Then Exit Sub
+
             ' The year is stored in the first three characters of the record.
             hold_year = Mid(Form1.rtn.DBuf(1), 1, 3)
             ' The three characters are put in reverse order and a Chr(0) is added, giving four

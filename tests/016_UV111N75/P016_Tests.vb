@@ -61,8 +61,27 @@ Public Class P016_Tests
         Ui.Run(Sub()
                    Dim f = Start()
                    Ui.CallOn(UV111N75.My.MyProject.Forms.Form2, "Button_Quit_Click")
+                   ' Screen 2 holds key fields only (Ppn, Owner Name): the first Run leaves the focus in the
+                   ' first key box, and the click on Next takes it from there before any record is read.
+                   f.txt_add_table_nr.Text = "2"
+                   f.Process_Add_Table()
+                   Dim d = UV111N75.My.MyProject.Forms.Form2
+                   d.ud_card_type(1) = 1 : d.ud_item_nr(1) = 3
+                   d.ud_card_type(2) = 1 : d.ud_item_nr(2) = 4
+                   Ui.CallOn(d, "Button_Save_Click")
+                   Ui.CallOn(d, "Button_Quit_Click")
                    Ui.CallOn(f, "Button_Run_Click")
                    Dim r = UV111N75.My.MyProject.Forms.Form3
+                   Application.DoEvents()
+                   Ui.Messages.Clear()
+                   r.Button_Next.Focus()
+                   Ui.CallOn(r, "Button_Next_Click")
+                   Assert.Empty(Ui.Messages)
+                   Assert.Equal("01-001-0001", RTrim(r.txt_parcel_id.Text))
+                   Ui.CallOn(r, "Button_Quit_Click")
+                   f.ListBox1.SelectedIndex = 0
+                   Ui.CallOn(f, "Button_Run_Click")
+                   r = UV111N75.My.MyProject.Forms.Form3
                    Ui.CallOn(r, "Button_Next_Click")
                    Assert.Equal("01-001-0001", RTrim(r.Panel1_Textbox1.Text))
                    Ui.CallOn(r, "Button_Next_Click")
@@ -86,7 +105,7 @@ Public Class P016_Tests
                    Assert.Equal(20.0, Val(r.Panel1_Textbox2.Text))
                    Ui.CallOn(r, "Button_Quit_Click")
                    ' A table added after the Run starts empty.
-                   f.txt_add_table_nr.Text = "2"
+                   f.txt_add_table_nr.Text = "3"
                    f.Process_Add_Table()
                    Assert.Equal(CByte(0), UV111N75.My.MyProject.Forms.Form2.ud_card_type(1))
                End Sub)

@@ -152,6 +152,15 @@ Partial Public Class Form1
                 Exit Sub
             End If
 
+            ' Load_Table clears data_path when a required file is missing or unreadable. The lock
+            ' this station wrote is set back to zero before the form closes.
+            If data_path = Nothing Then
+                If univers_index_index_lock = lsn Then Unlock_univers_index_Index()
+                Application.Exit()
+                Close()
+                Exit Sub
+            End If
+
             Call Populate_List_Box()
 
             Me.SetDesktopLocation(0, 0)    'position form in top left
@@ -291,12 +300,16 @@ Partial Public Class Form1
             ' These reuse file numbers 1 and 2, so they must run one after another and never
             ' overlap.
             Call Process_Factor_Names()
+            If data_path = Nothing Then Exit Sub
             Call Process_Factor_Formats()
+            If data_path = Nothing Then Exit Sub
             Call Process_Level_Names()
 
 
         Catch ex As Exception
             MsgBox("Load_Table rtn failed: " & ex.ToString)
+            FileClose(1)
+            data_path = Nothing
         End Try
 
     End Sub
@@ -392,6 +405,7 @@ Partial Public Class Form1
 
         Catch ex As Exception
             MsgBox("error in Process_Factor_Names rtn " & ex.ToString)
+            FileClose(1, 2)
         End Try
 
     End Sub
@@ -510,6 +524,7 @@ Partial Public Class Form1
 
         Catch ex As Exception
             MsgBox("error in Process_Level_Names rtn " & ex.ToString)
+            FileClose(1, 2)
         End Try
 
     End Sub
@@ -558,6 +573,7 @@ Partial Public Class Form1
 
         Catch ex As Exception
             MsgBox("error in Process_Factor_Formats rtn " & ex.ToString)
+            FileClose(1)
         End Try
 
     End Sub

@@ -35,7 +35,7 @@ Partial Public Class Form1
                     ' The first holds (year - 1900) * 2 plus the top bit of the month. The second
                     ' holds the low three month bits * 32 plus the day. For example, 201 and 79
                     ' give year 1900 + 100 = 2000, month 1 * 8 + 2 = 10 and day 79 Mod 32 = 15.
-                    date_high = AscW(Mid(univers_index_line(ul), 41, 1))
+                    date_high = Asc(Mid(univers_index_line(ul), 41, 1))
                     date_low = Asc(Mid(univers_index_line(ul), 42, 1))
                     '
                     univers_index_date_yr = CInt(1900.0# + Int(date_high / 2.0#))
@@ -650,6 +650,10 @@ Partial Public Class Form1
             If pressed_enter_in_description_box = True Then
                 pressed_enter_in_description_box = False
                 Exit Sub
+            ElseIf copy_in_progress = True Then
+                Process_Copy_Table()
+            ElseIf rename_in_progress = True Then
+                Process_Rename_Table()
             Else
                 Process_Add_Table()
             End If

@@ -167,7 +167,8 @@ Partial Public Class Form1
                     If Mid(Form2.ud_data_pre_format(Form2.ud), 1, 1) = Nul Then
                         finished_detail = True
                         ' Nothing marks the end of the list. If the row limit ends the loop
-                        ' instead, line still holds the last text and another page is requested.
+                        ' instead, line still holds the last text and another page is requested
+                        ' when entries remain.
                         line = Nothing
                         Exit Do
                     End If
@@ -175,10 +176,11 @@ Partial Public Class Form1
                 Loop
 
                 'set up next page if you haven't gotten to the end of the card detail
-                If line IsNot Nothing Then
+                If line IsNot Nothing AndAlso Mid(Form2.ud_data_pre_format(Form2.ud), 1, 1) <> Nul Then
                     e.HasMorePages = True
                 Else
                     e.HasMorePages = False
+                    finished_detail = True
                 End If
 
                 count = 80

@@ -27,7 +27,7 @@ Partial Public Class Form1
       j = 0
       xpos = 10
       ypos = 50
-      Dim blackpen As New Pen(Color.Black, 1) 'Used to display lines at the top of each col
+      Using blackpen As New Pen(Color.Black, 1), line_format As New StringFormat 'Used to display lines at the top of each col
 
 
       Do
@@ -46,7 +46,7 @@ Partial Public Class Form1
         ' 80.
         number_of_lines_printed_so_far = ypos + (j * printFont.GetHeight(e.Graphics))
         what_page_to_print()
-          If do_i_print_this_page = True Then e.Graphics.DrawString(line, printFont, Brushes.Black, xpos, number_of_lines_printed_so_far, New StringFormat)
+          If do_i_print_this_page = True Then e.Graphics.DrawString(line, printFont, Brushes.Black, xpos, number_of_lines_printed_so_far, line_format)
 
         j = j + 1
 
@@ -61,7 +61,7 @@ Partial Public Class Form1
           '  something needs to be printed
           If univers_index_line(ul) <> Nothing Then
             ' Characters 41 and 42 of the entry hold the packed creation date.
-            j_year = AscW(Mid(univers_index_line(ul), 41, 1))
+            j_year = Asc(Mid(univers_index_line(ul), 41, 1))
             j_month = Asc(Mid(univers_index_line(ul), 42, 1))
 
             ' Take year code 190 and day code 133: the year is 1900+95=1995, the month is 0*8+4=4
@@ -73,7 +73,7 @@ Partial Public Class Form1
 
             number_of_lines_printed_so_far = ypos + (j * printFont.GetHeight(e.Graphics))
             what_page_to_print()
-              If do_i_print_this_page = True Then e.Graphics.DrawString(line, printFont, Brushes.Black, xpos, number_of_lines_printed_so_far, New StringFormat)
+              If do_i_print_this_page = True Then e.Graphics.DrawString(line, printFont, Brushes.Black, xpos, number_of_lines_printed_so_far, line_format)
             j = j + 1
           End If
 
@@ -118,7 +118,7 @@ Partial Public Class Form1
 
         number_of_lines_printed_so_far = ypos + (j * printFont.GetHeight(e.Graphics))
         what_page_to_print()
-        If do_i_print_this_page = True Then e.Graphics.DrawString(line, printFont, Brushes.Black, xpos, number_of_lines_printed_so_far, New StringFormat)
+        If do_i_print_this_page = True Then e.Graphics.DrawString(line, printFont, Brushes.Black, xpos, number_of_lines_printed_so_far, line_format)
         what_page_am_i_on = what_page_am_i_on + 1
         print_page_count = print_page_count + 1 'what page to print next
         ' With no page range, one page is drawn per call and HasMorePages decides if another call
@@ -126,7 +126,7 @@ Partial Public Class Form1
         If PrintDialog1.PrinterSettings.FromPage = 0 Then 'no page numbers at all
           Exit Do
         Else
-          If PrintDialog1.PrinterSettings.ToPage < print_page_count Then
+          If PrintDialog1.PrinterSettings.ToPage < print_page_count OrElse e.HasMorePages = False Then
             e.HasMorePages = False
               Exit Do
           Else
@@ -146,6 +146,7 @@ Partial Public Class Form1
           End If
         End If
       Loop
+      End Using
 
 
     Catch ex As Exception

@@ -50,7 +50,7 @@ Public Class FormD
                 ' Populate_cbo_srch_item_nr reads ud_data_card_type.
                 ud_data_card_type = Mid(cbo_srch_card_type1.SelectedItem.ToString, 1, InStr(cbo_srch_card_type1.SelectedItem.ToString, " ") - 1)
                 If cbo_srch_item_nr1.Items.Count <> 0 Then
-                    cbo_srch_item_nr1.SelectedIndex = 1
+                    cbo_srch_item_nr1.SelectedIndex = Math.Min(1, cbo_srch_item_nr1.Items.Count - 1)
                 End If
                 Call Populate_cbo_srch_item_nr(1)
                 Form2orig.something_changed = True
@@ -176,6 +176,7 @@ Public Class FormD
             ' reselected and the insert happens at the starting position.
             Dim orig_ud As Integer = Form2orig.ud
             Call chk_for_unchecked_srch_fields()
+            If Form2orig.flash_error = True Then Exit Sub
             ' This builds the layout that FormD_Load parses. Type 3 and item 12 give "C-Type 03
             ' Item 012 " followed by the format.
             Dim ud_data As String = "C-Type " & Format(ud_data_card_type, "00") & " Item " & Format(ud_data_item_nr, "000") & " " & ud_data_card_item_format

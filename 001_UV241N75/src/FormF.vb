@@ -51,11 +51,11 @@ Public Class FormF
                     ud_data_card_type = CByte(Mid(cbo_srch_card_type1.SelectedItem.ToString, 1, InStr(cbo_srch_card_type1.SelectedItem.ToString, " ") - 1))
                     Populate_cbo_srch_item_nr(1)
                     If cbo_srch_item_nr1.Items.Count <> 0 Then
-                        ' Index 1 is item number 2, because items are numbered from 1. Selecting
-                        ' it also runs the item handler, so the fields below are set to the same
-                        ' values there.
-                        cbo_srch_item_nr1.SelectedIndex = 1
-                        ud_data_item_nr = CByte(2)
+                        ' Index 1 is item number 2, because items are numbered from 1; a list of
+                        ' one item uses index 0. Selecting it also runs the item handler, so the
+                        ' fields below are set to the same values there.
+                        cbo_srch_item_nr1.SelectedIndex = Math.Min(1, cbo_srch_item_nr1.Items.Count - 1)
+                        ud_data_item_nr = CByte(cbo_srch_item_nr1.SelectedIndex + 1)
                         ' The name is the text after the first space, at most 20 chars,
                         ' upper-cased and right-trimmed. The item handler uses the same rule.
                         ud_data_card_item_factor_name = RTrim(Mid(cbo_srch_item_nr1.SelectedItem.ToString, InStr(cbo_srch_item_nr1.SelectedItem.ToString, " ") + 1, 20).ToUpper)
@@ -179,6 +179,7 @@ Public Class FormF
             ' the insert go back to the same entry.
             hold_ud = Form2orig.ud
             chk_for_unchecked_srch_fields()
+            If Form2orig.flash_error Then Return
             ' This must keep the layout that FormF_Load parses, or the entry will not read back.
             hold_ud_data = "C-Type " & Format(ud_data_card_type, "00") & " Item " & Format(ud_data_item_nr, "000") & " " & ud_data_card_item_factor_name
             Form2orig.ud_data = hold_ud_data

@@ -153,7 +153,7 @@ Public Class FormN
             ' Every record after the 78-byte header is also 78 bytes: a lock byte, a 3-char
             ' number, a 40-char name and 34 skipped chars. The header's table count and EOF both
             ' bound the loop.
-            Do Until EOF(1) Or counter > value_index_max_tables
+            Do Until EOF(1) Or counter >= value_index_max_tables
                 FileGet(1, value_index_lock)
                 value_index_nr = Space(3)
                 FileGet(1, value_index_nr)
@@ -210,6 +210,10 @@ Public Class FormN
 
             hold_ud = Form2orig.ud
             Call chk_for_unchecked_srch_fields()
+
+            If Form2orig.flash_error = True Then
+                Exit Sub
+            End If
 
             some_string = "Add " & RSet(ud_data_addition_line, 2) _
             & " - Name from V-Tbl " _

@@ -138,7 +138,7 @@ Public Class FormV
             Else
                 ' This selection runs the item handler, which updates ud_data_item_nr. The rebuild
                 ' below reselects that number only if the new card type has that many items.
-                cbo_srch_item_nr1.SelectedIndex = 1
+                cbo_srch_item_nr1.SelectedIndex = Math.Min(1, cbo_srch_item_nr1.Items.Count - 1)
             End If
 
             Populate_cbo_srch_item_nr(1)
@@ -279,7 +279,7 @@ Public Class FormV
 
             ' Each record is a 1-byte lock, a 3-char number, a 40-char name, and 34 skipped bytes,
             ' 78 bytes, the same length as the header.
-            Do Until EOF(1) Or ix > value_index_max_tables
+            Do Until EOF(1) Or ix >= value_index_max_tables
 
                 FileGet(1, value_index_lock)
 
@@ -346,6 +346,7 @@ Public Class FormV
             holder_ud = Form2orig.ud
 
             chk_for_unchecked_srch_fields()
+            If Form2orig.flash_error = True Then Exit Sub
 
             ' Zero padding keeps every field at the fixed positions that the load parses. Chr(0)
             ' ends the string.

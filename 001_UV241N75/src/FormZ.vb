@@ -26,7 +26,7 @@ Public Class FormZ
             cbo_zero.BackColor = Color.White
             ' Each item needs a space. Without one, InStr returns 0 and Mid gets length -1, which
             ' raises an error.
-            If Mid(cbo_zero.SelectedItem.ToString, 1, InStr(cbo_zero.SelectedItem.ToString, " ") - 1) = ud_data_zero Then
+            If Mid(cbo_zero.SelectedItem.ToString, 1, InStr(cbo_zero.SelectedItem.ToString, " ") - 1) = Trim(ud_data_zero) Then
             Else
                 ud_data_zero = Mid(cbo_zero.SelectedItem.ToString, 1, InStr(cbo_zero.SelectedItem.ToString, " ") - 1)
                 Form2orig.something_changed = True
@@ -45,6 +45,7 @@ Public Class FormZ
             Dim sav_ud As Integer = Form2orig.ud
 
             Call chk_for_unchecked_srch_fields()
+            If Form2orig.flash_error = True Then Exit Sub
 
             ' Mid keeps 3 characters: "On " stays "On " and "Off " becomes "Off", which Load reads
             ' back at position 24.

@@ -64,18 +64,18 @@ Partial Public Class Form1
 
         selfil_low_value = Mid(temp_selfil_line, 45, 30)
         ' A leading Chr(0) marks the lowest possible value, and a leading Chr(255) marks the
-        ' highest. Otherwise the text must end with a Chr(0) within its 30 characters, or Left is
-        ' given -1 and throws. This method has no handler.
+        ' highest. Otherwise the text runs up to the first Chr(0), or takes all 30 characters
+        ' when there is none.
         If Mid(selfil_low_value, 1, 1) = Chr(0) Then
             txt_selfil_low_value.Text = "Low Value"
         Else
-            txt_selfil_low_value.Text = Strings.Left(selfil_low_value, InStr(selfil_low_value, Chr(0)) - 1)
+            txt_selfil_low_value.Text = Strings.Left(selfil_low_value & Chr(0), InStr(selfil_low_value & Chr(0), Chr(0)) - 1)
         End If
         selfil_high_value = Mid(temp_selfil_line, 75, 30)
 		If Mid(selfil_high_value, 1, 1) = Chr(255) Then
 			txt_selfil_high_value.Text = "High Value"
 		Else
-			txt_selfil_high_value.Text = Strings.Left(selfil_high_value, InStr(selfil_high_value, Chr(0)) - 1)
+			txt_selfil_high_value.Text = Strings.Left(selfil_high_value & Chr(0), InStr(selfil_high_value & Chr(0), Chr(0)) - 1)
 		End If
 
 		selfil_nr_of_finds = Asc(Mid(temp_selfil_line, 301, 1))
@@ -412,8 +412,8 @@ Partial Public Class Form1
             If (RatiosLTMean > RatiosGTMean) Then index = RatiosGTMean Else index = RatiosLTMean
 
             ' SalesInStudy must be between 1 and 25 to have a table entry. The test passes when
-            ' the smaller of the below-mean and above-mean counts does not exceed that entry.
-            If LookupTable(SalesInStudy) >= index Then
+            ' the smaller of the below-mean and above-mean counts exceeds that entry.
+            If LookupTable(SalesInStudy) < index Then
                 NormalityTestResult = "Passed"
             Else
                 NormalityTestResult = "Failed"

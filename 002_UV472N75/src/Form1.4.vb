@@ -159,6 +159,7 @@ Partial Public Class Form1
 
         Catch ex As Exception
             MsgBox("Process_Start_Button rtn failed: " & ex.ToString)
+            FileClose(12, 13, 16)
         End Try
     End Sub
 
@@ -282,7 +283,7 @@ Partial Public Class Form1
                             If u011_find_nr < b_max_base_rcds Then
                                 Form2.ProgressBar1.Value = Form2.ProgressBar1.Value + 1
                             Else
-                                Form2.ProgressBar1.Value = Form2.ProgressBar1.Value + b_processed_count
+                                Form2.ProgressBar1.Value = Math.Min(Form2.ProgressBar1.Value + b_processed_count, Form2.ProgressBar1.Maximum)
                             End If
                         End If
 

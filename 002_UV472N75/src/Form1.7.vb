@@ -23,7 +23,7 @@ Partial Public Class Form1
                 ' A zero total sale price leaves the aggregate ratio blank instead of dividing by
                 ' zero.
                 If BSP = 0 Then
-                    line = line & Space(7)
+                    line = line & Space(8)
                 Else
                     line = line & RSet(Format(BASS / BSP * 100, "##0.00"), 6) & Space(2)
                 End If

@@ -269,22 +269,21 @@ L5:
 line2:
             CODM = 0
             CODMEAN = 0
-            ' All records are used here, including the leading empty ones.
-            For I = 1 To LOF(12) / 50
+            ' Only the sales are used here; the leading empty records are skipped.
+            For I = SRT1 - SalesInStudy + 1 To LOF(12) / 50
                 Seek(12, ((I - 1) * 50) + 1)
                 FileGet(12, R)
                 CODM = CODM + Math.Abs(R - Median)
-                ' Each pass adds the same amount, so CODMEAN ends as the absolute value of Median
-                ' - BRO / SalesInStudy.
-                CODMEAN = CODMEAN + Math.Abs(Median - (BRO / SalesInStudy))
+                ' Each pass adds the distance of the record's ratio from BRO / SalesInStudy.
+                CODMEAN = CODMEAN + Math.Abs(R - (BRO / SalesInStudy))
             Next I
-            ' An empty file would otherwise divide by zero.
-            If (LOF(12) / 50) = 0 Then
+            ' No sales would otherwise divide by zero.
+            If SalesInStudy <= 0 Then
                 CODM = 0
                 CODMEAN = 0
             Else
-                CODM = CODM / (LOF(12) / 50)
-                CODMEAN = CODMEAN / (LOF(12) / 50)
+                CODM = CODM / SalesInStudy
+                CODMEAN = CODMEAN / SalesInStudy
             End If
             ' The file at sales_ratio_temp_break_pathfile is deleted and opened again on channel
             ' 12, so that channel starts empty.

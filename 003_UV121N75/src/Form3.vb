@@ -375,7 +375,7 @@ Public Class Form3
                         If Form1.u011_find_nr < b_max_base_rcds Then
                             ProgressBar1.Value = ProgressBar1.Value + 1
                         Else
-                            ProgressBar1.Value = ProgressBar1.Value + b_processed_count
+                            ProgressBar1.Value = Min(ProgressBar1.Maximum, ProgressBar1.Value + b_processed_count)
                         End If
 
                     End If
@@ -498,6 +498,8 @@ Public Class Form3
 
         Catch ex As Exception
             MsgBox("PrintDocument1_PrintPage rtn failed: " & ex.ToString)
+        Finally
+            blackPen.Dispose()
         End Try
     End Sub
 
@@ -538,7 +540,7 @@ Public Class Form3
                     If Form1.u011_find_nr < b_max_base_rcds Then
                         ProgressBar1.Value = ProgressBar1.Value + 1
                     Else
-                        ProgressBar1.Value = ProgressBar1.Value + b_processed_count
+                        ProgressBar1.Value = Min(ProgressBar1.Maximum, ProgressBar1.Value + b_processed_count)
                     End If
 
                 End If
@@ -705,7 +707,7 @@ Public Class Form3
                             ' One character is shown as its character code, right-aligned in the
                             ' field.
                             temp_byte = CByte(Asc(Mid(Form1.rtn.DBuf(Form2.ud_card_type), Form1.nf_pos(Form2.ud_card_type - 1, Form2.ud_item_nr - 1), Form1.nf_size(Form2.ud_card_type - 1, Form2.ud_item_nr - 1))))
-                            line = line & Prep_Size(temp_byte, Form2.ud_data_field_size) & " "
+                            line = line & Prep_Size(CStr(temp_byte), Form2.ud_data_field_size) & " "
 
                     End Select
                 End If

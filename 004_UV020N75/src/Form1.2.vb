@@ -280,6 +280,8 @@ dont_populate:
 
 		Catch ex As Exception
 			MsgBox("Load_Table rtn failed: " & ex.ToString)
+			FileClose(1)
+			data_path = Nothing
 		End Try
 
 	End Sub
@@ -372,6 +374,9 @@ dont_populate:
 
 		Catch ex As Exception
 			MsgBox("error in Process_Factor_Names rtn " & ex.ToString)
+			FileClose(1)
+			FileClose(2)
+			data_path = Nothing
 		End Try
 
 	End Sub
@@ -419,6 +424,7 @@ dont_populate:
 
 		Catch ex As Exception
 			MsgBox("error in Process_Factor_Formats rtn " & ex.ToString)
+			FileClose(1)
 		End Try
 
 	End Sub
@@ -531,6 +537,9 @@ dont_populate:
 
 		Catch ex As Exception
 			MsgBox("error in Process_Level_Names rtn " & ex.ToString)
+			FileClose(1)
+			FileClose(2)
+			data_path = Nothing
 		End Try
 
 	End Sub

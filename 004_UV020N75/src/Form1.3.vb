@@ -230,10 +230,10 @@ Partial Public Class Form1
                 FilePut(1, nc_card_name(nc))
             Next nc
 
-            FileClose(1)
-
         Catch ex As Exception
             MsgBox("Unload_Table rtn failed: " & ex.ToString)
+        Finally
+            FileClose(1)
         End Try
     End Sub
 

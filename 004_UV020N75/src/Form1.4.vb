@@ -13,7 +13,7 @@ Partial Public Class Form1
             Dim count As Integer = 0
             Dim leftMargin As Single = 10
             Dim topMargin As Single = 50
-            Dim myPen As New Pen(Color.Black, 1)
+            Using myPen As New Pen(Color.Black, 1)
             Dim lf_format As String
             Dim lf_type As String
             Do
@@ -215,6 +215,7 @@ print_footer:
                 leftMargin = 10
                 topMargin = 50
             Loop
+            End Using
         Catch myException As System.Exception
             MsgBox("Print_Detail rtn failed: " & myException.ToString)
         End Try

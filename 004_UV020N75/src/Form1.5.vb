@@ -17,7 +17,7 @@ Partial Public Class Form1
             this_x_position = 10
             totpages = 50
 
-            Dim blackPen As New Pen(Color.Black, 1)
+            Using blackPen As New Pen(Color.Black, 1)
             Do
                 e.HasMorePages = False
                 this_y_position = e.MarginBounds.Height / printFont.GetHeight(e.Graphics)
@@ -89,6 +89,7 @@ Partial Public Class Form1
                 this_x_position = 10
                 totpages = 50
             Loop
+            End Using
         Catch ex As Exception
             ' Any failure, including an array index out of range, ends up in this message box and
             ' does not reach the caller.

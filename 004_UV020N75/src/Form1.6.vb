@@ -138,6 +138,10 @@ continue_printing:
 
         Catch ex As Exception
             MsgBox("Print_Categoricals rtn failed: " & ex.ToString)
+        Finally
+            If thin_black_pen IsNot Nothing Then
+                thin_black_pen.Dispose()
+            End If
         End Try
     End Sub
 

@@ -18,7 +18,7 @@ Partial Public Class Form1
         Dim y As Single
         Dim count As Integer
         Dim ymax As Single
-        Dim pen1 As Pen
+        Dim pen1 As Pen = Nothing
         Dim x1 As Single
         Dim x2 As Single
 
@@ -111,6 +111,10 @@ Partial Public Class Form1
 
         Catch ex As Exception
             MsgBox("Print_Formats rtn failed: " & ex.ToString)
+        Finally
+            If pen1 IsNot Nothing Then
+                pen1.Dispose()
+            End If
         End Try
 
     End Sub

@@ -229,7 +229,7 @@ Public Class Form3
 
             ' Trailing empty slots are not written, so the stored count is the highest style
             ' number that has text.
-            While Not found
+            While Not found AndAlso last_found > 0
                 If Form1.nr_format(last_found) = Nothing Then
                     last_found = last_found - 1
                 Else
@@ -294,6 +294,8 @@ Public Class Form3
 
         Catch ex As Exception
             MsgBox("Unload_Formats rtn failed: " & ex.ToString)
+            FileClose(1)
+            Throw
         End Try
 
     End Sub

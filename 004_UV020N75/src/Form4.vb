@@ -270,7 +270,7 @@ Public Class Form4
             ListBox2.EndUpdate()
             Call Populate_List_Box2()
             something_changed_with_cats = True
-            If ListBox2.SelectedIndex > 0 Then
+            If LV4 > 0 Then
                 ListBox2.SelectedIndex = LV4 - 1
             End If
             txt_level_name.Text = Nothing
@@ -566,6 +566,8 @@ Public Class Form4
             Next LL
         Catch ex As Exception
             MsgBox("Unload_Level_Names rtn failed: " & ex.ToString)
+            FileClose(1, 2, 3)
+            Throw
         End Try
     End Sub
 

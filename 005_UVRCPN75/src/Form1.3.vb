@@ -134,7 +134,9 @@ Partial Public Class Form1
             FileClose(2)
 
         Catch ex As Exception
+            FileClose(1, 2)
             MsgBox("error in Process_Factor_Names rtn " & ex.ToString)
+            data_path = Nothing
         End Try
     End Sub
     Public Sub Process_Factor_Formats()
@@ -174,6 +176,7 @@ Partial Public Class Form1
             Loop
             FileClose(1)
         Catch ex As Exception
+            FileClose(1)
             MsgBox("error in Process_Factor_Formats rtn " & ex.ToString)
         End Try
     End Sub
@@ -265,7 +268,9 @@ Partial Public Class Form1
             FileClose(1)
             FileClose(2)
         Catch ex As Exception
+            FileClose(1, 2)
             MsgBox("error in Process_Level_Names rtn " & ex.ToString)
+            data_path = Nothing
         End Try
     End Sub
 
@@ -347,6 +352,7 @@ Partial Public Class Form1
                     MsgBox("Recap Aborted")
                     System.Windows.Forms.Application.Exit()
                     Me.Close()
+                    Exit Sub
                 Else
                     ' The writer is closed here so the collected data can be read back by
                     ' Process_Data_Collection.
@@ -363,6 +369,7 @@ Partial Public Class Form1
                     MsgBox("Recap Aborted")
                     System.Windows.Forms.Application.Exit()
                     Me.Close()
+                    Exit Sub
                 Else
                     sr.Close()       'close and delete file here????  keep for now for spool report later
                     data_collection_opened = False
@@ -384,6 +391,7 @@ Partial Public Class Form1
                     MsgBox("Recap Aborted")
                     System.Windows.Forms.Application.Exit()
                     Me.Close()
+                    Exit Sub
                 End If
                 Label2.Text = "Sorting by Name"
                 ProgressBar1.Value = 1
@@ -396,6 +404,7 @@ Partial Public Class Form1
                     MsgBox("Recap Aborted")
                     System.Windows.Forms.Application.Exit()
                     Me.Close()
+                    Exit Sub
                 End If
                 If processed_quit Then
                     MsgBox("Recap Aborted")

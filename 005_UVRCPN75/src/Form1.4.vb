@@ -17,7 +17,7 @@ Partial Public Class Form1
             Dim line_counter As Integer = 0
             Dim left_margin As Single = 10
             Dim date_line As Single = 50
-            Dim my_pen As Pen = New Pen(Color.Black, 1)
+            Using my_pen As Pen = New Pen(Color.Black, 1)
 
             Dim my_cat As String = Nothing
 
@@ -298,6 +298,12 @@ Primary_Loop:
 
                 End If
 
+                If e.HasMorePages = False Then ' no data left to lay out
+
+                    Exit Do
+
+                End If
+
                 ' Until FromPage is passed, the next page is laid out within this same call rather
                 ' than in a new one.
                 If what_page_am_i_on > PrintDialog1.PrinterSettings.FromPage Then
@@ -314,6 +320,8 @@ Primary_Loop:
                 date_line = 50
 
             Loop
+
+            End Using
 
         Catch ex As Exception
 

@@ -20,6 +20,7 @@ Partial Public Class Form1
         ' ********************************************  SUMMARY REPORT
 
         'temp set x to sett margin for print so much to the left.
+        Dim pen As System.Drawing.Pen = Nothing
         Try
 
             page_line_count = 0
@@ -29,7 +30,7 @@ Partial Public Class Form1
             x = 10
             'relative margin to top of page.
             y = 50
-            Dim pen As New System.Drawing.Pen(Color.Black, 1)
+            pen = New System.Drawing.Pen(Color.Black, 1)
             Dim category_total As String = Nothing
 
 SumDtl:
@@ -261,6 +262,10 @@ SumDtl2:
                 ' relies on.
                 print_page_count += 1
 
+                If e.HasMorePages = False Then
+                    Exit While
+                End If
+
                 ' A FromPage of 0 means no range was chosen, so one page is rendered per call.
                 If PrintDialog1.PrinterSettings.FromPage = 0 Then
                     ' just print all pages
@@ -296,6 +301,8 @@ SumDtl2:
             ' being thrown to the print system.
             MsgBox("Print_Summary rtn failed: " & exc.ToString())
 
+        Finally
+            If pen IsNot Nothing Then pen.Dispose()
         End Try
     End Sub
 

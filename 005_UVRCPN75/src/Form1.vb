@@ -425,6 +425,11 @@ Partial Public Class Form1
                 Exit Sub
             End If
             Load_Table()
+            If data_path = Nothing Then
+                Application.Exit()
+                Close()
+                Exit Sub
+            End If
             Btrieve_Defaults()
         Catch ex As Exception
             MsgBox("Form1_Load rtn failed: " & ex.ToString(), MsgBoxStyle.OkOnly)
@@ -473,6 +478,8 @@ Partial Public Class Form1
             Process_Level_Names()
         Catch ex As Exception
             MsgBox("Load_Table rtn failed: " & ex.ToString(), MsgBoxStyle.OkOnly)
+            FileClose(1)
+            data_path = Nothing
         End Try
     End Sub
 

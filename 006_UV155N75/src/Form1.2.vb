@@ -156,7 +156,10 @@ Partial Public Class Form1
 
             univers_index_in_use_flag = False
             Load_Table()
-            If univers_index_in_use_flag = True Then
+            If data_path = Nothing Then
+                Release_Index_Lock()
+            End If
+            If univers_index_in_use_flag = True Or data_path = Nothing Then
 
                 Application.Exit()
                 Me.Close()
@@ -301,7 +304,23 @@ Partial Public Class Form1
 
         Catch ex As Exception
             MsgBox("Load_Table rtn failed: " & ex.ToString)
+            Me.data_path = Nothing
         End Try
+    End Sub
+
+    ''' <summary>
+    ''' Closes file number 1 and clears the index lock if it is held by this station.
+    ''' </summary>
+    Private Sub Release_Index_Lock()
+        FileClose(1)
+        FileOpen(1, univers_index_pathfile, OpenMode.Binary)
+        FileGet(1, univers_index_index_lock)
+        If univers_index_index_lock = lsn Then
+            Seek(1, 1)
+            univers_index_index_lock = 0
+            FilePut(1, univers_index_index_lock)
+        End If
+        FileClose(1)
     End Sub
     ''' <summary>
     ''' Each 2-byte entry in the NA file, after a 128-byte header, is a 1-based record number into

@@ -23,7 +23,7 @@ Partial Public Class Form1
                 ' from 1900 in the top 7 bits, month split across both bytes, and day in the low 5
                 ' bits. For example, ix1 = 248 and ix2 = 172 give year 1900 + 124 = 2024, month 0
                 ' * 8 + 5 = 5 and day 172 Mod 32 = 12.
-                ix1 = AscW(Mid(univers_index_line(ul), 41, 1))
+                ix1 = Asc(Mid(univers_index_line(ul), 41, 1))
                 ix2 = Asc(Mid(univers_index_line(ul), 42, 1))
                 univers_index_date_yr = 1900 + Int(ix1 / 2)
                 univers_index_date_mo = (ix1 Mod 2) * 8 + Int(ix2 / 32)
@@ -486,8 +486,14 @@ Partial Public Class Form1
                 pressed_enter_in_description_box = False
                 Exit Sub
             End If
-            ' Leaving the box without pressing Enter processes the add as well.
-            Call Process_Add_Table()
+            ' Leaving the box without pressing Enter processes the entry as well.
+            If copy_in_progress = True Then
+                Call Process_Copy_Table()
+            ElseIf rename_in_progress = True Then
+                Call Process_Rename_Table()
+            Else
+                Call Process_Add_Table()
+            End If
         Catch ex As Exception
             MsgBox("txt_add_table_description_Leave rtn failed: " & ex.ToString)
         End Try

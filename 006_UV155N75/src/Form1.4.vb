@@ -20,7 +20,7 @@ Partial Public Class Form1
             Dim line_nr_sf As Integer = 0
             Dim line_position As Single = 10                            'first line position of text
             Dim starting_point As Single = 50
-            Dim selfil_line As Pen = New Pen(Color.Black, 1) '11/22/2015
+            Using selfil_line As Pen = New Pen(Color.Black, 1) '11/22/2015
             Dim processed_ctypes As String
             Dim next_field_format As String
 
@@ -437,9 +437,9 @@ Partial Public Class Form1
                 ' From here to the end of the method HasMorePages stays False, so the print job
                 ' ends after this page whichever exit is taken.
                 e.HasMorePages = False
-                ' The footer rule and text sit at fixed rows 80 and 81, whatever row the body
-                ' reached. With a 12-unit font height the rule is at y = 50 + 80 * 12 = 1010.
-                line_nr_sf = 80
+                ' The footer rule and text sit 3 and 2 rows short of the rows the margins hold,
+                ' whatever row the body reached. With 60.5 rows the rule is on row 58.
+                line_nr_sf = CInt(Math.Ceiling(next_line_pos - 3))
                 '-----------------------------------------------------
                 line_y_position = starting_point + (line_nr_sf * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
@@ -502,6 +502,7 @@ Partial Public Class Form1
 
                 '------------------------------------------------------------------------------------
             Loop Until finished_detail = True
+            End Using
             Exit Sub
         Catch ex As Exception
             ' ex.ToString shows the exception type, message and stack trace. Drawing on this page

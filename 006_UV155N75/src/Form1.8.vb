@@ -128,6 +128,7 @@ Partial Public Class Form1
 
 
         Catch ex As Exception
+            FileClose(1)
             MsgBox("Validate_Using_Cards rtn failed: " & ex.ToString)
         End Try
     End Sub

@@ -74,8 +74,8 @@ Partial Public Class Form2
             Mid(Form1.univers_index_line(ud), 394, 2) = Form1.rtn.Convert_Short_To_2Bytes(ud_sf_access_key)
             ' The Mid statement never changes the record's length. It replaces only as many
             ' characters as the value holds, at most 30.
-            Mid(Form1.univers_index_line(ud), 169, 30) = ud_sf_low_value
-            Mid(Form1.univers_index_line(ud), 199, 30) = ud_sf_high_value
+            Mid(Form1.univers_index_line(ud), 169, 30) = Form1.rtn.Pad_With_Nulls(ud_sf_low_value, 30)
+            Mid(Form1.univers_index_line(ud), 199, 30) = Form1.rtn.Pad_With_Nulls(ud_sf_high_value, 30)
             Mid(Form1.univers_index_line(ud), 414, 2) = Form1.rtn.Convert_Short_To_2Bytes(ud_sf_find_nr)
 
             Mid(Form1.univers_index_line(ud), 396, 1) = Chr(ud_sf_card_type1)

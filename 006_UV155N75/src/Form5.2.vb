@@ -129,6 +129,11 @@ Partial Public Class Form5
             Form2.Update_UD_Items_To_Table()
             Form1.Unload_Table()
         Catch ex As Exception
+            If first_time_gen_write = True Then FileSystem.FileClose(1)
+            ' Ends the selection scan, so that the next Start reads from the first record again.
+            Form1.rtn.Btrieve_Close(Abort, EOFile)
+            ProgressBar1.Visible = False
+            Button_Start.Enabled = True
             MsgBox("Process_Start_Button rtn failed: " + ex.ToString)
         End Try
     End Sub
@@ -161,6 +166,7 @@ Partial Public Class Form5
 
         Catch ex As Exception
             MsgBox("Write_Generate rtn failed: " + ex.ToString)
+            Throw
         End Try
     End Sub
     ''' <summary>

@@ -283,7 +283,13 @@ Partial Public Class Form1
                 Exit Sub
             End If
 
-            Process_Add_Table()
+            If add_in_progress = True Then
+                Call Process_Add_Table()
+            ElseIf copy_in_progress = True Then
+                Call Process_Copy_Table()
+            ElseIf rename_in_progress = True Then
+                Call Process_Rename_Table()
+            End If
 
         Catch ex As Exception
             MsgBox("txt_add_table_description_Leave rtn failed: " & ex.ToString())

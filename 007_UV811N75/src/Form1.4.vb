@@ -282,6 +282,8 @@ multi_pages:
                 FileClose(1)
             End If
 
+        Finally
+            pen.Dispose()
         End Try
 
     End Sub

@@ -3,14 +3,13 @@ Partial Public Class Form1
 
 #Region "Print Summary"
     Public Sub Print_Summary(ByRef sender As Object, ByRef e As Object)
+        Dim Pen1 As New Pen(Color.Black, 1) 'draws 1 pixel wide black line
         Try
             Dim LinesPerPage As Single = 0
             Dim yPos As Single = 0
             Dim Count As Integer = 0
             Dim LeftMargin As Single = 10
             Dim TopMargin As Single = 50
-
-            Dim Pen1 As New Pen(Color.Black, 1) 'draws 1 pixel wide black line
 
             'Print each page of the document
             While (True)
@@ -46,7 +45,7 @@ Partial Public Class Form1
                     '------------------------------------ START LINE 1 HERE --------------------------------------------------------------
                     If univers_index_line(ul) = Nothing Then   'all info has already been printed, so bottom part of loop will not be executed
                     Else
-                        Dim date_byte_1 As Integer = AscW(Mid(univers_index_line(ul), 41, 1))    'get 1st byte
+                        Dim date_byte_1 As Integer = Asc(Mid(univers_index_line(ul), 41, 1))    'get 1st byte
                         Dim date_byte_2 As Integer = Asc(Mid(univers_index_line(ul), 42, 1))    'get 2nd byte
 
                         ' Characters 41 and 42 pack the date: year offset in the top 7 bits of the
@@ -61,7 +60,10 @@ Partial Public Class Form1
 
                         yPos = TopMargin + (Count * printFont.GetHeight(e.Graphics))
 
-                        e.Graphics.DrawString(line, printFont, System.Drawing.Brushes.Black, LeftMargin, yPos, New StringFormat)
+                        what_page_to_print()
+                        If do_i_print_this_page = True Then
+                            e.Graphics.DrawString(line, printFont, System.Drawing.Brushes.Black, LeftMargin, yPos, New StringFormat)
+                        End If
                         Count += 1
                     End If
 
@@ -84,7 +86,7 @@ Partial Public Class Form1
                     e.HasMorePages = False
                 End If
 
-                Count = 80
+                Count = CInt(Math.Ceiling(LinesPerPage - 3))
                 yPos = TopMargin + (Count * printFont.GetHeight(e.Graphics))
 
                 what_page_to_print()
@@ -102,6 +104,8 @@ Partial Public Class Form1
 
                 what_page_am_i_on = what_page_am_i_on + 1
                 print_page_count = print_page_count + 1
+
+                If e.HasMorePages = False Then Exit While
 
                 ' FromPage 0 means no range was chosen, so each event prints one page and
                 ' HasMorePages asks for the next.
@@ -130,6 +134,8 @@ Partial Public Class Form1
 
         Catch ex As Exception
             MsgBox("Print_Summary rtn failed: " & ex.ToString)
+        Finally
+            Pen1.Dispose()
         End Try
     End Sub
 #End Region

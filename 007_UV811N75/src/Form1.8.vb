@@ -179,6 +179,7 @@ Partial Public Class Form1
             End If
 
         Catch ex As Exception
+            FileClose(1)
             MsgBox("Validate_Using_Cards rtn failed: " & ex.ToString)
         End Try
     End Sub

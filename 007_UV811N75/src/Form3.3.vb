@@ -25,10 +25,11 @@ Partial Public Class Form3
                     ' report lines are on disk. Shell waits until that program exits.
                     sw.Close()
 
-                    Dim univ_wrk As String = Form1.rtn.universp_exe _
+                    Dim univ_wrk As String = ControlChars.Quote & my_path & "\" _
+                    & Form1.rtn.universp_exe & ControlChars.Quote _
                     & " /YES /VALGEN=" & ControlChars.Quote _
                     & print_pathfile & ControlChars.Quote
-                    Shell(my_path & "\" & univ_wrk, AppWinStyle.NormalFocus, True)
+                    Shell(univ_wrk, AppWinStyle.NormalFocus, True)
                 End If
                 print_file_open = False
             End If

@@ -908,10 +908,10 @@ Public Class Acc
                         bool = False
                     End If
                 Case 1
-                    If CShort(tmp_tbl_constr_1.value) > CShort(tmp_tbl_constr_2.value) Then
+                    If CLng(tmp_tbl_constr_1.value) > CLng(tmp_tbl_constr_2.value) Then
                         bool = False
                         result = False
-                    ElseIf CShort(tmp_tbl_constr_1.value) < CShort(tmp_tbl_constr_2.value) Then
+                    ElseIf CLng(tmp_tbl_constr_1.value) < CLng(tmp_tbl_constr_2.value) Then
                         bool = False
                     End If
                 Case 2
@@ -1618,7 +1618,7 @@ Public Class Acc
                             If UCase(tbl_name) <> "XFIELD" And UCase(tbl_name) <> "XFILE" And UCase(tbl_name) <> "XINDEX" Then
 
                                 ' Only user tables get a Table_Length entry.
-                                Call Length(tbl_name, tbl_alias_name, tmp_var)
+                                Call Length(tbl_name, tbl_alias_name, Open)
 
                             End If
 
@@ -1869,6 +1869,7 @@ Public Class Acc
                 key_construction_object = Nothing
             End Try
         Else
+            Marshal.FreeHGlobal(pointer)
             Read_record = 10002
         End If
     End Function
@@ -2005,7 +2006,8 @@ Public Class Acc
 
         Try
             ' The key table goes through ht_c, so bare field names get the tbl_name prefix.
-            If Keybuffer_to_memory(tbl_name, key_nr, ht_c(tbl_name, key_buffer), kb, kbl, key) = 0 Then
+            Send_to_form = Keybuffer_to_memory(tbl_name, key_nr, ht_c(tbl_name, key_buffer), kb, kbl, key)
+            If Send_to_form = 0 Then
                 kbl = OL.KB_LEN
                 result = BTRCALL(oc, tbl, recordp, db_len, kb, kbl, key_nr)
 
@@ -2141,9 +2143,9 @@ Public Class Acc
         kbl = OL.KB_LEN
         key_buffer = Marshal.AllocHGlobal(kbl)
         tbl_pos = PB(x)
-        result_code = 0
 
-        If Keybuffer_to_memory(x, key_nr, ht_c(x, low_key_buffer_value), key_buffer, kbl, high_key_temp) = 0 Then
+        result_code = Keybuffer_to_memory(x, key_nr, ht_c(x, low_key_buffer_value), key_buffer, kbl, high_key_temp)
+        If result_code = 0 Then
 
             For i = 0 To high_key_temp.Count - 1
                 key_constructor = high_key_temp(i.ToString)
@@ -2275,6 +2277,9 @@ Public Class Acc
 
             End Try
 
+        Else
+            Marshal.FreeHGlobal(data_buffer)
+            Marshal.FreeHGlobal(key_buffer)
         End If
         Return result_code
     End Function
@@ -2435,7 +2440,8 @@ Public Class Acc
                     kb_length = OL.KB_LEN
                     key_buffer = Marshal.AllocHGlobal(kb_length)
 
-                    If Keybuffer_to_memory(tmp, key_num, ht_c(tmp, key), key_buffer, kb_length, key_construction_object) = 0 Then
+                    Update = Keybuffer_to_memory(tmp, key_num, ht_c(tmp, key), key_buffer, kb_length, key_construction_object)
+                    If Update = 0 Then
                         kb_length = OL.KB_LEN
 
                         db_length = Table_Length(tmp)
@@ -2448,6 +2454,7 @@ Public Class Acc
                             btr_result = BTRCALL(OC.GETEQUAL, CStr(PB(tmp)), data_buffer, db_length, key_buffer, kb_length, key_num)
                             If btr_result = 0 Then
                                 Call Fields(tmp, Table_Length(tmp), data_buffer, data_temp_HT)
+                                data_content.Clear()
 
                                 i = 0
                                 bool = True
@@ -2513,7 +2520,7 @@ Public Class Acc
                                         db_length = db_length + 2
                                         data_buffer = Marshal.AllocHGlobal(db_length)
 
-                                        btr_result = BTRCALL(OC.GETEQUAL, CStr(PB(tmp)), data_buffer, db_length, key_buffer, kb_length, key_number)
+                                        btr_result = BTRCALL(OC.GETEQUAL, CStr(PB(tmp)), data_buffer, db_length, key_buffer, kb_length, key_num)
                                         ' This works as in Read_record: the length prefix sits at
                                         ' the old fixed length, and the next read uses the old
                                         ' length + 2 + prefix + 2 bytes.

@@ -15,7 +15,7 @@ Public Class Import
 
         ' Holds one case-insensitive key per table prefix taken from the headings.
         Dim file_struct_order As New Hashtable(StringComparer.OrdinalIgnoreCase)
-        Dim one_file As StreamReader
+        Dim one_file As StreamReader = Nothing
         Dim whole_line As String
         Dim headings() As String
 
@@ -82,7 +82,7 @@ Public Class Import
 
                             file_names = Split(headings(i), ".")
 
-                            If file_names(0) = fs.Key Then
+                            If String.Equals(file_names(0), CStr(fs.Key), StringComparison.OrdinalIgnoreCase) Then
 
                                 equals_sign = InStr(headings(i), "*")
 
@@ -112,7 +112,7 @@ Public Class Import
                         ' status unchanged.
                         Select Case db.Update(table_caches, field_num, htns)
                             Case 0
-                                status = 0
+                                ' A successful update keeps any earlier status.
                             Case 4
                                 Dim istat As Int16 = db.Insert(htns, field_num)
                                 If istat <> 0 Then
@@ -135,6 +135,10 @@ Public Class Import
         Catch ex As System.Exception
 
             status = 2
+
+        Finally
+
+            If one_file IsNot Nothing Then one_file.Close()
 
         End Try
 

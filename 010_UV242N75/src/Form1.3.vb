@@ -117,6 +117,8 @@ Partial Public Class Form1
 			FileClose(1) 'na file close
 			FileClose(2) 'nf file close
 		Catch ex As Exception
+			FileClose(1) 'na file close
+			FileClose(2) 'nf file close
 			MsgBox("error in Process_Factor_Names rtn " & ex.ToString)
 		End Try
 	End Sub
@@ -166,6 +168,7 @@ Partial Public Class Form1
 			Next j
 			FileClose(1) 'nr file close
 		Catch ex As Exception
+			FileClose(1) 'nr file close
 			MsgBox("error in Process_Factor_Formats rtn " & ex.ToString)
 		End Try
 	End Sub
@@ -279,6 +282,8 @@ Partial Public Class Form1
 			FileClose(1) 'nl file close
 			FileClose(2) 'nv file close
 		Catch ex As Exception
+			FileClose(1) 'nl file close
+			FileClose(2) 'nv file close
 			MsgBox("error in Process_Level_Names rtn " & ex.ToString)
 		End Try
 	End Sub
@@ -467,6 +472,8 @@ Partial Public Class Form1
 				Validate_This_Card(file_pointer_code)
 			End If
 		Catch ex As Exception
+			FileClose(3)
+			FileClose(1)
 			MsgBox("Validate_Using_Cards rtn failed: " & ex.ToString())
 		End Try
 

@@ -39,7 +39,7 @@ Partial Public Class Form1
                 ' Slots 1 to 99 of Form2.ud_data_pre_format are scanned. A slot whose first
                 ' character is Chr(0) is empty and skipped, since Asc(...) = Nothing compares
                 ' against 0.
-                If Form2.ud_data_pre_format(Form2.ud) = Nothing Or Asc(Mid(Form2.ud_data_pre_format(Form2.ud), 1, 1)) = Nothing Then
+                If Form2.ud_data_pre_format(Form2.ud) = Nothing OrElse Asc(Mid(Form2.ud_data_pre_format(Form2.ud), 1, 1)) = Nothing Then
 
                 Else
                     '/
@@ -292,9 +292,9 @@ Partial Public Class Form1
         If Mid(selfil_low_value, 1, 1) = vbNullChar Then
             txt_selfil_low_value.Text = "Low Value"
         Else
-            ' Text is taken up to the first null character, so a set value needs a null inside its
-            ' 30 characters. With none, InStr returns 0, Left gets -1 and throws.
-            txt_selfil_low_value.Text = Microsoft.VisualBasic.Left(selfil_low_value, InStr(selfil_low_value, vbNullChar) - 1)
+            ' Text is taken up to the first null character, or the whole 30 characters when there
+            ' is none.
+            txt_selfil_low_value.Text = Microsoft.VisualBasic.Left(selfil_low_value & vbNullChar, InStr(selfil_low_value & vbNullChar, vbNullChar) - 1)
         End If
         '/
         '/ high value
@@ -305,7 +305,7 @@ Partial Public Class Form1
         If Mid(selfil_high_value, 1, 1) = Chr(255) Then
             txt_selfil_high_value.Text = "High Value"
         Else
-            txt_selfil_high_value.Text = Microsoft.VisualBasic.Left(selfil_high_value, InStr(selfil_high_value, vbNullChar) - 1)
+            txt_selfil_high_value.Text = Microsoft.VisualBasic.Left(selfil_high_value & vbNullChar, InStr(selfil_high_value & vbNullChar, vbNullChar) - 1)
         End If
         '/
         '/ nr of finds

@@ -44,6 +44,7 @@ Partial Public Class Form1
                 If Asc(Mid(Form2.ud_data_pre_format(i), 1, 1)) > 0 And Asc(Mid(Form2.ud_data_pre_format(i), 1, 1)) <> 254 Then 'is field marked to print on this form
                     If Asc(Mid(Form2.ud_data_pre_format(i), 1, 1)) = 9 Then
                         MsgBox("Factors from card 9 are not allowed in Comparable Sales")
+                        Button_Start.Enabled = True
                         Exit Sub
                     Else
                         ' Only the first five selfil_card_type entries are searched, so the array
@@ -55,6 +56,7 @@ Partial Public Class Form1
                         Next
                         If ud_field_pos = False Then
                             MsgBox("SelFil table does not have card type " & Asc(Mid(Form2.ud_data_pre_format(i), 1, 1)))
+                            Button_Start.Enabled = True
                             Exit Sub
                         End If
                     End If
@@ -221,7 +223,7 @@ Partial Public Class Form1
                             If u011_find_nr < b_max_base_rcds Then
                                 ProgressBar1.Value = ProgressBar1.Value + 1
                             Else
-                                ProgressBar1.Value = ProgressBar1.Value + b_processed_count
+                                ProgressBar1.Value = Math.Min(ProgressBar1.Value + b_processed_count, ProgressBar1.Maximum)
                             End If
 
                             My.Application.DoEvents()

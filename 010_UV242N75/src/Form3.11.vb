@@ -471,7 +471,7 @@ Partial Public Class Form3
                 ' "no ratio", so it is never divided by.
                 If ADJ_SALE(comp_cntr) < 0 Then ADJ_SALE(comp_cntr) = 0
                 If S_DIST(comp_cntr) <= MaxDist And _
-                        comp_cntr <= NO_COMP Then
+                        comp_cntr <= NO_COMP And comp_cntr <= 4 Then
 
                     display_string = display_string & RSet(Format(RND100(ADJ_SALE(comp_cntr), 1), "##,###,##0"), 14)
 
@@ -727,8 +727,8 @@ Partial Public Class Form3
             NumRatios = 0
 
             For comp_cntr = 1 To 5
-                ' Only comparables strictly closer than MaxDist are counted here.
-                If (RatioEst(comp_cntr) > 0) And (S_DIST(comp_cntr) < MaxDist) Then
+                ' Only comparables within MaxDist are counted here.
+                If (RatioEst(comp_cntr) > 0) And (S_DIST(comp_cntr) <= MaxDist) Then
                     TotRatioEst = TotRatioEst + RatioEst(comp_cntr)
                     TotRatioEstSq = TotRatioEstSq + RatioEst(comp_cntr) ^ 2.0
                     TotRatioAbt1Sq = TotRatioAbt1Sq + (RatioEst(comp_cntr) - 1) ^ 2.0

@@ -11,6 +11,7 @@ Partial Public Class Form3
     ''' </summary>
     Public Sub printdata1(ByVal sender As Object, ByVal e As Object)
         Dim jh, ij, i As Integer
+        Dim rowFormat As New StringFormat()
 
         Try
 100:
@@ -63,7 +64,7 @@ Partial Public Class Form3
             Call what_page_to_print()
             If do_i_print_this_page = True Then
                 e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                    leftMargin, yPos, New StringFormat())
+                    leftMargin, yPos, rowFormat)
             End If
             count = count + 1
             line = LSet("Factor", 22) + "Value"
@@ -82,7 +83,7 @@ Partial Public Class Form3
             Call what_page_to_print()
             If do_i_print_this_page = True Then
                 e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                    leftMargin, yPos, New StringFormat())
+                    leftMargin, yPos, rowFormat)
             End If
             count = count + 1
 
@@ -109,7 +110,7 @@ Partial Public Class Form3
             Call what_page_to_print()
             If do_i_print_this_page = True Then
                 e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                    leftMargin, yPos, New StringFormat())
+                    leftMargin, yPos, rowFormat)
             End If
             count = count + 1
             ' Print Attribute data
@@ -253,7 +254,7 @@ Partial Public Class Form3
                     Call what_page_to_print()
                     If do_i_print_this_page = True Then
                         e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                            leftMargin, yPos, New StringFormat())
+                            leftMargin, yPos, rowFormat)
                     End If
                     count = count + 1
                 ElseIf Val(C_CARD(ij)) = CInt(254) Then
@@ -265,7 +266,7 @@ Partial Public Class Form3
                     Call what_page_to_print()
                     If do_i_print_this_page = True Then
                         e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                            leftMargin, yPos, New StringFormat())
+                            leftMargin, yPos, rowFormat)
                     End If
                     count = count + 1
                 End If
@@ -291,7 +292,7 @@ Partial Public Class Form3
             Call what_page_to_print()
             If do_i_print_this_page = True Then
                 e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                    leftMargin, yPos, New StringFormat())
+                    leftMargin, yPos, rowFormat)
             End If
             count = count + 1
 
@@ -305,7 +306,7 @@ Partial Public Class Form3
             Call what_page_to_print()
             If do_i_print_this_page = True Then
                 e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                    leftMargin, yPos, New StringFormat())
+                    leftMargin, yPos, rowFormat)
             End If
             count = count + 1
 
@@ -319,7 +320,7 @@ Partial Public Class Form3
             Call what_page_to_print()
             If do_i_print_this_page = True Then
                 e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                    leftMargin, yPos, New StringFormat())
+                    leftMargin, yPos, rowFormat)
             End If
             count = count + 1
 
@@ -343,7 +344,7 @@ Partial Public Class Form3
             Call what_page_to_print()
             If do_i_print_this_page = True Then
                 e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                    leftMargin, yPos, New StringFormat())
+                    leftMargin, yPos, rowFormat)
             End If
             count = count + 1
 
@@ -374,7 +375,7 @@ Partial Public Class Form3
             Call what_page_to_print()
             If do_i_print_this_page = True Then
                 e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                    leftMargin, yPos, New StringFormat())
+                    leftMargin, yPos, rowFormat)
             End If
             count = count + 1
 
@@ -395,7 +396,7 @@ Partial Public Class Form3
                 Call what_page_to_print()
                 If do_i_print_this_page = True Then
                     e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                        leftMargin, yPos, New StringFormat())
+                        leftMargin, yPos, rowFormat)
                 End If
                 count = count + 1
             End If
@@ -406,7 +407,7 @@ Partial Public Class Form3
                 Call what_page_to_print()
                 If do_i_print_this_page = True Then
                     e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                        leftMargin, yPos, New StringFormat())
+                        leftMargin, yPos, rowFormat)
                 End If
                 count = count + 1
             End If
@@ -418,7 +419,7 @@ Partial Public Class Form3
                 Call what_page_to_print()
                 If do_i_print_this_page = True Then
                     e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                        leftMargin, yPos, New StringFormat())
+                        leftMargin, yPos, rowFormat)
                 End If
                 count = count + 1
             End If
@@ -429,7 +430,7 @@ Partial Public Class Form3
             Call what_page_to_print()
             If do_i_print_this_page = True Then
                 e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                    leftMargin, yPos, New StringFormat())
+                    leftMargin, yPos, rowFormat)
             End If
             count = count + 1
 
@@ -451,7 +452,7 @@ Partial Public Class Form3
             Call what_page_to_print()
             If do_i_print_this_page = True Then
                 e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                    leftMargin, yPos, New StringFormat())
+                    leftMargin, yPos, rowFormat)
             End If
             count = count + 1
 108:
@@ -473,7 +474,7 @@ Partial Public Class Form3
             Call what_page_to_print()
             If do_i_print_this_page = True Then
                 e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                    leftMargin, yPos, New StringFormat())
+                    leftMargin, yPos, rowFormat)
             End If
             count = count + 1
 109:
@@ -486,7 +487,7 @@ Partial Public Class Form3
                 Call what_page_to_print()
                 If do_i_print_this_page = True Then
                     e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                        leftMargin, yPos, New StringFormat())
+                        leftMargin, yPos, rowFormat)
                 End If
                 count = count + 1
                 line = "Other Comparables"
@@ -494,7 +495,7 @@ Partial Public Class Form3
                 Call what_page_to_print()
                 If do_i_print_this_page = True Then
                     e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                        leftMargin, yPos, New StringFormat())
+                        leftMargin, yPos, rowFormat)
                 End If
                 count = count + 1
 
@@ -514,7 +515,7 @@ Partial Public Class Form3
                 Call what_page_to_print()
                 If do_i_print_this_page = True Then
                     e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                        leftMargin, yPos, New StringFormat())
+                        leftMargin, yPos, rowFormat)
                 End If
                 count = count + 1
                 'Distance line
@@ -530,7 +531,7 @@ Partial Public Class Form3
                 Call what_page_to_print()
                 If do_i_print_this_page = True Then
                     e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                        leftMargin, yPos, New StringFormat())
+                        leftMargin, yPos, rowFormat)
                 End If
                 count = count + 1
             End If
@@ -552,7 +553,7 @@ Partial Public Class Form3
             Call what_page_to_print()
             If do_i_print_this_page = True Then
                 e.Graphics.DrawString(line, printFont, Brushes.Black, _
-                    leftMargin, yPos, New StringFormat())
+                    leftMargin, yPos, rowFormat)
             End If
             ' Both counters advance once per page laid out, printed or skipped.
             what_page_am_i_on = what_page_am_i_on + 1
@@ -577,6 +578,8 @@ Partial Public Class Form3
             ' Any failure shows the full exception text and ends this page. HasMorePages keeps the
             ' True set at the start, so another page is still requested.
             MsgBox("printdata1 rtn failed: " + ex.ToString)
+        Finally
+            rowFormat.Dispose()
         End Try
 
     End Sub

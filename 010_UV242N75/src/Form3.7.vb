@@ -84,11 +84,13 @@ Partial Public Class Form3
                 Get_Sales_Set_Data()
                 FileClose(15)
                 ' TOT_LEN is set only by loadtype, which must run first. fatal_error_msg is set
-                ' whichever button is pressed.
+                ' only when Ok is not pressed.
                 If existing_sales_set_len <> TOT_LEN Then
                     response = MsgBox("Comparable Format has Changed, Sales Set File must be Generated Again" & Chr(13) & "To override Press Ok, Press Cancel to ABORT.", MsgBoxStyle.OkCancel)
-                    fatal_error_msg = True
-                    Exit Sub
+                    If response <> MsgBoxResult.Ok Then
+                        fatal_error_msg = True
+                        Exit Sub
+                    End If
                 End If
 
             Else
@@ -100,6 +102,7 @@ Partial Public Class Form3
 
 
         Catch ex As Exception
+            FileClose(15)
             MsgBox("opensales rtn failed: " & ex.ToString)
         End Try
 

@@ -209,8 +209,8 @@ Partial Public Class Form3
                             Case 2 '<> But if a month differential, dx in 'mm' field.
                                 If Mid$(FF(k), 1, 2) <> Mid$(S_FAC(k), 1, 2) Then RawDist = Val(SELWGT(k))
                             Case 3
-                                ' CDbl throws on non-numeric text where Val would return 0.
-                                RawDist = Val(SELWGT(k)) * Math.Abs(CDbl(Mid$(FF(k), 1, 2)) - CDbl(Mid$(S_FAC(k), 1, 2)))
+                                ' Val returns 0 for blank or non-numeric text.
+                                RawDist = Val(SELWGT(k)) * Math.Abs(Val(Mid$(FF(k), 1, 2)) - Val(Mid$(S_FAC(k), 1, 2)))
                             Case 4
                             Case 5
                             Case 6
@@ -221,9 +221,9 @@ Partial Public Class Form3
 307:
                         Select Case SelTyp(k)
                             Case 1
-                                RawDist = Val(SELWGT(k)) * Math.Abs(Asc(FF(k)) - Asc(S_FAC(k)))
+                                RawDist = Val(SELWGT(k)) * Math.Abs(Asc(FF(k) & Chr(0)) - Asc(S_FAC(k)))
                             Case 2
-                                If Asc(FF(k)) <> Asc(S_FAC(k)) Then RawDist = Val(SELWGT(k))
+                                If Asc(FF(k) & Chr(0)) <> Asc(S_FAC(k)) Then RawDist = Val(SELWGT(k))
                         End Select
 
                     Case 9 '9 = Boolean

@@ -374,7 +374,7 @@ Partial Public Class Form3
                 ' comp out of AvgAdjSlsStats.
                 ADJ_SALE(J) = PARMV(J, 1) + (PARMV(0, 2) - PARMV(J, 2)) + TOT_ADJ(J)
                 If ADJ_SALE(J) < 0 Then ADJ_SALE(J) = 0
-                If S_DIST(J) <= MaxDist And J <= NO_COMP Then
+                If S_DIST(J) <= MaxDist And J <= NO_COMP And J <= 4 Then
                     display_string &= Strings.RSet(Strings.Format(RND100(ADJ_SALE(J), 1), "##,###,##0"), 14)
                 End If
             Next
@@ -548,7 +548,7 @@ Partial Public Class Form3
                         '
                         Case 1
                             ' Picklist entries are compared by the code of their first character.
-                            ' An empty entry raises an error, and the catch returns 255.
+                            ' An empty entry raises an error, and the catch returns 0.
                             AdjustCalc = Val(ADJUS(I)) * (Asc(S_FAC(I)) - Asc(C_FAC(J, I)))
                             '
                             '      Percent difference in sale price
@@ -574,9 +574,9 @@ Partial Public Class Form3
             '
         Catch ex As Exception
             MsgBox("AdjustCalc rtn failed: " & ex.ToString)
-            ' On failure the result is 255, and dispdata1 adds it into TOT_ADJ the same as a
-            ' computed adjustment.
-            AdjustCalc = 255
+            ' On failure the result is 0, so dispdata1 adds no adjustment for this factor into
+            ' TOT_ADJ.
+            AdjustCalc = 0
         End Try
     End Function
     '
@@ -592,9 +592,9 @@ Partial Public Class Form3
             '
 200:
             For I = 1 To 5
-                ' Only comps with a positive adjusted price and a distance strictly below MaxDist
-                ' enter the statistics. ADJ_SALE must already be filled before this runs.
-                If ADJ_SALE(I) > 0 And S_DIST(I) < MaxDist Then
+                ' Only comps with a positive adjusted price and a distance within MaxDist enter
+                ' the statistics. ADJ_SALE must already be filled before this runs.
+                If ADJ_SALE(I) > 0 And S_DIST(I) <= MaxDist Then
                     TotAdjSale = TotAdjSale + ADJ_SALE(I)
                     TotAdjSaleSq = TotAdjSaleSq + ADJ_SALE(I) ^ 2
                     NumSales = NumSales + 1

@@ -382,12 +382,13 @@ Start_Loop_1:
                 End If
             End If
             ' This is set after any pass that returns normally, even when SelFil gave Abort or
-            ' EOFile and nothing was opened. If an exception is caught, it stays False, so the
-            ' caller's loop calls Execute_Commands again.
+            ' EOFile and nothing was opened. If an exception is caught, it is also set, so the
+            ' caller's loop ends instead of calling Execute_Commands again.
             processed_quit = True
 
         Catch excep As Exception
             MsgBox("Execute_Commands rtn failed: " & excep.ToString)
+            processed_quit = True
         End Try
 
     End Sub

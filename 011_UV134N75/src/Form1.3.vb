@@ -99,10 +99,14 @@ Partial Public Class Form1
             FileClose(1)
 
             Process_Factor_Names()
+            If data_path Is Nothing Then Exit Sub
             Process_Factor_Formats()
+            If data_path Is Nothing Then Exit Sub
             Process_Level_Names()
         Catch ex As Exception
+            FileClose(1)
             MsgBox("Load_Index_Table rtn failed: " & ex.ToString)
+            data_path = Nothing
         End Try
     End Sub
 
@@ -181,6 +185,7 @@ Partial Public Class Form1
             FileClose(1)
             FileClose(2)
         Catch ex As Exception
+            FileClose(1, 2)
             MsgBox("error in Process_Factor_Names rtn " & ex.ToString)
         End Try
     End Sub
@@ -222,6 +227,7 @@ Partial Public Class Form1
 
             FileClose(1)
         Catch ex As Exception
+            FileClose(1)
             MsgBox("error in Process_Factor_Formats rtn " & ex.ToString)
         End Try
     End Sub
@@ -317,6 +323,7 @@ Partial Public Class Form1
             FileClose(1)
             FileClose(2)
         Catch ex As Exception
+            FileClose(1, 2)
             MsgBox("error in Process_Level_Names rtn " & ex.ToString)
         End Try
     End Sub
@@ -431,6 +438,7 @@ Partial Public Class Form1
 
             sr.Close()
         Catch ex As Exception
+            If sr IsNot Nothing Then sr.Close()
             MsgBox("Load_Addition_Data_Table rtn failed: " & ex.ToString)
         End Try
     End Sub

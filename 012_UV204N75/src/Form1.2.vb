@@ -176,6 +176,7 @@ Partial Public Class Form1
 
             FileClose(1)
         Catch ex As Exception
+            FileClose(1)
             MsgBox("Load_Table rtn failed: " + ex.ToString)
         End Try
     End Sub
@@ -198,7 +199,7 @@ Partial Public Class Form1
                     ' Bytes 41 and 42 pack the date: year offset from 1900 in the top 7 bits of a,
                     ' month in the low bit of a plus the top 3 bits of b, day in the low 5 bits of
                     ' b.
-                    a = AscW(Mid(univers_index_line(ul), 41, 1))
+                    a = Asc(Mid(univers_index_line(ul), 41, 1))
 
                     b = Asc(Mid(univers_index_line(ul), 42, 1))
                     ' For a = 200 and b = 100: year 1900 + 100 = 2000, month 0 * 8 + 3 = 3, day

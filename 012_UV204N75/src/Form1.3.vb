@@ -415,6 +415,9 @@ Partial Public Class Form1
                 ' A non-numeric entry makes CInt throw, and the Catch shows the range message and
                 ' clears the box.
                 add_table_nr = CInt(txt_add_table_nr.Text)
+                If add_table_nr < 1 Or add_table_nr > 999 Then
+                    Throw New ArgumentOutOfRangeException("add_table_nr")
+                End If
                 ' Moving focus below raises Leave. This flag stops Leave from parsing the number a
                 ' second time.
                 pressed_enter_in_nr_box = True
@@ -440,6 +443,9 @@ Partial Public Class Form1
                 Exit Sub
             End If
             add_table_nr = CInt(txt_add_table_nr.Text)
+            If add_table_nr < 1 Or add_table_nr > 999 Then
+                Throw New ArgumentOutOfRangeException("add_table_nr")
+            End If
         Catch ex As Exception
             MsgBox("Must be between 1 and 999, inclusive.", MsgBoxStyle.Exclamation, "Invalid Input")
             txt_add_table_nr.Text = Nothing
@@ -486,8 +492,16 @@ Partial Public Class Form1
 
 
 
-            ' Leaving the box without pressing Enter also commits an add.
-            Process_Add_Table()
+            ' Leaving the box without pressing Enter also commits the pending add, copy or rename.
+            If add_in_progress = True Then
+                Process_Add_Table()
+            End If
+            If copy_in_progress = True Then
+                Process_Copy_Table()
+            End If
+            If rename_in_progress = True Then
+                Process_Rename_Table()
+            End If
 
         Catch ex As Exception
             MsgBox("txt_add_table_description_Leave rtn failed: " & ex.ToString, MsgBoxStyle.OkOnly)

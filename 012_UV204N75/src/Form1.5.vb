@@ -12,6 +12,7 @@ Partial Public Class Form1
     ''' also why the lowercase hasmorepages spelling below still works.
     ''' </summary>
     Sub Print_Detail(ByRef sender As Object, ByRef e As Object)
+        Dim myPen As Pen = Nothing
 
         Try
             Dim ht_ud As Single = 0
@@ -19,7 +20,7 @@ Partial Public Class Form1
             Dim line_count As Integer = 0
             Dim xpos_ud As Single = 10
             Dim ypos_ud As Single = 050
-            Dim myPen As Pen = New Pen(Drawing.Color.Black, 1)
+            myPen = New Pen(Drawing.Color.Black, 1)
             Dim field_text As String
             Dim search_text As String
             Dim idx As Integer
@@ -465,6 +466,8 @@ Partial Public Class Form1
         Catch exp As Exception
             ' Any error ends this page with a message, and HasMorePages keeps the value last set.
             MsgBox("Print_Detail rtn failed: " & exp.ToString)
+        Finally
+            If myPen IsNot Nothing Then myPen.Dispose()
 
 
         End Try

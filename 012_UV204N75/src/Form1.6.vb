@@ -114,6 +114,7 @@ Partial Public Class Form1
     ''' next call carries on from where this one stopped.
     ''' </summary>
     Sub Print_Summary(ByRef sender, ByRef e)
+        Dim bobline As System.Drawing.Pen = Nothing
         Try
             Dim vertical_lines As Single
             Dim start_this_page As Single
@@ -121,7 +122,7 @@ Partial Public Class Form1
             Dim xposl As Single
             Dim line_count As Integer
             Dim max_vertical_lines As Single
-            Dim bobline = New System.Drawing.Pen(System.Drawing.Color.Black, 1)
+            bobline = New System.Drawing.Pen(System.Drawing.Color.Black, 1)
             Dim fiscal_start_month As Integer
             Dim this_fiscal_year As Integer
             Dim first_friday_in_this_fiscal_year As Integer
@@ -155,7 +156,7 @@ Partial Public Class Form1
                 Do Until line_count >= max_vertical_lines - 3
                     ' Empty entries take no printed line, but ul still advances past them.
                     If univers_index_line(ul) <> Nothing Then
-                        fiscal_start_month = AscW(Mid(univers_index_line(ul), 41, 1))
+                        fiscal_start_month = Asc(Mid(univers_index_line(ul), 41, 1))
                         first_friday_in_this_fiscal_year = Asc(Mid(univers_index_line(ul), 42, 1))
                         ' Two character codes pack the date. Char 41 holds (year - 1900) * 2 plus
                         ' the top month bit. Char 42 holds the low three month bits * 32 plus the
@@ -166,7 +167,10 @@ Partial Public Class Form1
                         univers_index_date_da = first_friday_in_this_fiscal_year Mod 32
                         line = " " & Format(ul, "000").ToString & "  " & rtn.WipeOut((Mid(univers_index_line(ul), 1, 40))) & " " & Format(univers_index_date_mo, "00") & "/" & Format(univers_index_date_da, "00") & "/" & univers_index_date_yr
                         ypos = start_this_page + (line_count * printFont.GetHeight(e.Graphics))
-                        e.Graphics.DrawString(line, printFont, Brushes.Black, xposl, ypos, New StringFormat)
+                        what_page_to_print()
+                        If do_i_print_this_page = True Then
+                            e.Graphics.DrawString(line, printFont, Brushes.Black, xposl, ypos, New StringFormat)
+                        End If
                         line_count = line_count + 1
                     End If
                     ul = ul + 1
@@ -220,6 +224,10 @@ Partial Public Class Form1
             Loop
         Catch ex As Exception
             MsgBox("Print_Summary rtn failed: " + ex.ToString)
+        Finally
+            If bobline IsNot Nothing Then
+                bobline.Dispose()
+            End If
         End Try
     End Sub
 

@@ -15,6 +15,7 @@ Public Class Form3
     Private bypass_rb_checked As Boolean
     Private temp_byte As Byte
     Private temp_buffer As String
+    Private unload_failed As Boolean
 
     Private Sub Form3_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
@@ -129,7 +130,7 @@ Public Class Form3
             Dim last_element As Integer = 98
             flag = False
             While flag = False
-                If Form2.ud_row_hdr_value(last_element) = Nothing Then
+                If Form2.ud_row_hdr_value(last_element) Is Nothing Then
                     last_element = last_element - 1
                 Else
                     flag = True
@@ -179,8 +180,8 @@ Public Class Form3
 
             If ListBox1.Items.Count > 0 Then
                 ' temp_p is the deleted position, so the entry that moved into it becomes
-                ' selected.
-                ListBox1.SelectedIndex = temp_p
+                ' selected, or the new last entry when the last one was deleted.
+                ListBox1.SelectedIndex = Math.Min(temp_p, ListBox1.Items.Count - 1)
             End If
 
         Catch ex As Exception
@@ -210,7 +211,7 @@ Public Class Form3
             Dim last_element As Integer = 98
             flag = False
             While flag = False
-                If Form2.ud_col_hdr_value(last_element) = Nothing Then
+                If Form2.ud_col_hdr_value(last_element) Is Nothing Then
                     last_element = last_element - 1
                 Else
                     flag = True
@@ -255,7 +256,7 @@ Public Class Form3
             need_to_redo_data = True
 
             If ListBox2.Items.Count > 0 Then
-                ListBox2.SelectedIndex = temp_p
+                ListBox2.SelectedIndex = Math.Min(temp_p, ListBox2.Items.Count - 1)
             End If
 
         Catch ex As Exception
@@ -281,6 +282,7 @@ Public Class Form3
             ' The index file is always rewritten. The cell data goes through Form2.Unload_Table
             ' only when an insert or delete has shifted cells.
             Unload_Table()
+            If unload_failed = True Then Exit Sub
 
             If need_to_redo_data = True Then
                 Form2.Unload_Table()
@@ -452,6 +454,7 @@ Public Class Form3
                     Form2.ud_row_hdr_value(0) = "0"
                 End If
                 temp_p = -1
+                uf = -1
             Else
                 uf = ListBox1.SelectedIndex
 
@@ -460,7 +463,7 @@ Public Class Form3
                 Dim last_element As Integer = 98
                 flag = False
                 While flag = False
-                    If Form2.ud_row_hdr_value(last_element) = Nothing Then
+                    If Form2.ud_row_hdr_value(last_element) Is Nothing Then
                         last_element = last_element - 1
                     Else
                         flag = True
@@ -531,13 +534,14 @@ Public Class Form3
                     Form2.ud_col_hdr_value(0) = "0"
                 End If
                 temp_p = -1
+                uf = -1
             Else
                 uf = ListBox2.SelectedIndex
 
                 Dim last_element As Integer = 98
                 flag = False
                 While flag = False
-                    If Form2.ud_col_hdr_value(last_element) = Nothing Then
+                    If Form2.ud_col_hdr_value(last_element) Is Nothing Then
                         last_element = last_element - 1
                     Else
                         flag = True
@@ -755,6 +759,7 @@ Public Class Form3
             Dim cntr As Integer
             Dim temp_int As Short
             Dim temp_single As Single
+            unload_failed = False
 
             ' This rtn rewrites the univers data file
             Form2.univers_data_file_id = Form1.rtn.m202dat & Format(Form1.ul, "000") & Form1.rtn.z_user
@@ -848,6 +853,8 @@ Public Class Form3
             FileClose(1)
 
         Catch ex As Exception
+            unload_failed = True
+            FileClose(1)
             MsgBox("Unload_Table rtn failed: " & ex.ToString)
         End Try
     End Sub

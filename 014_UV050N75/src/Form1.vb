@@ -336,7 +336,7 @@ Public Class Form1
                     ' Bytes 41-42 hold (year - 1900) * 512 + month * 32 + day, high byte first.
                     ' For example, bytes 246 and 177 give year offset 123, month 0 * 8 + 5 = 5 and
                     ' day 177 Mod 32 = 17.
-                    ascii_date1 = AscW(Mid(selfil_line(sl), 41, 1))
+                    ascii_date1 = Asc(Mid(selfil_line(sl), 41, 1))
                     ascii_date2 = Asc(Mid(selfil_line(sl), 42, 1))
                     selfil_date_yr = 1900 + Int(ascii_date1 / 2)
                     selfil_date_mo = (ascii_date1 Mod 2) * 8 + Int(ascii_date2 / 32)
@@ -452,6 +452,7 @@ Public Class Form1
             If File.Exists(nc_pathfile) Then
             Else
                 MsgBox("NC file " & Chr(13) & Chr(34) & nc_pathfile & Chr(34) & Chr(13) & " doesnt exist.  ABORTING")
+                Release_Selfil_Lock()
                 data_path = Nothing
                 Exit Sub
             End If
@@ -473,9 +474,18 @@ Public Class Form1
             Next i
             FileClose(1)
             Process_Factor_Names()
+            If data_path = Nothing Then Release_Selfil_Lock()
         Catch ex As Exception
+            FileClose(1)
             MsgBox("Load_Table rtn failed: " & ex.ToString)
         End Try
+    End Sub
+
+    Private Sub Release_Selfil_Lock()
+        FileOpen(1, selfil_pathfile, OpenMode.Binary)
+        selfil_index_lock = 0
+        FilePut(1, selfil_index_lock, 1)
+        FileClose(1)
     End Sub
 
     Private Sub ParseCommandLineArgs()
@@ -639,6 +649,7 @@ Public Class Form1
             FileClose(1)
             FileClose(2)
         Catch ex As Exception
+            FileClose(1, 2)
             MsgBox("error in Process_Factor_Names rtn " & ex.ToString)
         End Try
     End Sub

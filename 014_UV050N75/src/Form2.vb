@@ -128,14 +128,14 @@ Partial Public Class Form2
                     'Set corresponding item number here for this cbo_item_nr1 box field itself in the screen after reading the
                     'selected file criteria from disk (database), 
 
-                    If Form1.selfil_srch_card_type(which_one - 1) > 0 And _
+                    If Form1.selfil_srch_card_type(which_one - 1) = Val(Mid(cbo_srch_card_type1.SelectedItem, 1, 1)) And _
                         Form1.selfil_srch_item_nr(which_one - 1) <= Form1.nc_max_card_factors(Val(Mid(cbo_srch_card_type1.SelectedItem, 1, 1)) - 1) And _
                             Form1.selfil_srch_item_nr(which_one - 1) > 0 Then
 
                         ' The stored code is used directly as the 1-based item number: code 3
                         ' selects index 2, the entry "3 ...". The upper bound is taken from the
-                        ' card type now selected in the combo box, not from the stored card type,
-                        ' which only has to be above 0.
+                        ' card type now selected in the combo box, which the stored card type
+                        ' has to match.
                         cbo_srch_item_nr1.SelectedIndex = Form1.selfil_srch_item_nr(which_one - 1) - 1
 
                     End If
@@ -198,7 +198,7 @@ Partial Public Class Form2
                     'Set corresponding item number here for this cbo_item_nr2 box field itself in the screen after reading the
                     'selected file criteria from disk (database), 
 
-                    If Form1.selfil_srch_card_type(which_one - 1) > 0 And _
+                    If Form1.selfil_srch_card_type(which_one - 1) = Val(Mid(cbo_srch_card_type2.SelectedItem, 1, 1)) And _
                         Form1.selfil_srch_item_nr(which_one - 1) <= Form1.nc_max_card_factors(Val(Mid(cbo_srch_card_type2.SelectedItem, 1, 1)) - 1) And _
                             Form1.selfil_srch_item_nr(which_one - 1) > 0 Then
 
@@ -262,7 +262,7 @@ Partial Public Class Form2
                     'Set corresponding item number here for this cbo_item_nr3 box field itself in the screen after reading the
                     'selected file criteria from disk (database), 
 
-                    If Form1.selfil_srch_card_type(which_one - 1) > 0 And _
+                    If Form1.selfil_srch_card_type(which_one - 1) = Val(Mid(cbo_srch_card_type3.SelectedItem, 1, 1)) And _
                         Form1.selfil_srch_item_nr(which_one - 1) <= Form1.nc_max_card_factors(Val(Mid(cbo_srch_card_type3.SelectedItem, 1, 1)) - 1) And _
                             Form1.selfil_srch_item_nr(which_one - 1) > 0 Then
 
@@ -326,7 +326,7 @@ Partial Public Class Form2
                     'Set corresponding item number here for this cbo_item_nr4 box field itself in the screen after reading the
                     'selected file criteria from disk (database), 
 
-                    If Form1.selfil_srch_card_type(which_one - 1) > 0 And _
+                    If Form1.selfil_srch_card_type(which_one - 1) = Val(Mid(cbo_srch_card_type4.SelectedItem, 1, 1)) And _
                         Form1.selfil_srch_item_nr(which_one - 1) <= Form1.nc_max_card_factors(Val(Mid(cbo_srch_card_type4.SelectedItem, 1, 1)) - 1) And _
                             Form1.selfil_srch_item_nr(which_one - 1) > 0 Then
 
@@ -391,7 +391,7 @@ Partial Public Class Form2
                     'Set corresponding item number here for this cbo_item_nr5 box field itself in the screen after reading the
                     'selected file criteria from disk (database), 
 
-                    If Form1.selfil_srch_card_type(which_one - 1) > 0 And _
+                    If Form1.selfil_srch_card_type(which_one - 1) = Val(Mid(cbo_srch_card_type5.SelectedItem, 1, 1)) And _
                         Form1.selfil_srch_item_nr(which_one - 1) <= Form1.nc_max_card_factors(Val(Mid(cbo_srch_card_type5.SelectedItem, 1, 1)) - 1) And _
                             Form1.selfil_srch_item_nr(which_one - 1) > 0 Then
 

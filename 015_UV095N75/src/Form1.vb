@@ -161,7 +161,7 @@ Public Class Form1
           ' The creation date is packed in bytes 41 and 42. The first byte holds year-1900 times 2
           ' plus the high bit of the month; the second holds the low three month bits times 32
           ' plus the day. Bytes 249 and 79 give year 2024, month 8+2 = 10, day 15.
-          date1 = AscW(Mid(selfil_line(sl), 41, 1))
+          date1 = Asc(Mid(selfil_line(sl), 41, 1))
           date2 = Asc(Mid(selfil_line(sl), 42, 1))
           selfil_date_yr = 1900 + (Int(date1 / 2))
           selfil_date_mo = (date1 Mod 2) * 8 + (Int(date2 / 32))
@@ -362,6 +362,7 @@ Public Class Form1
       FileClose(1)
 
     Catch ex As Exception
+      FileClose(1)
       MsgBox("Do_Displays rtn failed: " & ex.ToString)
     End Try
   End Sub
@@ -501,6 +502,7 @@ Public Class Form1
         MsgBox("NC file " & Chr(13) & Chr(34) & nc_pathfile & Chr(34) & Chr(13) _
           & " doesnt exist.  ABORTING")
         data_path = Nothing
+        Release_Lock()
         Exit Sub
       End If
 
@@ -522,10 +524,21 @@ Public Class Form1
       FileClose(1)
 
       Process_Factor_Names()
+      If data_path = Nothing Then
+        Release_Lock()
+      End If
 
     Catch ex As Exception
+      FileClose(1)
       MsgBox("Load_Table rtn failed: " & ex.ToString)
     End Try
+  End Sub
+
+  Private Sub Release_Lock()
+    FileOpen(1, selfil_pathfile, OpenMode.Binary)
+    selfil_index_lock = Nothing
+    FilePut(1, selfil_index_lock, 1)
+    FileClose(1)
   End Sub
 
   ''' <summary>
@@ -609,7 +622,7 @@ Public Class Form1
 
     ' Clears the lock byte back to 0 so other stations can open the file. Seek(1, 1) returns to
     ' the first byte after the FileGet has moved past it.
-    If selfil_pathfile = Nothing Then
+    If selfil_pathfile = Nothing Or cmdline(0) = "/DISP" Then
     Else
       FileOpen(1, selfil_pathfile, OpenMode.Binary)
       FileGet(1, selfil_index_lock)
@@ -947,7 +960,7 @@ Public Class Form1
         If selfil_line(sl) = Nothing Then
         Else
           Dim date1, date2 As Integer
-          date1 = AscW(Mid(selfil_line(sl), 41, 1))
+          date1 = Asc(Mid(selfil_line(sl), 41, 1))
           date2 = Asc(Mid(selfil_line(sl), 42, 1))
           selfil_date_yr = 1900 + (Int(date1 / 2))
           selfil_date_mo = (date1 Mod 2) * 8 + (Int(date2 / 32))
@@ -984,6 +997,8 @@ Public Class Form1
 
     Catch ex As Exception
       MsgBox("PrintDocument1_PrintPage rtn failed: " & ex.ToString)
+    Finally
+      iBrush.Dispose()
     End Try
 
   End Sub
@@ -1012,6 +1027,9 @@ Public Class Form1
         ' CInt throws on empty or non-numeric text, and the Catch below shows the range message
         ' and clears the box.
         add_table_nr = CInt(txt_add_table_nr.Text)
+        If add_table_nr < 1 Or add_table_nr > 999 Then
+          Throw New ArgumentOutOfRangeException("add_table_nr")
+        End If
         ' Moving focus raises Leave on this box; the flag makes Leave skip its own parse of the
         ' number already taken here.
         pressed_enter_in_nr_box = True
@@ -1040,6 +1058,9 @@ Public Class Form1
       End If
 
       add_table_nr = CInt(txt_add_table_nr.Text)
+      If add_table_nr < 1 Or add_table_nr > 999 Then
+        Throw New ArgumentOutOfRangeException("add_table_nr")
+      End If
     Catch ex As Exception
       MsgBox("Must be between 1 and 999, inclusive.", _
         MsgBoxStyle.ApplicationModal Or MsgBoxStyle.Exclamation, "Invalid Input")
@@ -1546,6 +1567,8 @@ Public Class Form1
       e.HasMorePages = False
     Catch ex As Exception
       MsgBox("PrintDocument2_PrintPage rtn failed: " & ex.ToString)
+    Finally
+      iBrush.Dispose()
     End Try
 
   End Sub ' PrintDocument2_PrintPage
@@ -1623,6 +1646,7 @@ Public Class Form1
       FileClose(2)
 
     Catch ex As Exception
+      FileClose(1, 2)
       MsgBox("error in Process_Factor_Names rtn " & ex.ToString)
     End Try
   End Sub 'Process_Factor_Names

@@ -180,13 +180,13 @@ Partial Public Class Form2
             ' it.
             ud_card_type(num_qd_current_field.Value) = Mid(cbo_srch_card_type1.SelectedItem, 1, 1)
             ' The item number is the text before the first space, so "12 Name" stores 12. With no
-            ' space, only the first character is kept. A value above 255 cannot fit in a Byte and
+            ' space, the whole entry is kept. A value above 255 cannot fit in a Byte and
             ' throws.
             Dim p As Integer = InStr(cbo_srch_item_nr1.SelectedItem, " ")
             If p > 0 Then
                 ud_item_nr(num_qd_current_field.Value) = Mid(cbo_srch_item_nr1.SelectedItem, 1, p - 1)
             Else
-                ud_item_nr(num_qd_current_field.Value) = Mid(cbo_srch_item_nr1.SelectedItem, 1, 1)
+                ud_item_nr(num_qd_current_field.Value) = Mid(cbo_srch_item_nr1.SelectedItem, 1)
             End If
 
 

@@ -219,9 +219,9 @@ Partial Public Class Form2
             If blank_test > 0 Then
                 ud_item_nr(num_qd_current_field.Value) = Mid(cbo_srch_item_nr1.SelectedItem, 1, blank_test - 1)
             Else
-                ' Without a space only the first character is taken, so a selection of "12" would
-                ' store 1.
-                ud_item_nr(num_qd_current_field.Value) = Mid(cbo_srch_item_nr1.SelectedItem, 1, 1)
+                ' Without a space the whole selection is taken, so a selection of "12" stores
+                ' 12.
+                ud_item_nr(num_qd_current_field.Value) = Mid(cbo_srch_item_nr1.SelectedItem, 1)
             End If
 
             If num_qd_current_field.Value < 38 Then

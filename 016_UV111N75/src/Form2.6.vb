@@ -259,7 +259,7 @@ Partial Public Class Form2
             End If
             current_card_type = Mid$(cbo_srch_card_type1.SelectedItem.ToString, 1, InStr(cbo_srch_card_type1.SelectedItem.ToString, " ") - 1)
             If (cbo_srch_item_nr1.Items.Count <> 0) Then
-                cbo_srch_item_nr1.SelectedIndex = 1
+                cbo_srch_item_nr1.SelectedIndex = 0
             End If
             Populate_CBO_Srch_Item_Nr(1)
             something_changed = True
@@ -383,6 +383,7 @@ Partial Public Class Form2
             FileClose(1)
 
         Catch ex As Exception
+            FileClose(1)
             MsgBox("Load_Table rtn failed: " & ex.ToString)
         End Try
     End Sub

@@ -12,11 +12,13 @@ Partial Public Class Form2
             End If
             ud = num_qd_current_field.Value
             ' Colors are reset before the unused-field check, so choosing a field with card type 0
-            ' leaves no box highlighted from the previous choice; the range and position controls
-            ' keep the previous field's values.
+            ' leaves no box highlighted from the previous choice; the range boxes show that field's
+            ' stored values and the position controls keep the previous field's values.
             Call Reset_Panel_Textbox_Color()
             'set colors of this one and populate range stuff
             If ud_card_type(ud) = 0 Then
+                txt_range_high.Text = ud_range_high(ud)
+                txt_range_low.Text = ud_range_low(ud)
                 Exit Sub
             End If
             ' Card type and item number are stored 1-based while the combo lists are 0-based, so
@@ -125,7 +127,7 @@ Partial Public Class Form2
             ' Trailing spaces on the stored value are ignored, so leaving the box without a real
             ' edit neither overwrites the value nor flags a change. There is no card type check,
             ' so a field with card type 0 can still get a range.
-            If txt_range_high.Text = RTrim(ud_range_high(ud)) Then
+            If RTrim(txt_range_high.Text) = RTrim(ud_range_high(ud)) Then
                 Exit Sub
             End If
             ud_range_high(ud) = txt_range_high.Text
@@ -142,7 +144,7 @@ Partial Public Class Form2
 
             ' Same rule as the high value: compare against the right-trimmed stored value, and
             ' store and flag only on a real difference.
-            If txt_range_low.Text = RTrim(ud_range_low(ud)) Then
+            If RTrim(txt_range_low.Text) = RTrim(ud_range_low(ud)) Then
                 Exit Sub
             End If
             ud_range_low(ud) = txt_range_low.Text

@@ -303,7 +303,7 @@ Partial Public Class Form3
             ' With the Save button hidden nothing is checked or written, and failed_range_check
             ' stays False, so the caller accepts the entry.
             If Button_Save.Visible = False Then Exit Sub
-            ' A card type of zero counts as False and skips the range check for this field.
+            ' A card type of zero counts as False and skips the range check and the write for this field.
             If Form2.ud_card_type(which_textbox) Then
                 which_card = Form2.ud_card_type(which_textbox)
                 which_item = Form2.ud_item_nr(which_textbox)
@@ -328,7 +328,10 @@ Partial Public Class Form3
                         failed_range_check = True
                     End If
                 End If
+            Else
+                Exit Sub
             End If
+            If failed_range_check = True Then Exit Sub
             ' An empty buffer for this card also skips the write; the range result above still
             ' reaches the caller.
             If Form1.rtn.DBuf(which_card) = Nothing Then Exit Sub 'so that when starting up the GUI doesn't update the records
@@ -368,6 +371,7 @@ Partial Public Class Form3
             End Select
         Catch ex As Exception
             MsgBox("Update_Live_Data rtn failed: " & ex.ToString)
+            failed_range_check = True
         End Try
     End Sub
 End Class

@@ -336,6 +336,7 @@ Partial Public Class Form1
                 ' Non-numeric text makes CInt throw, which lands in the Catch below and clears the
                 ' box.
                 add_table_nr = CInt(txt_add_table_nr.Text)
+                If add_table_nr < 1 Or add_table_nr > 999 Then Throw New ArgumentOutOfRangeException()
                 pressed_enter_in_nr_box = True
                 e.Handled = True
                 txt_add_table_description.Focus()
@@ -355,6 +356,7 @@ Partial Public Class Form1
                 Exit Sub
             End If
             add_table_nr = CInt(txt_add_table_nr.Text)
+            If add_table_nr < 1 Or add_table_nr > 999 Then Throw New ArgumentOutOfRangeException()
 
         Catch ex As Exception
             MsgBox("Must be between 1 and 999, inclusive.", MsgBoxStyle.Exclamation, "Invalid Input")
@@ -383,7 +385,9 @@ Partial Public Class Form1
                 pressed_enter_in_description_box = False
                 Exit Sub
             End If
-            Process_Add_Table()
+            If add_in_progress Then Process_Add_Table()
+            If copy_in_progress Then Process_Copy_Table()
+            If rename_in_progress Then Process_Rename_Table()
 
         Catch ex As Exception
             MsgBox("txt_add_table_description_Leave rtn failed: " & ex.ToString)

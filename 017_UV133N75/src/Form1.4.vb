@@ -14,7 +14,7 @@ Partial Public Class Form1
             Dim x As Integer = 0
             Dim x_pos As Single = 10
             Dim y_pos As Single = 50
-            Dim Pen As New System.Drawing.Pen(Color.Black, 1)
+            Using Pen As New System.Drawing.Pen(Color.Black, 1)
 
             Do
                 e.HasMorePages = False
@@ -89,7 +89,7 @@ Partial Public Class Form1
 
 
                 ' put a line of dashes
-                x = 80
+                x = CInt(Int(total)) - 2
                 depth = y_pos + (x * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
                 If do_i_print_this_page = True Then
@@ -136,8 +136,10 @@ Partial Public Class Form1
 
 
             Loop While finished_detail <> True
+            End Using
 
         Catch ex As Exception
+            e.HasMorePages = False
             MsgBox("Print_Detail rtn failed: " & ex.ToString)
 
         End Try

@@ -39,7 +39,7 @@ Partial Public Class Form1
             leftMargin = 10
             top_margin = 50
             '-----------------------------------------------------------------
-            print_pen = New Pen(Drawing.Color.Black, 1)
+            print_pen = Drawing.Pens.Black
             ' Calculate Lines Per Page based on letter
             'size of paper...
             Do
@@ -192,7 +192,7 @@ Partial Public Class Form1
                 '-----------------------------------------------------------------
                 'making the last line
                 '-----------------------------------------------------------------
-                count = 80
+                count = CInt(Math.Ceiling(linesPerPage)) - 3
                 yPos = top_margin + (count * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
                 If do_i_print_this_page = True Then
@@ -245,7 +245,8 @@ Partial Public Class Form1
             Loop Until finished_calculations = True
         Catch ex As Exception
             ' Any failure while laying out a page, such as a bad index or no selection, ends this
-            ' call with a message box. HasMorePages keeps whatever value it had at that point.
+            ' call with a message box and ends the print job.
+            e.HasMorePages = False
             MsgBox("Print_Calculations rtn failed: " & ex.ToString)
         End Try
     End Sub

@@ -11,13 +11,13 @@ Partial Public Class Form1
     ''' </summary>
     Public Sub Print_Options(ByRef sender As Object, ByRef e As Object)
 
+        Dim G_L_Pen As New Pen(Color.Black, 1)
         Try
             Dim Y As Single = 0.0F
             Dim yb As Single = 0.0F
             Dim vert As Integer = 0
             Dim X As Single = 10.0F
             Dim Xb As Single = 50.0F
-            Dim G_L_Pen As New Pen(Color.Black, 1)
 
             ' Setting this first means a failure partway through still ends the job after this
             ' page.
@@ -86,7 +86,7 @@ Partial Public Class Form1
                     New StringFormat)
             End If
             vert += 2
-            line = LSet("3.  Inches Per Inch", 55) + _
+            line = LSet("3.  Inches Per Page", 55) + _
                                           Form4.ud_opt_ipp.ToString
             yb = Xb + vert * printFont.GetHeight(e.Graphics)
             Call what_page_to_print()
@@ -228,8 +228,8 @@ Partial Public Class Form1
             vert += 1
 
             e.HasMorePages = False
-            ' The footer is pinned at row 80 no matter how many rows came before it.
-            vert = 80
+            ' The footer goes on the last two rows of the computed page capacity.
+            vert = CInt(Int(Y)) - 2
 
             yb = Xb + vert * printFont.GetHeight(e.Graphics)
             Call what_page_to_print()
@@ -274,6 +274,8 @@ Partial Public Class Form1
             ' whatever was drawn up to that point.
             MsgBox("Print_Options rtn failed: " + ex.ToString)
 
+        Finally
+            G_L_Pen.Dispose()
         End Try
 
     End Sub

@@ -87,8 +87,8 @@ Partial Public Class Form1
 
                     If univers_index_line(ul) <> Nothing Then
                         ' An entry needs at least 42 characters. A shorter one gives Mid an empty
-                        ' result, Asc/AscW then throw, and the message box below is shown.
-                        n1_hi = AscW(Mid(univers_index_line(ul), 41, 1))
+                        ' result, Asc then throws, and the message box below is shown.
+                        n1_hi = Asc(Mid(univers_index_line(ul), 41, 1))
                         n1_lo = Asc(Mid(univers_index_line(ul), 42, 1))
                         ' ****************************************************
                         ' mask and convert the high order year
@@ -106,7 +106,10 @@ Partial Public Class Form1
                         ' characters 1–39, ahead of the date bytes at 41–42.
                         line = " " & Format(ul, "000").ToString & "  " & rtn.WipeOut(Mid(univers_index_line(ul), 1, 39)) & "  " & Format(univers_index_date_mo, "00") & "/" & Format(univers_index_date_da, "00") & "/" & CStr(univers_index_date_yr)
                         y_pos = headone_y + printer_line_count * printFont.GetHeight(e.Graphics)
-                        e.Graphics.DrawString(line, printFont, Brushes.Black, printer_line_width, y_pos, New StringFormat())
+                        what_page_to_print()
+                        If do_i_print_this_page Then
+                            e.Graphics.DrawString(line, printFont, Brushes.Black, printer_line_width, y_pos, New StringFormat())
+                        End If
                         printer_line_count = printer_line_count + 1
                     Else
                         'end of file has been reached
@@ -130,8 +133,8 @@ Partial Public Class Form1
                 Else
                     e.HasMorePages = False
                 End If
-                ' The footer goes at row 80 whatever the computed page capacity is.
-                printer_line_count = 80
+                ' The footer goes on the last two rows of the computed page capacity.
+                printer_line_count = CInt(Int(total_lines_this_page)) - 2
 
                 ' Now draw a line under the header
                 y_pos = headone_y + printer_line_count * printFont.GetHeight(e.Graphics)
@@ -172,6 +175,8 @@ Partial Public Class Form1
                     ' ends the job.
                     e.HasMorePages = False
                     Exit Do
+                ElseIf Not e.HasMorePages Then
+                    Exit Do
                 ElseIf what_page_am_i_on > PrintDialog1.PrinterSettings.FromPage Then
                     ' The page at FromPage has been drawn, so return it and let the next call draw
                     ' the following page.
@@ -190,6 +195,10 @@ Partial Public Class Form1
 
         Catch ex As Exception
             MsgBox("Print_Summary rtn failed: " & ex.ToString)
+        Finally
+            If cyan_line_pen IsNot Nothing Then
+                cyan_line_pen.Dispose()
+            End If
         End Try
     End Sub
     ''' <summary>

@@ -109,6 +109,12 @@ Partial Public Class Form1c
                 Me.Close()
                 Exit Sub
             End If
+            If data_path = Nothing Then
+                Unlock_univers_index_Index()
+                Application.Exit()
+                Me.Close()
+                Exit Sub
+            End If
 
 
             Populate_List_Box()
@@ -223,6 +229,7 @@ Partial Public Class Form1c
             Process_Factor_Formats()
         Catch ex As Exception
 
+            FileClose(1)
             MsgBox("Load_Table rtn failed: " & ex.ToString)
 
         End Try
@@ -302,6 +309,8 @@ Partial Public Class Form1c
             FileClose(2)
 
         Catch ex As Exception
+            FileClose(1)
+            FileClose(2)
             MsgBox("error in Process_Factor_Names rtn " & ex.ToString)
         End Try
     End Sub
@@ -340,6 +349,7 @@ Partial Public Class Form1c
             FileClose(1)
 
         Catch ex As Exception
+            FileClose(1)
             MsgBox("error in Process_Factor_Formats rtn " & ex.ToString)
         End Try
     End Sub
@@ -361,7 +371,7 @@ Partial Public Class Form1c
                     ' The date is packed into characters 41 and 42. Year is 1900 plus low\2. Month
                     ' is the low bit of low times 8, plus high\32. Day is high mod 32. Example:
                     ' low 101 and high 70 give year 1950, month 8 + 2 = 10, day 6.
-                    day_low = AscW(Mid(univers_index_line(ul), 41, 1))
+                    day_low = Asc(Mid(univers_index_line(ul), 41, 1))
                     day_high = Asc(Mid(univers_index_line(ul), 42, 1))
                     univers_index_date_yr = (1900 + Int(day_low / 2))
                     univers_index_date_mo = ((day_low Mod 2) * 8) + Int(day_high / 32)

@@ -260,6 +260,7 @@ Partial Public Class Form1c
     Private Sub txt_add_table_nr_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txt_add_table_nr.KeyPress
         Try
             If e.KeyChar = Chr(13) Then
+                If CInt(txt_add_table_nr.Text) < 1 OrElse CInt(txt_add_table_nr.Text) > 999 Then Throw New ArgumentOutOfRangeException()
                 add_table_nr = CInt(txt_add_table_nr.Text)
                 ' Set before Focus() because moving focus fires Leave at once; the flag stops
                 ' Leave from parsing the number again.
@@ -284,6 +285,7 @@ Partial Public Class Form1c
                 pressed_enter_in_nr_box = False
                 Exit Sub
             End If
+            If CInt(txt_add_table_nr.Text) < 1 OrElse CInt(txt_add_table_nr.Text) > 999 Then Throw New ArgumentOutOfRangeException()
             add_table_nr = CInt(txt_add_table_nr.Text)
 
         Catch ex As System.Exception
@@ -322,7 +324,7 @@ Partial Public Class Form1c
                 pressed_enter_in_description_box = False
                 Exit Sub
             End If
-            Process_Add_Table()
+            If add_in_progress = True Then Process_Add_Table()
 
         Catch ex As Exception
             MsgBox("txt_add_table_description_Leave rtn failed: " & ex.ToString())

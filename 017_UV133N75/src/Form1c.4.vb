@@ -8,7 +8,7 @@ Partial Public Class Form1c
             Dim ct As Integer = 0 'track lines
             Dim x, y As Single
             x = 10 : y = 50
-            Dim myPen As System.Drawing.Pen = New System.Drawing.Pen(Drawing.Color.Black, 1) ' Create pen.
+            Using myPen As System.Drawing.Pen = New System.Drawing.Pen(Drawing.Color.Black, 1) ' Create pen.
             Do
                 e.HasMorePages = False
                 ' Lines per page is the margin height over the font line height; with a 1000-unit
@@ -79,7 +79,7 @@ Partial Public Class Form1c
                     e.HasMorePages = True
                 End If
 
-                ct = 80 'position near end of page
+                ct = CInt(Int(pgct)) - 2 'position near end of page
                 cpg = y + (ct * printFont.GetHeight(e.Graphics))
 
                 what_page_to_print()
@@ -123,8 +123,10 @@ Partial Public Class Form1c
                 x = 10 : y = 50
 
             Loop Until finished_detail = True
+            End Using
 
         Catch excep As Exception
+            e.HasMorePages = False
             MsgBox("Print_Detail rtn failed: " + excep.ToString)
         End Try
     End Sub

@@ -21,7 +21,7 @@ Partial Public Class Form1c
             Dim calc_op_card As String
 
             'most common line separator pen
-            Dim lineSeparatorPen = New System.Drawing.Pen(Drawing.Color.Black, 1)
+            Using lineSeparatorPen = New System.Drawing.Pen(Drawing.Color.Black, 1)
 
             Do
                 e.HasMorePages = False
@@ -128,9 +128,8 @@ Partial Public Class Form1c
                     which_to_print = "o"                                'reached logical end.  go back to print menu mode
                 End If
 
-                ' The footer always sits on row 80, whatever the page height; at a 15-unit font
-                ' that is 50 + 80 * 15 = 1250.
-                loop_counter = 80
+                ' The footer goes on the last two rows of the computed page capacity.
+                loop_counter = CInt(Int(loop_counter_max)) - 2
                 yPos = topMargin + (loop_counter * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
                 If do_i_print_this_page Then
@@ -182,10 +181,11 @@ Partial Public Class Form1c
                     End If
                 End If
             Loop While finished_calculations = False
+            End Using
 
         Catch ex As Exception
-            ' Errors are only reported; HasMorePages keeps whatever value it had when the error
-            ' happened.
+            ' Errors are reported and no further pages are requested.
+            e.HasMorePages = False
             MsgBox("Print_Calculations rtn failed: " & ex.ToString)
         End Try
     End Sub

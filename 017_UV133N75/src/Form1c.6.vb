@@ -20,7 +20,7 @@ Partial Public Class Form1c
 		Dim line_count As Integer
 		Dim mar_left As Single
 		Dim Top_Margin As Single
-		Dim p As Pen
+		Dim p As Pen = Nothing
 		
 		Try
 			
@@ -83,7 +83,7 @@ Partial Public Class Form1c
 			End If
 			line_count = line_count + 2
 			
-			line = LSet("3.  Inches Per Inch", 55) & Form4.ud_opt_ipp.ToString
+			line = LSet("3.  Inches Per Page", 55) & Form4.ud_opt_ipp.ToString
 			
 			y_loc = x_height + (line_count * printFont.GetHeight(e.Graphics))
 			
@@ -213,7 +213,7 @@ Partial Public Class Form1c
 			line_count = line_count + 1
 			
 			e.HasMorePages = False
-			line_count = 80
+			line_count = CInt(Int(y_loc_margin)) - 2
 			
 			y_loc = x_height + (line_count * printFont.GetHeight(e.Graphics))
 			
@@ -251,6 +251,8 @@ Partial Public Class Form1c
 			' The error is only shown, not rethrown, so printing goes on with whatever was drawn
 			' before the failure.
 			MsgBox("Print_Options rtn failed: " & ex.ToString)
+		Finally
+			If p IsNot Nothing Then p.Dispose()
 		End Try
 		
 	End Sub

@@ -69,7 +69,7 @@ Partial Public Class Form1c
                         ' Characters 41 and 42 hold a packed date. For example, codes 248 and 101
                         ' give year 1900+124=2024, month 0*8+3=3 and day 101 mod 32=5, printed as
                         ' 03/05/2024.
-                        prefix_code = AscW(Mid(univers_index_line(ul), 41, 1))
+                        prefix_code = Asc(Mid(univers_index_line(ul), 41, 1))
                         suffix_code = Asc(Mid(univers_index_line(ul), 42, 1))
                         univers_index_date_yr = 1900 + Int(prefix_code / 2)
                         univers_index_date_mo = (prefix_code Mod 2) * 8 + Int(suffix_code / 32)
@@ -104,8 +104,8 @@ Partial Public Class Form1c
                     e.HasMorePages = False
                 End If
 
-                ''-----purposely set the page_line_count to 80
-                page_line_count = 80
+                ''-----put the footer on the last two lines of the page
+                page_line_count = CInt(Int(page_total_lines)) - 2
 
                 ''----print the bottom of page end of line as the last line on the page
                 page_y_pos = page_print_length + (page_line_count * printFont.GetHeight(e.Graphics))
@@ -124,6 +124,10 @@ Partial Public Class Form1c
 
                 what_page_am_i_on = what_page_am_i_on + 1
                 print_page_count = print_page_count + 1
+
+                If e.HasMorePages = False Then
+                    GoTo get_out
+                End If
 
                 ' FromPage 0 means no page range was chosen, so the next page is left to
                 ' HasMorePages.
@@ -158,6 +162,8 @@ get_out:
 dont_print_any_more:
         Catch ex As Exception
             MsgBox("Print_Summary rtn failed: " + ex.ToString)
+        Finally
+            If buffer IsNot Nothing Then buffer.Dispose()
         End Try
     End Sub
     ''' <summary>

@@ -45,9 +45,9 @@ IF KS - INVF2 - 1 <> 0 Then BRATIO = Math.Sqrt((F2OBS - ((KS - INVF2) * (ARATIO^
 ' valid-cases row.
 IF VF12 - INV12 <> 0 Then DELT = TPDIF / (VF12 - INV12)
 IF VF12 - INV12 - 1 <> 0 Then SDEL = Math.Sqrt((SDPD - ((VF12 - INV12) * (DELT^2))) / ((VF12 - INV12) - 1))
-' The t-value is Sqrt(n-1)*mean/SD. With the numbers above, Sqrt(1)*3/1.41 = 2.12. It stays 0 when
+' The t-value is Sqrt(n)*mean/SD. With the numbers above, Sqrt(2)*3/1.41 = 3.00. It stays 0 when
 ' SVA is 0, and n-1 is the degrees of freedom printed last.
-If SVA <> 0 Then TVAL = Math.Sqrt(VF12 - 1) * AVAL / (SVA)
+If SVA <> 0 Then TVAL = Math.Sqrt(VF12) * AVAL / (SVA)
 
 End If
 

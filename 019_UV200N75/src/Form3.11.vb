@@ -286,14 +286,14 @@ Partial Public Class Form3
                     ' Found indexes are 0-based, so a valid index is at most count - 1. This also
                     ' rejects the index 98 that a nearest or floor search returns when every
                     ' header is below the key.
-                    If uit_found_row > (uit_row_count(uit) - 1) Then
-                        'Above table range exceeds row count.  Stop processing.
+                    If uit_found_row < 0 OrElse uit_found_row > (uit_row_count(uit) - 1) Then
+                        'Row index below zero or exceeds row count.  Stop processing.
                         found_table_lookup_error = True
                         Exit Sub
                     End If
                 Else
-                    If uit_found_col > (uit_col_count(uit) - 1) Then
-                        'Above table range exceeds col count.  Stop processing.
+                    If uit_found_col < 0 OrElse uit_found_col > (uit_col_count(uit) - 1) Then
+                        'Col index below zero or exceeds col count.  Stop processing.
                         found_table_lookup_error = True
                         Exit Sub
                     End If
@@ -453,7 +453,7 @@ Partial Public Class Form3
                         If uit_row_processing Then
                             temp_diff1 = uit_row_hdr_value(uit, i) - temp_arg_value
                             temp_diff2 = temp_arg_value - temp_le_value
-                            If temp_diff1 > temp_diff2 Then
+                            If i > 0 AndAlso temp_diff1 > temp_diff2 Then
                                 uit_found_row = i - 1
                             Else
                                 uit_found_row = i
@@ -461,7 +461,7 @@ Partial Public Class Form3
                         Else
                             temp_diff1 = uit_col_hdr_value(uit, i) - temp_arg_value
                             temp_diff2 = temp_arg_value - temp_le_value
-                            If temp_diff1 > temp_diff2 Then
+                            If i > 0 AndAlso temp_diff1 > temp_diff2 Then
                                 uit_found_col = i - 1
                             Else
                                 uit_found_col = i

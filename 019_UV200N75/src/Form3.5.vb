@@ -187,7 +187,7 @@ Partial Public Class Form3
                         arg_ind(current_arg) = temp
                         arg_value(current_arg) = CShort(Val(Mid(temp_value, 2, 4)))
                         Select Case temp
-                            Case 1 To 9   'field nr on card index args
+                            Case "1" To "9"   'field nr on card index args
                                 Get_Card_Item_Data(arg_ind(current_arg), arg_value(current_arg), current_arg)
                             Case "a"
                             Case "@"  '@ format =   @012   @ value last 3 digits of item name

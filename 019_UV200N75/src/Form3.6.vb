@@ -209,7 +209,7 @@ Partial Public Class Form3
                 If Form1.u011_find_nr < b_max_base_rcds Then
                     ProgressBar1.Value = ProgressBar1.Value + 1
                 Else
-                    ProgressBar1.Value = ProgressBar1.Value + b_processed_count
+                    ProgressBar1.Value = Math.Min(ProgressBar1.Value + b_processed_count, ProgressBar1.Maximum)
                 End If
             End If
 

@@ -56,8 +56,15 @@ Partial Public Class Form3
                 Temp2 = Form1.nf_cat_levels(arg_ind(which_arg) - 1, arg_value(which_arg) - 1)
             End If
 
+            If arg_resolved_value(which_arg) < 0 Or arg_resolved_value(which_arg) >= Temp2 Then
+                disp_error_msg_txt = "Level Value outside Item's Level Count"
+                disp_error_msg_variable = arg_resolved_value(which_arg)
+                Display_Error_Msg()
+                Exit Sub
+            End If
+
             ' The item's level segment (1-based) selects the row, and argument 2's resolved value
-            ' selects the level. An index out of range throws and lands in the catch.
+            ' (0-based, below the item's level count) selects the level.
             update_arg_value = Form1.nl_value(Temp1 - 1, arg_resolved_value(which_arg))
 
             ' Update_Storage_Value writes back through which_arg, so it must point at argument 1
@@ -133,10 +140,9 @@ Partial Public Class Form3
             '030130  SET UP A FORMAT TO USE
             Dim nr_formatstring As String
             Dim formatlength As Integer
-            ' The chosen format string also serves as the field width, so it must convert with
-            ' CInt. Otherwise CInt throws and nothing is appended.
+            ' The length of the chosen format string serves as the field width.
             nr_formatstring = Form1.nr_format(CInt(Val(temp_arg3)))               'RETURNS 1-255
-            formatlength = CInt(nr_formatstring)
+            formatlength = Len(nr_formatstring)
 
             ' RSet pads on the left and keeps only the leftmost characters of a longer value, so
             ' the field is always exactly formatlength wide.
@@ -164,7 +170,7 @@ Partial Public Class Form3
                 Select Case arg_ind(1)
                     Case "C"
                         display_length = Form1.nf_size(Mid(arg_resolved_addr(1), 1, 1) - 1, Val(Mid(arg_resolved_addr(1), 2) - 1))
-                    Case 1, 2, 3, 4, 5, 6, 7, 8, 9
+                    Case "1", "2", "3", "4", "5", "6", "7", "8", "9"
                         display_length = Form1.nf_size(arg_ind(1) - 1, arg_value(1) - 1)
                     Case Else
                         display_length = Len(temp_arg1)
@@ -197,7 +203,7 @@ Partial Public Class Form3
                 Select Case arg_ind(1)
                     Case "C"
                         display_length = Form1.nf_size(Mid(arg_resolved_addr(1), 1, 1) - 1, Val(Mid(arg_resolved_addr(1), 2) - 1))
-                    Case 1, 2, 3, 4, 5, 6, 7, 8, 9
+                    Case "1", "2", "3", "4", "5", "6", "7", "8", "9"
                         display_length = Form1.nf_size(arg_ind(1) - 1, arg_value(1) - 1)
                     Case Else
                         display_length = Len(temp_arg1)

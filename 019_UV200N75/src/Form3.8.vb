@@ -68,10 +68,13 @@ Partial Public Class Form3
 						Case "L"
 						Case "l"
 						Case "P", "p"
-							'form feed
-							print_buffer = print_buffer & Chr(12)
+							'form feed for each page given by the two digits after >P
+							temp_integer = Val(Mid(temp_arg4, i + 2, 2))
+							For j = 1 To temp_integer
+								print_buffer = print_buffer & Chr(12)
+							Next 
 							Cmd_Print_Output()
-							i = i + 2
+							i = i + 3
 							last_print_pos = 0
 						Case "S", "s"
 							'UPGRADE_WARNING: Couldn't resolve default property of object temp_arg4. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
@@ -95,6 +98,7 @@ Partial Public Class Form3
 							' are added so the next character lands in column 20. A zero or
 							' negative count adds no spaces.
 							num_spaces = temp_integer - last_print_pos - 1
+							If num_spaces < 0 Then num_spaces = 0
 							For j = 1 To num_spaces
 								print_buffer = print_buffer & " "
 							Next 
@@ -105,7 +109,7 @@ Partial Public Class Form3
 						' ">>" adds a single literal ">".
 						Case ">"
 							print_buffer = print_buffer & ">"
-							i = i + 2
+							i = i + 1
 							last_print_pos = last_print_pos + 1
 						Case Else
 							disp_error_msg_txt = "Undefined format command"
@@ -209,7 +213,7 @@ Partial Public Class Form3
 					'no more ampersands: add trailing text to print buffer
 					'UPGRADE_WARNING: Couldn't resolve default property of object temp_arg4. Click for more: 'ms-help://MS.VSCC.v90/dv_commoner/local/redirect.htm?keyword="6A50421D-15FE-4896-8A1B-2EC21E9037B2"'
 					print_buffer = print_buffer & Mid(temp_arg4, i)
-					last_print_pos = last_print_pos + (buf_len - i)
+					last_print_pos = last_print_pos + (buf_len - i + 1)
 					i = buf_len
 				End If
 			Next i
@@ -397,7 +401,7 @@ Partial Public Class Form3
 			Else
 				' A negative count keeps decimal places. For example, 3.14159 with -2 gives
 				' 314.159 + 0.5, which is cut to 314 and restored to 3.14.
-				temp_arg1 = Str(Val(temp_arg1) * (10 ^ (-temp_arg2)) + 0.5)
+				temp_arg1 = Str(Val(temp_arg1) * (10 ^ (-temp_arg2)) + 0.5 * Sign(Val(temp_arg1)))
 			End If
 			' Strip fractional part of number
 			temp_arg1 = Strings.Left(temp_arg1, InStr(temp_arg1 + ".", ".") - 1)

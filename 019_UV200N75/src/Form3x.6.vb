@@ -26,7 +26,7 @@ Partial Public Class Form3x
                         'Note that field size offsets are 0 based.  Otherwise, offset = actual
                         'col no in addressed fld - 1.
                         temp_integer = Form1.nf_size(CDbl(Mid(arg_resolved_addr(1), 1, 1)) - 1, Val(CDbl(Mid(arg_resolved_addr(1), 2)) - 1))
-                    Case 1, 2, 3, 4, 5, 6, 7, 8, 9
+                    Case "1", "2", "3", "4", "5", "6", "7", "8", "9"
                         'Local nf - field size contained in translation table at addr 
                         temp_integer = Form1.nf_size(arg_ind(1) - 1, arg_value(1) - 1)
                     Case Else
@@ -66,7 +66,7 @@ Partial Public Class Form3x
                         'Note that field size offsets are 0 based.  Otherwise, offset = actual
                         'col no in addressed fld - 1.
                         temp_integer = Form1.nf_size(CDbl(Mid(arg_resolved_addr(1), 1, 1)) - 1, Val(CDbl(Mid(arg_resolved_addr(1), 2)) - 1))
-                    Case 1, 2, 3, 4, 5, 6, 7, 8, 9
+                    Case "1", "2", "3", "4", "5", "6", "7", "8", "9"
                         'Local nf - field size contained in translation table at addr 
                         temp_integer = Form1.nf_size(arg_ind(1) - 1, arg_value(1) - 1)
                     Case Else
@@ -125,9 +125,9 @@ Partial Public Class Form3x
             For temp_arg3_pos = 1 To temp_arg3_len
 
                 ' Each branch moves temp_arg3_pos on by itself, and Next then adds one more. So >A
-                ' and >T use five characters (the code plus three digits) and >S uses four (plus
-                ' two digits). >L, >P and >> use three, which means the one character after them
-                ' is dropped. Setting temp_arg3_pos to temp_arg3_len ends the scan.
+                ' and >T use five characters (the code plus three digits), and >S and >P use four
+                ' (plus two digits). >L and >> use two. Setting temp_arg3_pos to temp_arg3_len
+                ' ends the scan.
                 Select Case Mid(temp_arg4, temp_arg3_pos, 1)
                     'look for > code
                     Case ">" 'command prefix
@@ -156,16 +156,19 @@ Partial Public Class Form3x
                             Case "L"
                                 'send print buffer contents to print file
                                 Cmd_Print_Output()
-                                temp_arg3_pos = temp_arg3_pos + 2
+                                temp_arg3_pos = temp_arg3_pos + 1
                                 last_print_pos = 0
                             Case "l"
                                 'no lines required
                             Case "P", "p"
-                                ' A page skip adds one form feed whatever digits follow >P, then
-                                ' writes the buffer.
-                                print_buffer = print_buffer & Chr(12) 'form feed
+                                ' A page skip adds one form feed for each page given by the two
+                                ' digits after >P, then writes the buffer.
+                                temp_integer = Val(Mid(temp_arg4, temp_arg3_pos + 2, 2))
+                                For i = 1 To temp_integer
+                                    print_buffer = print_buffer & Chr(12) 'form feed
+                                Next
                                 Cmd_Print_Output()
-                                temp_arg3_pos = temp_arg3_pos + 2
+                                temp_arg3_pos = temp_arg3_pos + 3
                                 last_print_pos = 0
                             Case "S", "s"
                                 ' Two digits give the number of line ends, 0 to 99. A value of 0
@@ -199,6 +202,7 @@ Partial Public Class Form3x
                                 ' last_print_pos 2 with >T005, two spaces are added and
                                 ' last_print_pos becomes 4.
                                 temp_len = temp_integer - last_print_pos - 1
+                                If temp_len < 0 Then temp_len = 0
                                 For i = 1 To temp_len
                                     print_buffer = print_buffer & " "
                                 Next
@@ -211,7 +215,7 @@ Partial Public Class Form3x
                                 'NA
                             Case ">" 'print literal > char
                                 print_buffer = print_buffer & ">"
-                                temp_arg3_pos = temp_arg3_pos + 2
+                                temp_arg3_pos = temp_arg3_pos + 1
                                 last_print_pos = last_print_pos + 1
                             Case Else
                                 disp_error_msg_txt = "Undefined format command"
@@ -339,7 +343,7 @@ Partial Public Class Form3x
 
                         Else 'no variable found - print all text
                             print_buffer = print_buffer & Mid(temp_arg4, temp_arg3_pos)
-                            last_print_pos = last_print_pos + (temp_arg3_len - temp_arg3_pos)
+                            last_print_pos = last_print_pos + (temp_arg3_len - temp_arg3_pos + 1)
                             temp_arg3_pos = temp_arg3_len 'end of this temp_ar3 processing
                         End If
                 End Select

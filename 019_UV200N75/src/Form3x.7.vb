@@ -363,7 +363,7 @@ Partial Public Class Form3x
                         univers_data_variable_storage(udv) = CSng(0)
                     Case 4
                         univers_data_variable_storage(udv) = CDbl(0)
-                    Case 6
+                    Case 7
                         univers_data_variable_storage(udv) = CByte(0)
                     Case 9
                         univers_data_variable_storage(udv) = CInt(0)
@@ -462,6 +462,12 @@ Partial Public Class Form3x
             Else
                 seg_nr = Form1.nf_level_seg(arg_ind(which_arg) - 1, arg_value(which_arg) - 1)
                 nf_cat_levels = Form1.nf_cat_levels(arg_ind(which_arg) - 1, arg_value(which_arg) - 1)
+            End If
+            If arg_resolved_value(which_arg) < 0 Or arg_resolved_value(which_arg) >= nf_cat_levels Then
+                disp_error_msg_txt = "Level Value outside Item's Level Count"
+                disp_error_msg_variable = arg_resolved_value(which_arg)
+                Call Display_Error_Msg()
+                Exit Sub
             End If
             ' The segment number is 1-based, but the resolved level value indexes nl_name
             ' unchanged.

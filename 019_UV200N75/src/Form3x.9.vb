@@ -316,12 +316,12 @@ Partial Public Class Form3x
                 If intc1 = 1 Then
                     ' Found indexes are 0-based, so the last valid row is the row count minus 1. A
                     ' table with 0 rows rejects every row.
-                    If uit_found_row > CInt(uit_row_count(uit) - 1) Then
+                    If uit_found_row < 0 Or uit_found_row > CInt(uit_row_count(uit) - 1) Then
                         found_table_lookup_error = True
                         Exit Sub
                     End If
                 Else
-                    If uit_found_col > CInt(uit_col_count(uit) - 1) Then
+                    If uit_found_col < 0 Or uit_found_col > CInt(uit_col_count(uit) - 1) Then
                         found_table_lookup_error = True
                         Exit Sub
                     End If
@@ -478,7 +478,7 @@ Partial Public Class Form3x
                             ' and a tie goes to the higher header, row 2.
                             upper_diff = uit_row_hdr_value(uit, intc0) - comparison_value
                             lower_diff = comparison_value - lower_bound_value
-                            If upper_diff > lower_diff Then
+                            If intc0 > 0 AndAlso upper_diff > lower_diff Then
                                 uit_found_row = intc0 - 1
                             Else
                                 uit_found_row = intc0
@@ -487,7 +487,7 @@ Partial Public Class Form3x
                         Else
                             upper_diff = uit_col_hdr_value(uit, intc0) - comparison_value
                             lower_diff = comparison_value - lower_bound_value
-                            If upper_diff > lower_diff Then
+                            If intc0 > 0 AndAlso upper_diff > lower_diff Then
                                 uit_found_col = intc0 - 1
                             Else
                                 uit_found_col = intc0

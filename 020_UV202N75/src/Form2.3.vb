@@ -513,6 +513,10 @@ TryIt:
 
 
         Catch ex As Exception
+            If export_file_opened = True Then
+                FileClose(2)
+                export_file_opened = False
+            End If
             MsgBox("Process_Export_Value_Table rtn failed: " & ex.ToString)
         End Try
     End Sub

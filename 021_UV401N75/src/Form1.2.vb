@@ -183,6 +183,7 @@ Partial Public Class Form1
 				If what_page_am_i_on <= PrintDialog1.PrinterSettings.FromPage Then
 					begin_here = 0
 					begin_here_2 = 0
+					finished_detail = False
 					line_nr = 0
 					next_print_begin = 10
 					height_of_line = 50
@@ -194,6 +195,8 @@ Partial Public Class Form1
 		Catch Errorstr As System.Exception
 			' Any failure while drawing is shown to the user, not passed to the print caller.
 			MsgBox("Print_Detail rtn failed: " & Errorstr.ToString)
+		Finally
+			one_pen.Dispose()
 		End Try
 	End Sub
 End Class

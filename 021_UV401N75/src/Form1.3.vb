@@ -6,6 +6,7 @@ Partial Public Class Form1
 
     Public Sub Print_Summary(ByRef sender As Object, ByRef e As Object)
         'START PROCEDURE TO CREATE A CROSS-TAB SUMMARY ON THE PAGE
+        Dim myPen As Pen = Nothing
         Try
             Dim NumberOfLinesToPrint As Single = 0.0
             Dim CurrentLine As Single = 0.0
@@ -13,7 +14,7 @@ Partial Public Class Form1
             Dim left_margin As Single = 10.0
             Dim right_margin As Single = 50.0
 
-            Dim myPen As New Pen(Drawing.Color.Black, 1)
+            myPen = New Pen(Drawing.Color.Black, 1)
 
             'NEW PAGE PROCEDURE
 SUMMARY_NEW_PAGE:
@@ -56,7 +57,8 @@ SUMMARY_NEW_PAGE:
                     ' TAKES 30 CHARACTERS STARTING AT POSITION 395 OF THE ENTRY.
                     line = " " & (Format(ul, "000").ToString) & "  " & rtn.WipeOut(Mid(univers_index_line(ul), 395, 30)) & "  "
                     CurrentLine = right_margin + (current_line * printFont.GetHeight(e.Graphics))
-                    e.Graphics.DrawString(line, printFont, System.Drawing.Brushes.Black, left_margin, CurrentLine, New StringFormat)
+                    what_page_to_print()
+                    If do_i_print_this_page = True Then e.Graphics.DrawString(line, printFont, System.Drawing.Brushes.Black, left_margin, CurrentLine, New StringFormat)
 
                     'WE JUST PRINTED THE DETAIL LINE: PREPARE TO PRINT THE NEXT LINE
                     current_line = current_line + 1
@@ -128,6 +130,8 @@ SUMMARY_NEW_PAGE:
             Exit Sub
         Catch ex As Exception
             MsgBox("Print_Summary rtn failed: " & ex.ToString)
+        Finally
+            If myPen IsNot Nothing Then myPen.Dispose()
         End Try
     End Sub
 

@@ -88,6 +88,7 @@ Partial Public Class Form1
             selfil_line(0) = Space(305)
             i = 0
             ' This reads at most selfil_max_tables + 1 records, stopping early at end of file.
+            Try
             While Not (EOF(1) Or i > selfil_max_tables)
                 FileGet(1, selfil_lock)
                 selfil_nr = Space(3)
@@ -101,7 +102,9 @@ Partial Public Class Form1
                 selfil_line(sl) = bypass_buffer
                 i = i + 1
             End While
+            Finally
             FileClose(1)
+            End Try
 
             '  now check for validation for cards
             sl = u011_current_selfil

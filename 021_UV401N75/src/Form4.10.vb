@@ -54,7 +54,7 @@ Partial Public Class Form4
 
             If CrdNum(3) <> 0 Then
                 line = line + Space(17) + "AGGREGATE STATISTICS INCLUDED for Third Factor:"
-                line = line + "     Card: " + Str(CtPos(3)) + "     Item: " + Str(ItmNum(3))
+                line = line + "     Card: " + Str(CrdNum(3)) + "     Item: " + Str(ItmNum(3))
                 line = line + Space(96 - Len(line)) + "Name:  " + ItmNam(3)
                 yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
@@ -94,9 +94,9 @@ Partial Public Class Form4
             ' Break columns start at column 34 and are 16 wide, with L = 1 at column 34 and L = 2
             ' at column 50; the Space call re-pads each cell onto that grid.
             For L = 1 To Swj11(2) - 1
-                ' The first empty break value ends the columns, and L then marks where the Row
+                ' The first empty upper break value ends the columns, and L then marks where the Row
                 ' heading goes.
-                If Brks(2, L) = Nothing Then Exit For
+                If Brks(2, L + 1) = Nothing Then Exit For
                 line = line + Space((34 + (16 * (L - 1))) - Len(line))
                 line = line + "|"
                 Select Case Typ(2)
@@ -108,7 +108,7 @@ Partial Public Class Form4
                         line = line + Format(Val(Brks(2, L)), "############.##")
                 End Select
             Next L
-            ' After two filled breaks L is 3, so "Row" starts at column 34 + 16 * 2 = 66.
+            ' After two filled breaks L is 2, so "Row" starts at column 34 + 16 * 1 = 50.
             line = line + Space((34 + (16 * (L - 1))) - Len(line)) + "|      Row      |"
             yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
             what_page_to_print()

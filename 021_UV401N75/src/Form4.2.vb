@@ -146,12 +146,12 @@ Partial Public Class Form4      'this file contains most of the General Subs and
 
         selfil_low_value = Mid(temp_selfil_line, 45, 30)
         ' A NUL in the first character means no low bound, shown as "Low Value". Otherwise the
-        ' text ends at the first NUL, e.g. "ABC" then NULs gives InStr 4 and shows "ABC". This
-        ' relies on a NUL falling within the 30 characters.
-        If Mid(selfil_low_value, 1, 1) = Chr(0) Then txt_selfil_low_value.Text = "Low Value" Else txt_selfil_low_value.Text = Strings.Left(selfil_low_value, InStr(selfil_low_value, Chr(0)) - 1)
+        ' text ends at the first NUL, e.g. "ABC" then NULs gives InStr 4 and shows "ABC". With
+        ' no NUL within the 30 characters, all 30 are shown.
+        If Mid(selfil_low_value, 1, 1) = Chr(0) Then txt_selfil_low_value.Text = "Low Value" Else txt_selfil_low_value.Text = Strings.Left(selfil_low_value, InStr(selfil_low_value & Chr(0), Chr(0)) - 1)
         selfil_high_value = Mid(temp_selfil_line, 75, 30)    'Display only the characters before the first NULL character found using VBs INSTR Fn
         ' Chr(255) in the first character marks an open upper bound, shown as "High Value".
-        If Mid(selfil_high_value, 1, 1) = Chr(255) Then txt_selfil_high_value.Text = "High Value" Else txt_selfil_high_value.Text = Strings.Left(selfil_high_value, InStr(selfil_high_value, Chr(0)) - 1)
+        If Mid(selfil_high_value, 1, 1) = Chr(255) Then txt_selfil_high_value.Text = "High Value" Else txt_selfil_high_value.Text = Strings.Left(selfil_high_value, InStr(selfil_high_value & Chr(0), Chr(0)) - 1)
 
         selfil_nr_of_finds = Asc(Mid(temp_selfil_line, 301, 1))   'nr of finds LOW byte is next
         ' Worked example: bytes 16 and 2 give 16 + 2 * 256 = 528. The high byte must stay below

@@ -158,7 +158,7 @@ Partial Public Class Form4 : Inherits System.Windows.Forms.Form
                             If Form1.u011_find_nr < b_max_base_rcds Then
                                 ProgressBar1.Value += 1
                             Else
-                                ProgressBar1.Value += b_processed_count
+                                ProgressBar1.Value = Math.Min(ProgressBar1.Value + b_processed_count, ProgressBar1.Maximum)
                             End If
                         End If
                         Call Format_Print_Line()
@@ -210,6 +210,8 @@ Partial Public Class Form4 : Inherits System.Windows.Forms.Form
             Loop
         Catch ex As Exception
             MsgBox("PrintDocument1_PrintPage rtn failed: " & ex.ToString)
+        Finally
+            aPen.Dispose()
         End Try
     End Sub
 

@@ -57,6 +57,7 @@ Partial Public Class Form4
 					Div = Ss(H) - (Cases * (Mean(H) ^ 2))
 					If Div < 0 Then
 						Stdf(H) = -1
+						Std(H) = 0
 					Else
 						Std(H) = Math.Sqrt(Div / (Cases - 1))
 					End If

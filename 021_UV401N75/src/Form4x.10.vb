@@ -45,7 +45,7 @@ Decision_36:
                 ' A zero count leaves the cell blank; the next padding fills the gap.
                 If Freq(J, I) <> 0 Then line = line & Format(Freq(J, I), "     #####     ")
             Next I
-            line = line & Space(35 + 16 * (Swj11(2) - 1)) & "|"
+            line = line & Space(35 + 16 * (Swj11(2) - 1) - Len(line)) & "|"
             If Rfreq(J) <> 0 Then
                 line = line & Format(Rfreq(J), "     #####     ")
             Else

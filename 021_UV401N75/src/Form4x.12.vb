@@ -63,7 +63,7 @@ Partial Public Class Form4x
             line = Nothing
             ' The third-factor line appears only when a card number is set for factor 3.
             If CrdNum(3) <> 0 Then
-                line = line & Space(17) & "AGGREGATE STATISTICS INCLUDED for Third Factor:" & "     Card: " & Str(CtPos(3)) & "     Item: " & Str(ItmNum(3))
+                line = line & Space(17) & "AGGREGATE STATISTICS INCLUDED for Third Factor:" & "     Card: " & Str(CrdNum(3)) & "     Item: " & Str(ItmNum(3))
                 line = line & Space(96 - Len(line)) & "Name:  " & ItmNam(3)
                 yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
                 Call what_page_to_print()
@@ -98,7 +98,7 @@ Partial Public Class Form4x
             line = line & "Card: " & Str(CrdNum(1)) & "    Item: " & Str(ItmNum(1))
             line = line & Space(30 - Len(line)) & "Type"
             For L = 1 To Swj11(2) - 1
-                If Brks(2, L) = Nothing Then Exit For
+                If Brks(2, L + 1) = Nothing Then Exit For
                 ' Column L starts at character 35 + 16 * (L - 1): column 1 at 35, column 3 at 67.
                 line = line & Space((35 + (16 * (L - 1))) - Len(line)) & "|"
                 Select Case Typ(2)
@@ -110,9 +110,9 @@ Partial Public Class Form4x
                         line = line & Format$(Val(Brks(2, L)), "############.##")
                 End Select
             Next L
-            ' After the loop, L is Swj11(2) if every break was printed, or the index of the first
-            ' empty break, so "Row" lands right after the last printed column; e.g. Swj11(2) = 4
-            ' with all breaks gives Space up to column 35 + 48 = 83.
+            ' After the loop, L is Swj11(2) if every break was printed, or one less than the
+            ' index of the first empty upper break, so "Row" lands right after the last printed
+            ' column; e.g. Swj11(2) = 4 with all breaks gives Space up to column 35 + 48 = 83.
             line = line & Space((35 + (16 * (L - 1))) - Len(line)) & "|      Row      |"
             yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
             Call what_page_to_print()
@@ -124,7 +124,7 @@ Partial Public Class Form4x
             line = line & "Name:  " & ItmNam(1)
             For L = 1 To Swj11(2) - 1
                 ' This row shows Brks(2, L + 1), the next break, under the one printed above it,
-                ' so it can stop one column earlier than the first heading row.
+                ' and stops at the same column as the first heading row.
                 If Brks(2, L + 1) = Nothing Then Exit For
                 line = line & Space((35 + (16 * (L - 1))) - Len(line)) & "|"
                 Select Case Typ(2)

@@ -113,7 +113,7 @@ Partial Public Class Form4x
                 rb_chain_to_table_chain.Checked = True
                 txt_chain_to_table_entry.Text = Form1.u011_chain_selfil
                 ' Temp selfil
-                temp_chain_selfil_line = selfil_line(Form1.u011_chain_selfil)
+                temp_chain_selfil_line = Form1.selfil_line(Form1.u011_chain_selfil)
             End If
 
             ' These overwrites go into the temp copy only, and must come before
@@ -215,7 +215,7 @@ Partial Public Class Form4x
         Else
             ' The stored value is padded with nulls, so only the text before the first null is
             ' shown.
-            txt_selfil_low_value.Text = Strings.Left(selfil_low_value, InStr(selfil_low_value, vbNullChar) - 1)
+            txt_selfil_low_value.Text = Split(selfil_low_value, vbNullChar)(0)
         End If
 
         selfil_high_value = Mid(temp_selfil_line, 75, 30)
@@ -223,7 +223,7 @@ Partial Public Class Form4x
         If Mid(selfil_high_value, 1, 1) = Chr(255) Then
             txt_selfil_high_value.Text = "High Value"
         Else
-            txt_selfil_high_value.Text = Strings.Left(selfil_high_value, InStr(selfil_high_value, vbNullChar) - 1)
+            txt_selfil_high_value.Text = Split(selfil_high_value, vbNullChar)(0)
         End If
 
         ' The find count is two bytes, low byte at 301 and high byte at 302; bytes 16 and 2 give

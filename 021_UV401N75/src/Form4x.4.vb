@@ -309,7 +309,7 @@ Partial Public Class Form4x
 
                     cbo_srch_item_nr2.EndUpdate()
 
-                    cbo_srch_item_nr2.SelectedIndex = Form2.ud_horizontal_card_type - 1
+                    cbo_srch_item_nr2.SelectedIndex = Form2.ud_horizontal_item_nr - 1
 
                 End If
 

@@ -68,8 +68,10 @@ Partial Public Class Form4x
             CtPos(3) = Form2.ud_statistics_card_type
             CrdNum(3) = Form2.ud_statistics_card_type
             ItmNum(3) = Form2.ud_statistics_item_nr
-            ItmNam(3) = Form1.nf_name(Form2.ud_statistics_card_type - 1, Form2.ud_statistics_item_nr - 1)
-            Typ(3) = Form1.nf_type(Form2.ud_statistics_card_type - 1, Form2.ud_statistics_item_nr - 1)
+            If Form2.ud_statistics_card_type > 0 Then
+                ItmNam(3) = Form1.nf_name(Form2.ud_statistics_card_type - 1, Form2.ud_statistics_item_nr - 1)
+                Typ(3) = Form1.nf_type(Form2.ud_statistics_card_type - 1, Form2.ud_statistics_item_nr - 1)
+            End If
             ' This runs only after all three field slots and Brks are filled.
             Calc_Cross_Tab_Vals()
 
@@ -232,6 +234,8 @@ Partial Public Class Form4x
                         If ProgressBar1.Value < ProgressBar1.Maximum Then
                             If Form1.u011_find_nr < b_max_base_rcds Then
                                 ProgressBar1.Value += 1
+                            ElseIf ProgressBar1.Value + b_processed_count > ProgressBar1.Maximum Then
+                                ProgressBar1.Value = ProgressBar1.Maximum
                             Else
                                 ProgressBar1.Value += b_processed_count
                             End If
@@ -333,6 +337,8 @@ Partial Public Class Form4x
         Catch ex As Exception
             MsgBox("PrintDocument1_PrintPage rtn failed: " & ex.ToString)
         End Try
+
+        p.Dispose()
 
     End Sub
 

@@ -137,20 +137,22 @@ Partial Public Class Form4x
                         Case "7"
                             Prt_Type7_Row_Cells()
                     End Select
-                    ' Each line's y position is topMargin plus count line heights. For example,
-                    ' with count 10 and a 15-unit font height, the line is drawn 150 units below
-                    ' topMargin.
-                    yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
+                    If Mid$(Rtyp, T, 1) <> " " Then
+                        ' Each line's y position is topMargin plus count line heights. For example,
+                        ' with count 10 and a 15-unit font height, the line is drawn 150 units below
+                        ' topMargin.
+                        yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
 
-                    ' count advances even when the line is not drawn, so a line's position depends
-                    ' only on its place in the report and not on which page is being printed.
-                    what_page_to_print()
-                    If do_i_print_this_page = True Then
-                        e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat)
+                        ' count advances even when the line is not drawn, so a line's position depends
+                        ' only on its place in the report and not on which page is being printed.
+                        what_page_to_print()
+                        If do_i_print_this_page = True Then
+                            e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat)
+                        End If
+                        count = count + 1
+                        ' Reset the line, because the row and total routines append to it.
+                        line = Nothing
                     End If
-                    count = count + 1
-                    ' Reset the line, because the row and total routines append to it.
-                    line = Nothing
 
                 Next T               'end of do for types of cell data requested
 
@@ -204,14 +206,16 @@ Partial Public Class Form4x
                     Case "7"
                         Prt_Type7_Column_Total_Cells()
                 End Select
-                yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
+                If Mid$(Rtyp, T, 1) <> " " Then
+                    yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
 
-                what_page_to_print()
-                If do_i_print_this_page = True Then
-                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat)
+                    what_page_to_print()
+                    If do_i_print_this_page = True Then
+                        e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat)
+                    End If
+                    count = count + 1
+                    line = Nothing
                 End If
-                count = count + 1
-                line = Nothing
             Next T               'end of do for types of cell data requested
 
             '===================================================================================

@@ -218,6 +218,7 @@ Public Class Form10
             ' A missing item number from Get_Ini_Values stops the run here. This happens after the
             ' start header is written but before any MISSING.TXT is deleted.
             If start_abort = True Then
+                sw.Close()
                 Process_Quit()
                 Exit Sub
             End If
@@ -293,6 +294,12 @@ Public Class Form10
 
         Catch ex As Exception
             MsgBox("Button_Start_Click rtn failed: " & ex.ToString)
+            If sw1 IsNot Nothing Then sw1.Close()
+            If sw2 IsNot Nothing Then sw2.Close()
+            If sw3 IsNot Nothing Then sw3.Close()
+            If sw4 IsNot Nothing Then sw4.Close()
+            If sw5 IsNot Nothing Then sw5.Close()
+            If sw IsNot Nothing Then sw.Close()
         End Try
 
     End Sub
@@ -375,6 +382,7 @@ Public Class Form10
 
         Catch ex As Exception
             MsgBox("Get_Ini_Values rtn failed: " & ex.ToString)
+            start_abort = True
         End Try
 
     End Sub
@@ -711,10 +719,11 @@ lbl_error:
                     GoTo lbl_Fatal3
 
             End Select
-            ' Only codes 102 and 104 fall through to here. Their message is written with the PPN,
-            ' and lbl_Fatal3 then writes it again cut to 64 characters.
+            ' Only codes 102 and 104 fall through to here. Their message is written once, with the
+            ' PPN; the others are cut to 64 characters at lbl_Fatal3.
             print_msg = print_msg & " (PPN =" & Str(Parcel) & ")"
             sw.WriteLine(Space(indent) & print_msg)
+            GoTo lbl_bottom370
 lbl_Fatal3:
             print_msg = Microsoft.VisualBasic.Left(print_msg, 64)
             sw.WriteLine(Space(indent) & print_msg)

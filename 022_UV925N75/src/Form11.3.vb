@@ -163,9 +163,9 @@ Partial Public Class Form11
 
         Catch ex As Exception
 
-            ' Any exception only shows a message, so start_abort keeps whatever value it had
-            ' reached.
+            ' Any exception shows a message and sets start_abort, since the items may be unread.
             MsgBox("Get_Ini_Values rtn failed: " & ex.ToString)
+            start_abort = True
 
         End Try
 
@@ -286,6 +286,7 @@ Partial Public Class Form11
         Catch ex As Exception
 
             MsgBox("Update_Last_PPN rtn failed: " & ex.ToString)
+            Form1.rtn.Btrieve_Close(0, 0)
             SectionBusy = False
 
         End Try

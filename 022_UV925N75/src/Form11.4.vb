@@ -58,6 +58,7 @@ Partial Public Class Form11
             Get_First()
             If (Form1.rtn.BStat <> 0) Then
                 MsgBox(Form1.rtn.BStat)
+                GoTo End_of_File
             End If
             sw.WriteLine("")
             sw.WriteLine(Space(indent) & "  PPN     LCI  CARD  OLD  NEW")
@@ -336,12 +337,12 @@ Display_Error:
                 Case 103
                     ' which_card and which_factor still hold the field that failed, so the message
                     ' reports that field's type.
-                    print_msg = "Unexpected data type" + Str(Asc(Form1.nf_type(which_card - 1, which_factor - 1))) + " for MAX SUB CARD"
+                    print_msg = "Unexpected data type" + Str(Form1.nf_type(which_card - 1, which_factor - 1)) + " for MAX SUB CARD"
                 Case 104
                     print_msg = "Invalid value (" + LTrim(Str(MaxSubCard)) + ") for MAX SUB CARD"
                     print_msg = print_msg & " (PPN =" & Str(Parcel) & ")"
                 Case 105
-                    print_msg = "Unexpected data type" + Str(Asc(Form1.nf_type(which_card - 1, which_factor - 1))) + " for LCI"
+                    print_msg = "Unexpected data type" + Str(Form1.nf_type(which_card - 1, which_factor - 1)) + " for LCI"
                 Case 106
                     print_msg = "MAX SUB CARD item number not found in system initialization file"
                 Case 107
@@ -364,15 +365,15 @@ Display_Error:
                 Case 116
                     print_msg = "MAX COM OBY item number not found in system initialization file"
                 Case 122
-                    print_msg = "Unexpected data type" + Str(Asc(Form1.nf_type(which_card - 1, which_factor - 1))) + " for MAX LAND CARD"
+                    print_msg = "Unexpected data type" + Str(Form1.nf_type(which_card - 1, which_factor - 1)) + " for MAX LAND CARD"
                 Case 123
-                    print_msg = "Unexpected data type" + Str(Asc(Form1.nf_type(which_card - 1, which_factor - 1))) + " for MAX RES BLDG CARD"
+                    print_msg = "Unexpected data type" + Str(Form1.nf_type(which_card - 1, which_factor - 1)) + " for MAX RES BLDG CARD"
                 Case 124
-                    print_msg = "Unexpected data type" + Str(Asc(Form1.nf_type(which_card - 1, which_factor - 1))) + " for MAX RES OBY CARD"
+                    print_msg = "Unexpected data type" + Str(Form1.nf_type(which_card - 1, which_factor - 1)) + " for MAX RES OBY CARD"
                 Case 125
-                    print_msg = "Unexpected data type" + Str(Asc(Form1.nf_type(which_card - 1, which_factor - 1))) + " for MAX COM BLDG CARD"
+                    print_msg = "Unexpected data type" + Str(Form1.nf_type(which_card - 1, which_factor - 1)) + " for MAX COM BLDG CARD"
                 Case 126
-                    print_msg = "Unexpected data type" + Str(Asc(Form1.nf_type(which_card - 1, which_factor - 1))) + " for MAX COM OBY CARD"
+                    print_msg = "Unexpected data type" + Str(Form1.nf_type(which_card - 1, which_factor - 1)) + " for MAX COM OBY CARD"
                 Case Else
                     print_msg = "unknown error"
             End Select
@@ -388,6 +389,7 @@ Display_Error:
         Catch ex As Exception
 
             ' Clearing the flag here lets a later timer tick start a new run after an exception.
+            Form1.rtn.Btrieve_Close(0, 0)
             MsgBox("Update_Sub_Card_Counts rtn failed: " & ex.ToString)
             SectionBusy = False
         End Try

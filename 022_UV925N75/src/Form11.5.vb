@@ -220,12 +220,12 @@ Err1:
                     print_msg = "Btrieve error" & Str(My.Forms.Form1.rtn.BStat) & " in operation" & Str(op_code) & " for card" & Str(CardNum)
                     print_msg = print_msg & " (PPN =" & Str(Parcel) & ")"
                 Case 103
-                    print_msg = "Unexpected data type" & Str(Asc(My.Forms.Form1.nf_type(which_card - 1, which_factor - 1))) & " for MAX SUB CARD"
+                    print_msg = "Unexpected data type" & Str(My.Forms.Form1.nf_type(which_card - 1, which_factor - 1)) & " for MAX SUB CARD"
                 Case 104
                     print_msg = "Invalid value (" & Microsoft.VisualBasic.LTrim(Str(MaxSubCard)) & ") for MAX SUB CARD"
                     print_msg = print_msg & " (PPN =" & Str(Parcel) & ")"
                 Case 105
-                    print_msg = "Unexpected data type" & Str(Asc(My.Forms.Form1.nf_type(which_card - 1, which_factor - 1))) & " for LCI"
+                    print_msg = "Unexpected data type" & Str(My.Forms.Form1.nf_type(which_card - 1, which_factor - 1)) & " for LCI"
                 Case 106
                     print_msg = "MAX SUB CARD item number not found in system initialization file"
                 Case 107
@@ -253,6 +253,8 @@ Err1:
 
         Catch ex As Exception
             MsgBox("Create_Missing_Cards rtn failed: " & ex.ToString)
+            'For Creation Process
+            My.Forms.Form1.rtn.Btrieve_Close(0, 0)
             ' Clearing the flag lets the step be started again after an exception.
             SectionBusy = False
         End Try

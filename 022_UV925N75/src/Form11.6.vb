@@ -265,13 +265,13 @@ report_error:
                     print_msg = "Btrieve error" & Str(Form1.rtn.BStat) & " in operation" & Str(op_code) & " for card" & Str(CardNum)
                     print_msg = print_msg & " (PPN =" & Str(PPN_Delete(1)) & ")"
                 Case 103
-                    print_msg = "Unexpected data type" & Str(Asc(Form1.nf_type(which_card - 1, which_factor - 1))) & _
+                    print_msg = "Unexpected data type" & Str(Form1.nf_type(which_card - 1, which_factor - 1)) & _
                                 " for MAX SUB CARD"
                 Case 104
                     print_msg = "Invalid value (" & LTrim(Str(MaxSubCard)) & ") for MAX SUB CARD"
                     print_msg = print_msg & " (PPN =" & Str(PPN_Delete(1)) & ")"
                 Case 105
-                    print_msg = "Unexpected data type" & Str(Asc(Form1.nf_type(which_card - 1, which_factor - 1))) & " for LCI"
+                    print_msg = "Unexpected data type" & Str(Form1.nf_type(which_card - 1, which_factor - 1)) & " for LCI"
                 Case 106
                     print_msg = "MAX SUB CARD item number not found in system initialization file"
                 Case 107
@@ -295,6 +295,7 @@ report_error:
 
         Catch ex As Exception
             MsgBox("Delete_Ghost_Records rtn failed: " & ex.ToString())
+            Form1.rtn.Btrieve_Close(0, 0) 'close all files
             ' These flags are reset here as well so the step can be started again after an
             ' exception.
             Doing_Delete = False

@@ -123,6 +123,10 @@ Partial Public Class Form11
                 ' Btrieve's end-of-file status, ends the scan of this card type.
                 ReadBRecord_ODBC()
                 card_num_err_type = Form1.rtn.BStat
+                If card_num_err_type <> 0 And card_num_err_type <> 9 Then
+                    odbc_error = 102
+                    GoTo ErrHandler
+                End If
                 DataChange = 0
 210:
                 Do While (Form1.rtn.BStat <> 9)
@@ -260,7 +264,7 @@ Partial Public Class Form11
                         If ChgPPN2 Then
                             ws = ws & RSet(Format(OldPPN2, "#######0"), 8)
                             ws = ws & Space(2)
-                            ws = ws & RSet(Format(NewPPN2, "#####0"), 6)
+                            ws = ws & Format(NewPPN2, "#######0").PadLeft(6)
                         End If
                         ws = ws & Space(5)
                         If ChgSerCrd Then
@@ -283,6 +287,10 @@ Partial Public Class Form11
 
                     ReadBRecord_ODBC()
                     card_num_err_type = Form1.rtn.BStat
+                    If card_num_err_type <> 0 And card_num_err_type <> 9 Then
+                        odbc_error = 102
+                        GoTo ErrHandler
+                    End If
                     ' DataChange is cleared for the next record. The three Chg flags are set again
                     ' on every pass.
                     DataChange = 0
@@ -333,11 +341,11 @@ ErrHandler:
                 Case 102
                     print_msg = "Btrieve error" & Str(Form1.rtn.BStat) & " in operation" & Str(op_code) & " for card" & Str(CardNum)
                 Case 103
-                    print_msg = "Unexpected data type" & Str(Asc(Form1.nf_type(which_card - 1, which_factor - 1))) & " for PPN_2 for card" & Str(CardCount)
+                    print_msg = "Unexpected data type" & Str(Form1.nf_type(which_card - 1, which_factor - 1)) & " for PPN_2 for card" & Str(CardCount)
                 Case 105
-                    print_msg = "Unexpected data type" & Str(Asc(Form1.nf_type(which_card - 1, which_factor - 1))) & " for SERIES_CARD for card" & Str(CardCount)
+                    print_msg = "Unexpected data type" & Str(Form1.nf_type(which_card - 1, which_factor - 1)) & " for SERIES_CARD for card" & Str(CardCount)
                 Case 108
-                    print_msg = "Unexpected data type" & Str(Asc(Form1.nf_type(which_card - 1, which_factor - 1))) & " for SEQUENCE_NUMBER for card 2"
+                    print_msg = "Unexpected data type" & Str(Form1.nf_type(which_card - 1, which_factor - 1)) & " for SEQUENCE_NUMBER for card 2"
                 Case Else
                     print_msg = "unknown error"
             End Select
@@ -351,6 +359,7 @@ ErrHandler:
 
         Catch ex As Exception
             MsgBox("ODBC_Keys rtn failed: " & ex.ToString)
+            Form1.rtn.Btrieve_Close(0, 0)
             SectionBusy = False
         End Try
     End Sub

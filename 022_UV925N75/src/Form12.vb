@@ -190,6 +190,7 @@ Public Class Form12
                 sw.Close()
             End If
 
+            ran_from_munis = True
             MsgBox("Transfer of files from Munis server complete")
 
         Catch ex As Exception

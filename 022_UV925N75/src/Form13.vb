@@ -455,6 +455,7 @@ Public Class Form13
             ' left.
             print_msg = print_msg & " (PPN =" & Str(Parcel) & ")"
             sw.WriteLine(Space(indent) & print_msg)
+            GoTo 5000
 5999:
             ' The other errors arrive here directly. Messages are cut to 64 characters.
             print_msg = Strings.Left(print_msg, 64)

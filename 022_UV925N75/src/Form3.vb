@@ -407,6 +407,7 @@ Public Class Form3
 
         Try
 
+            return_version = " "
             myFileVersionInfo = FileVersionInfo.GetVersionInfo(exe_path & exe_program)
             ' A file with no version resource gives Nothing here, which & later treats as an empty
             ' string.
@@ -556,7 +557,7 @@ Public Class Form3
             FileOpen(1, univers_data_pathfile, OpenMode.Binary, OpenAccess.Write)
             FilePut(1, univers_data_max_tables)
             FilePut(1, StrDup(62, Chr(0)), , False)
-            Do Until x > univers_data_max_tables - 1
+            Do Until x > univers_data_max_tables
                 If univers_data(x) = Nothing Then
                     x = x + 1
                     Continue Do
@@ -690,6 +691,12 @@ Public Class Form3
         Catch ex As Exception
             MsgBox("PrintDocument1_PrintPage rtn failed: " & ex.ToString)
         End Try
+    End Sub
+    Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
+        ud = 1
+        print_page_count = 1
+        what_page_am_i_on = 1
+        do_i_print_this_page = True
     End Sub
     Sub Print_Detail(ByRef sender As Object, ByRef e As Object)
         Dim blackPen As Pen

@@ -54,7 +54,7 @@ Public Class Form4
                     ' Selected row i holds entry i + 1, so an upward search starts at entry i, the
                     ' one before it.
                     start_at = Form2.ListBox1.SelectedIndex
-                    end_at = -1
+                    end_at = Math.Min(0, start_at)
                 Else
                     ' A downward search skips the selected entry. Row i is entry i + 1, so the
                     ' next entry is i + 2.
@@ -65,7 +65,7 @@ Public Class Form4
             Else
                 If Me.cb_search_up.Checked = True Then
                     start_at = Form2.univers_data_max_tables
-                    end_at = -1
+                    end_at = Math.Min(0, start_at)
                 Else
                     ' A search from the top begins at entry 1, never at entry 0.
                     start_at = 1
@@ -165,7 +165,7 @@ Public Class Form4
                     ' the text; with find "a" and replace "aa", every press hits the same entry
                     ' again.
                     start_at = Form2.ListBox1.SelectedIndex + 1
-                    end_at = -1
+                    end_at = 0
                 Else
                     start_at = Form2.ListBox1.SelectedIndex + 1
                     end_at = Form2.univers_data_max_tables + 1
@@ -174,7 +174,7 @@ Public Class Form4
             Else
                 If Me.cb_search_up.Checked = True Then
                     start_at = Form2.univers_data_max_tables
-                    end_at = -1
+                    end_at = Math.Min(0, start_at)
                 Else
                     start_at = 1
                     end_at = Form2.univers_data_max_tables + 1

@@ -3,9 +3,9 @@ Public Class Form5
         Try
             If num_goto.Value <> 0 Then
                 ' Numbers above univers_data_max_tables are clamped to index
-                ' univers_data_max_tables - 2.
+                ' univers_data_max_tables - 1.
                 If num_goto.Value > UV925N75.Form2.univers_data_max_tables Then
-                    UV925N75.Form2.ListBox1.SelectedIndex = UV925N75.Form2.univers_data_max_tables - 2
+                    UV925N75.Form2.ListBox1.SelectedIndex = UV925N75.Form2.univers_data_max_tables - 1
                 Else
                     UV925N75.Form2.ListBox1.SelectedIndex = num_goto.Value - 1
                 End If
@@ -28,7 +28,7 @@ Public Class Form5
         Try
             If e.KeyChar = Chr(Keys.Enter) Then
                 e.Handled = True
-                Button_Done.Focus()
+                Button_Done.PerformClick()
             End If
         Catch ex As Exception
             MsgBox("Must be between 1 and 5000, inclusive.", MsgBoxStyle.Exclamation, "Invalid Input")

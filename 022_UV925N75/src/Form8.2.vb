@@ -334,7 +334,7 @@ Partial Public Class Form8
                                         CardxPPN_Double = GetPPNbr(Mid(CardxPPN, 2, 3))
                                         print_msg = "Wrong PPN (" & Mid(Str(Asc(Strings.Left(CardxPPN, 1))), 2) & Str(CardxPPN_Double) & _
                                                                         Str(Asc(Mid(CardxPPN, 5, 1))) & Str(Asc(Strings.Right(CardxPPN, 1))) & ")"
-                                        WrongPPN(which_card) = WrongPPN(which_card) + 1
+                                        If which_card < 10 Then WrongPPN(which_card) = WrongPPN(which_card) + 1 Else WrongPPN(10) = WrongPPN(10) + 1
                                         Call PrintLine()
                                     End If
 

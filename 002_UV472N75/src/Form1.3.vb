@@ -461,6 +461,8 @@ Partial Public Class Form1
             FileClose(2)
 
         Catch ex As Exception
+            FileClose(1)
+            FileClose(2)
             MsgBox("error in Process_Factor_Names rtn " + ex.ToString)
         End Try
     End Sub
@@ -516,6 +518,7 @@ Partial Public Class Form1
             FileClose(1)
 
         Catch ex As Exception
+            FileClose(1)
             MsgBox("error in Process_Factor_Formats rtn " + ex.ToString)
         End Try
     End Sub

@@ -57,21 +57,24 @@ Partial Public Class Form1
                 ' ratios 0.9, 1.0, 1.1 give sqrt((3.02 - 3.0)/2) = 0.1.
                 StandardDeviation = System.Math.Sqrt((SumSqRatios - (SumRatios / (RecordCount - INV)) * SumRatios) / (RecordCount - INV - 1))         'begin calculating mean deviation from median
                 ' Reads the Single at the start of each 320-byte record as the ratio. It sums the
-                ' absolute deviations from the median and from the mean.
+                ' absolute deviations from the median and from the mean over the sales; the
+                ' empty records (ratio 0) are skipped, as SortItems skips them.
                 For i = 1 To LOF(13) / 320
                     Seek(13, ((i - 1) * 320) + 1)
                     FileGet(13, t)
-                    MeanStandardDeviation += Abs(t - Median)
-                    NSTD += Abs(t - SumRatios / (RecordCount - INV))
+                    If t <> 0 Then
+                        MeanStandardDeviation += Abs(t - Median)
+                        NSTD += Abs(t - SumRatios / (RecordCount - INV))
+                    End If
                 Next i
 
-                ' With no records the averages would divide by zero, so both are set to 0.
-                If LOF(13) / 320 = 0 Then
+                ' With no sales the averages would divide by zero, so both are set to 0.
+                If SalesInStudy <= 0 Then
                     MeanStandardDeviation = 0
                     NSTD = 0
                 Else
-                    MeanStandardDeviation = MeanStandardDeviation / (LOF(13) / 320)
-                    NSTD = NSTD / (LOF(13) / 320)
+                    MeanStandardDeviation = MeanStandardDeviation / SalesInStudy
+                    NSTD = NSTD / SalesInStudy
                 End If
             End If
 

@@ -387,6 +387,8 @@ Partial Public Class Form1
             End If
 
         Catch ex As Exception
+            FileClose(3)
+            FileClose(1)
             MsgBox("Validate_Using_Cards rtn failed: " & ex.ToString)
         End Try
 

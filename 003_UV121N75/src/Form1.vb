@@ -191,6 +191,12 @@ Public Class Form1
                 Me.Close()
                 Exit Sub
             End If
+            If data_path = Nothing Then
+                If univers_index_index_lock = lsn Then Unlock_univers_Index()
+                Application.Exit()
+                Me.Close()
+                Exit Sub
+            End If
             Get_U011_Settings()
             Populate_List_Box()
             Me.SetDesktopLocation(0, 0)
@@ -287,6 +293,8 @@ Public Class Form1
             Process_Factor_Names()
         Catch ex As Exception
             MsgBox("Load_Table rtn failed: " & ex.ToString)
+            FileClose(1)
+            data_path = Nothing
         End Try
     End Sub
 
@@ -344,6 +352,7 @@ Public Class Form1
 
         Catch ex As Exception
             MsgBox("error in Process_Factor_Names rtn " & ex.ToString)
+            FileClose(1, 2)
         End Try
     End Sub
 
@@ -410,6 +419,7 @@ Public Class Form1
 
         Catch ex As Exception
             MsgBox("Get_U011_Settings rtn failed: " & ex.ToString)
+            FileClose(1)
         End Try
     End Sub
 

@@ -167,6 +167,8 @@ Public Class Form2
             FileClose(2)
         Catch ex As Exception
             MsgBox("Unload_Factors rtn failed: " & ex.ToString)
+            FileClose(1, 2)
+            Throw
         End Try
     End Sub
 

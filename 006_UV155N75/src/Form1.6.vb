@@ -8,6 +8,8 @@ Partial Public Class Form1
     ''' over between calls, so they must be set before the first page is requested.
     ''' </summary>
     Public Sub Print_Summary(ByRef sender As Object, ByRef e As Object)
+        Dim Pen As Pen
+        Pen = New Pen(Color.Black, 1)
         Try
             Dim leading As Single = 0.0
             Dim vertical As Single = 0.0
@@ -17,8 +19,6 @@ Partial Public Class Form1
             Dim en1 As Integer
             Dim en2 As Integer
             Dim line_feed As Single
-            Dim Pen As Pen
-            Pen = New Pen(Color.Black, 1)
 BEGIN_PRINT_SUMMARY:
             ' Reset here because the GoTo re-enters at this label for each skipped page.
             e.HasMorePages = False
@@ -47,7 +47,7 @@ BEGIN_PRINT_SUMMARY:
                 ' Empty slots are skipped but ul still advances, so the printed number is the slot
                 ' index, from 000 to 999.
                 If univers_index_line(ul) <> Nothing Then
-                    en1 = AscW(Mid(univers_index_line(ul), 41, 1))
+                    en1 = Asc(Mid(univers_index_line(ul), 41, 1))
                     en2 = Asc(Mid(univers_index_line(ul), 42, 1))
                     ' Bit-packed date: en1 holds the year offset times two plus the high month
                     ' bit, and en2 holds the low three month bits times 32 plus the day. For
@@ -85,8 +85,8 @@ BEGIN_PRINT_SUMMARY:
             Else
                 e.HasMorePages = False
             End If
-            ' The footer sits at a fixed line, whatever the page height.
-            lines = 80
+            ' The footer goes on the first line past the rows, which stop 3 short of leading.
+            lines = CInt(Math.Ceiling(leading - 3))
             line_feed = top_margin + (lines * Printfont.GetHeight(e.Graphics))
             vertical = line_feed
             what_page_to_print()
@@ -128,6 +128,8 @@ BEGIN_PRINT_SUMMARY:
 
         Catch ex As Exception
             MsgBox("Print_Summary rtn failed: " + ex.ToString)
+        Finally
+            Pen.Dispose()
         End Try
     End Sub
     

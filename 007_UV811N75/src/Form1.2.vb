@@ -86,8 +86,10 @@ Partial Public Class Form1
         End If
         univers_index_in_use_flag = False
         Load_Table()
-        ' Another station holds the index, so exit without loading the list or touching the lock.
-        If univers_index_in_use_flag Then
+        ' A load that failed releases this station's lock. When another station holds the index,
+        ' exit without loading the list or touching the lock.
+        If data_path = Nothing Then Unlock_Univers_Index()
+        If univers_index_in_use_flag Or data_path = Nothing Then
             Application.Exit()
             Me.Close()
             Exit Sub
@@ -213,6 +215,8 @@ Partial Public Class Form1
             Process_Factor_Formats()
         Catch ex As Exception
             MsgBox("Load_Table rtn failed: " & ex.ToString)
+            FileClose(1)
+            data_path = Nothing
         End Try
     End Sub
 
@@ -334,7 +338,7 @@ Partial Public Class Form1
             ListBox1.BeginUpdate()
             For ul = 1 To 999
                 If univers_index_line(ul) <> Nothing Then
-                    date_byte_1 = AscW(Mid(univers_index_line(ul), 41, 1))
+                    date_byte_1 = Asc(Mid(univers_index_line(ul), 41, 1))
                     date_byte_2 = Asc(Mid(univers_index_line(ul), 42, 1))
                     ' Date is packed in chars 41-42. Year is 1900 + byte1\2, month is the low bit
                     ' of byte1 times 8 plus byte2\32, and day is byte2 mod 32. For byte1=200 and

@@ -188,7 +188,10 @@ Partial Public Class Form1
                                 Item_Name & Space(3) & LSet(Low_Value, 10) & Space(2) & LSet(High_Value, 10) & Space(2) & LSet(Default_Value, 10)
 
                         line_height = top_margin + (lines_printed * printFont.GetHeight(e.Graphics))
-                        e.Graphics.DrawString(line, printFont, Brushes.Black, left_margin, line_height, New StringFormat())
+                        what_page_to_print()
+                        If do_I_print_this_page = True Then
+                            e.Graphics.DrawString(line, printFont, Brushes.Black, left_margin, line_height, New StringFormat())
+                        End If
                         lines_printed = lines_printed + 1
                     End If
                     ' ud lives on Form2, so the next page event carries on from the field after
@@ -201,8 +204,9 @@ Partial Public Class Form1
                 Loop
                 If line IsNot Nothing Then e.HasMorePages = True Else e.HasMorePages = False
 
-                ' The footer always sits at row 80, whatever lines_per_page works out to.
-                lines_printed = 80
+                ' The footer goes on the first row past the detail rows, which stop 3 short of
+                ' lines_per_page.
+                lines_printed = CInt(Math.Ceiling(lines_per_page - 3))
 
                 line_height = top_margin + (lines_printed * printFont.GetHeight(e.Graphics))
 
@@ -253,6 +257,8 @@ Partial Public Class Form1
             ' Any failure ends this page's drawing and is only reported. HasMorePages keeps
             ' whatever value it last had.
             MsgBox("Print_Detail rtn failed: " & ex.ToString)
+        Finally
+            If myPen IsNot Nothing Then myPen.Dispose()
         End Try
 
     End Sub

@@ -482,7 +482,7 @@ Partial Public Class Form3
                 If ADJ_SALE(B) < 0 Then
                     ADJ_SALE(B) = 0
                 End If
-                If S_DIST(B) <= MaxDist And B <= NO_COMP Then
+                If S_DIST(B) <= MaxDist And B <= NO_COMP And B <= 4 Then
                     ' Shown rounded to the nearest 10; ADJ_SALE keeps the unrounded value that the
                     ' estimates use.
                     display_string &= RSet(Format(RND100(ADJ_SALE(B), 1), "##,###,##0"), 14)

@@ -343,6 +343,13 @@ Partial Public Class Form1
                 Call Unlock_univers_index_Index()
             End If
 
+            ' Load_Index_Table clears data_path when a file it needs is missing or unreadable.
+            If data_path = Nothing Then
+                System.Windows.Forms.Application.Exit()
+                Close()
+                Exit Sub
+            End If
+
             'Validate the cards in use
             Call Validate_Using_Cards()
 

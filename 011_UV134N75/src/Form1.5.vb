@@ -317,7 +317,7 @@ Partial Public Class Form1
                     If u011_find_nr < b_max_base_rcds Then
                         ProgressBar1.Value = ProgressBar1.Value + 1
                     Else
-                        ProgressBar1.Value = ProgressBar1.Value + b_processed_count
+                        ProgressBar1.Value = Math.Min(ProgressBar1.Maximum, ProgressBar1.Value + b_processed_count)
                     End If
                     My.Application.DoEvents()
                 End If

@@ -139,6 +139,12 @@ Partial Public Class Form1
                 Me.Close()
                 Exit Sub
             End If
+            If data_path = Nothing Then
+                Unlock_univers_index_Index()
+                Application.Exit()
+                Me.Close()
+                Exit Sub
+            End If
             Populate_List_Box()
             Me.SetDesktopLocation(0, 0)
             txt_add_table_nr.Visible = False
@@ -267,6 +273,7 @@ Partial Public Class Form1
             Process_Factor_Names()
             Process_Factor_Formats()
         Catch ex As Exception
+            FileClose(1)
             MsgBox("Load_Table rtn failed: " & ex.ToString)
         End Try
     End Sub
@@ -352,6 +359,7 @@ Partial Public Class Form1
 
 
         Catch ex As Exception
+            FileClose(1, 2)
             MsgBox("error in Process_Factor_Names rtn " & ex.ToString)
         End Try
     End Sub
@@ -394,6 +402,7 @@ Partial Public Class Form1
 
 
         Catch ex As Exception
+            FileClose(1)
             MsgBox("error in Process_Factor_Formats rtn " & ex.ToString)
         End Try
     End Sub
@@ -417,7 +426,7 @@ Partial Public Class Form1
                 Else
                     ' Slots never loaded are Nothing and are left out, so gaps in table numbers
                     ' stay gaps in the list.
-                    first_chr = AscW(Mid(univers_index_line(ul), 41, 1))
+                    first_chr = Asc(Mid(univers_index_line(ul), 41, 1))
                     second_chr = Asc(Mid(univers_index_line(ul), 42, 1))
                     ' Chars 41 and 42 hold a packed date: the first byte is twice the years since
                     ' 1900 and the low five bits of the second are the day. With a first byte of

@@ -126,11 +126,12 @@ Partial Public Class Form4x
 				Else
 					Mean(H) = Sum(H) / Cases
 					' Div is Ss - n*mean^2. For values 2 and 4: Ss 20, mean 3, Div 2, Std
-					' sqrt(2/1) = 1.414. A negative Div sets the Stdf flag and leaves Std
-					' unchanged.
+					' sqrt(2/1) = 1.414. A negative Div sets the Stdf flag and sets Std to
+					' zero.
 					Div = Ss(H) - (Cases * Mean(H) ^ 2)
 					If Div < 0 Then
 						Stdf(H) = -1
+						Std(H) = 0
 					Else
 						Std(H) = System.Math.Sqrt(Div / (Cases - 1))
 					End If

@@ -273,7 +273,7 @@ Public Class Form2
             ' The 2-byte Short count plus 62 null chars makes the header the same 64-char size as
             ' each record.
             FilePut(1, StrDup(62, vbNullChar))        ' 22sep13
-            Do While i <= univers_data_max_tables - 1
+            Do While i <= univers_data_max_tables
                 ' Empty entries are not written, so later entries move up one slot in the file.
                 If univers_data(i) = Nothing Then
                 Else
@@ -385,6 +385,13 @@ Public Class Form2
             MsgBox("PrintDocument1_PrintPage rtn failed: " & ex.ToString)
         End Try
 
+    End Sub
+
+    Private Sub PrintDocument1_BeginPrint(ByVal sender As Object, ByVal e As PrintEventArgs) Handles PrintDocument1.BeginPrint
+        ud = 1
+        print_page_count = 1
+        what_page_am_i_on = 1
+        do_i_print_this_page = True
     End Sub
 
     ''' <summary>

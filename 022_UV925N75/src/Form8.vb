@@ -272,6 +272,7 @@ Partial Public Class Form8
 
         Catch ex As Exception
             MsgBox("Get_Ini_Values rtn failed: " & ex.ToString)
+            start_abort = True
             Exit Sub
         End Try
 

@@ -96,6 +96,27 @@ Public Class P001_Tests
     End Sub
 
     <Fact>
+    Public Sub Load_without_the_NC_file_closes_and_gives_up_the_index_lock()
+        Ui.Run(Sub()
+                   Dim work = SampleData.NewWorkFolder()
+                   File.Delete(Path.Combine(work, "U020NC70.USR"))
+                   UV241N75.My.MyProject.Forms.Form1 = Nothing
+                   UV241N75.My.MyProject.Forms.Form1.Show()
+                   Assert.Equal(0, File.ReadAllBytes(Path.Combine(work, "U241NX70.USR"))(0))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Table_made_in_1970_lists_its_date()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Mid(f.univers_index_line(1), 41, 2) = Chr(140) & Chr(37)     ' 01/05/1970, packed as New_Index_Line packs it
+                   f.Populate_List_Box()
+                   Assert.EndsWith("01/05/1970", f.ListBox1.Items(0).ToString())
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Add_copy_rename_and_delete_keep_index_and_table_files_in_step()
         Ui.Run(Sub()
                    Dim f = Start()
@@ -137,6 +158,19 @@ Public Class P001_Tests
                    Assert.Equal(2, f.ListBox1.Items.Count)
                    Assert.StartsWith(" 007      Renamed", f.ListBox1.Items(1).ToString())
                    Assert.Equal("", Failures())
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Copy_ended_by_leaving_the_description_box_copies_the_table()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   f.ListBox1.SelectedIndex = 0
+                   Ui.CallOn(f, "Button_Copy_Click")
+                   Enter(f.txt_add_table_nr, f, "txt_add_table_nr_KeyPress", "7")
+                   f.txt_add_table_description.Text = "Copy"
+                   Ui.CallOn(f, "txt_add_table_description_Leave")
+                   Assert.Equal(File.ReadAllBytes(f.data_path & "U241N001.USR"), File.ReadAllBytes(f.data_path & "U241N007.USR"))
                End Sub)
     End Sub
 

@@ -7,11 +7,12 @@ Public Class P002_Tests
     ''' item 5) chosen, and the report run into a print preview with no error box. Without breaks
     ''' the break table is left empty.
     ''' </summary>
-    Private Shared Function Run_Report(breaks As Boolean) As Form1
+    Private Shared Function Run_Report(breaks As Boolean, Optional sampleRate As Short = 1) As Form1
         Dim dir = SampleData.NewWorkFolder()
         Dim u011 = Path.Combine(dir, "U011NS70.USR")
         Dim block = File.ReadAllBytes(u011)
         BitConverter.GetBytes(CShort(3)).CopyTo(block, (1 * 50 + 50) * 4 + 20)
+        BitConverter.GetBytes(sampleRate).CopyTo(block, (1 * 50 + 50) * 4 + 5)
         File.WriteAllBytes(u011, block)
         If Not breaks Then File.WriteAllBytes(Path.Combine(dir, "U471T001"), New Byte(4) {})
         UV472N75.My.MyProject.Forms.Form2 = Nothing
@@ -41,14 +42,28 @@ Public Class P002_Tests
                    ' 400,000/389,500 = 1.0270  498,300/0  1,250,000/1,395,000 = .8961
                    ' 305,000/320,000 = .9531  35,000/40,000 = .875  189,600/168,000 = 1.1286
                    Assert.Equal(11, Ui.FieldOf(f, "SalesInStudy"))
+                   ' 6 ratios below the mean and 5 above: the smaller count exceeds the table's 2 for 11
+                   Dim normality As Object = " "
+                   f.DirectNormalityLookup(11, 6, 5, normality)
+                   Assert.Equal("Passed", normality)
                    ' mean 10.9879 / 11; median the 6th of the 11 sorted ratios
                    Assert.Equal(99.89, Math.Round(Ui.FieldOf(f, "MeanRatio") * 100, 2))
                    Assert.Equal(99.25, Math.Round(Ui.FieldOf(f, "Median") * 100, 2))
-                   ' As the code keeps them, the unsold parcel stays in the assessed total (4,326,200
-                   ' over 3,868,400 of prices) and its ratio of 0 in the dispersion (1.8195 / 12).
+                   ' As the code keeps it, the unsold parcel stays in the assessed total (4,326,200
+                   ' over 3,868,400 of prices); the dispersion takes the 11 sales alone (.827 / 11).
                    Assert.Equal(111.83, Math.Round(Ui.FieldOf(f, "WgtMean"), 2))
-                   Assert.Equal(15.28, Math.Round(Ui.FieldOf(f, "MeanStandardDeviation") / Ui.FieldOf(f, "Median") * 100, 2))
+                   Assert.Equal(7.57, Math.Round(Ui.FieldOf(f, "MeanStandardDeviation") / Ui.FieldOf(f, "Median") * 100, 2))
                    Assert.Equal(89.32, Math.Round(Ui.FieldOf(f, "MeanRatio") / Ui.FieldOf(f, "WgtMean") * 10000, 2))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Report_with_a_sample_rate_prints_the_sampled_parcels()
+        Ui.Run(Sub()
+                   ' every 11th parcel: 1 and 12; the second takes 11 reads, and the progress bar,
+                   ' at 2 of its maximum 12, stops at 12
+                   Dim f = Run_Report(False, 11)
+                   Assert.Equal(2, Ui.FieldOf(f, "RecordCount"))
                End Sub)
     End Sub
 

@@ -78,6 +78,36 @@ Public Class P003_Tests
     End Sub
 
     <Fact>
+    Public Sub Sample_rate_11_runs_on_screen_to_the_last_parcel()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Ui.CallOn(f, "Button_Add_Click")
+                   f.txt_add_table_nr.Text = "5"
+                   f.txt_add_table_description.Text = "IDS"
+                   f.Process_Add_Table()
+                   Dim c = UV121N75.My.MyProject.Forms.Form2
+                   Add_Column(c, "1", "2", "", "12")
+                   Ui.CallOn(c, "Button_Save_Click")
+                   Ui.CallOn(c, "Button_Quit_Click")
+                   f.u011_sample_rate = 11                      ' parcels 1 and 12
+                   Dim v = Run_On_Screen(f, False)
+                   Assert.Equal("03-021-0002", RTrim(v.txt_line_02.Text))
+                   Ui.CallOn(v, "Button_Quit_Click")
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Load_without_the_NC_file_closes_and_gives_up_the_index_lock()
+        Ui.Run(Sub()
+                   Dim work = SampleData.NewWorkFolder()
+                   File.Delete(Path.Combine(work, "U020NC70.USR"))
+                   UV121N75.My.MyProject.Forms.Form1 = Nothing
+                   UV121N75.My.MyProject.Forms.Form1.Show()
+                   Assert.Equal(0, File.ReadAllBytes(Path.Combine(work, "U121NX70.USR"))(0))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Wrong_table_number_and_undefined_item_are_refused_and_quit_unlocks()
         Ui.Run(Sub()
                    Dim f = Start()

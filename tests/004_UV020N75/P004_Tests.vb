@@ -36,6 +36,25 @@ Public Class P004_Tests
     End Sub
 
     <Fact>
+    Public Sub Clearing_every_style_saves_an_empty_format_table()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Ui.CallOn(f, "Button_Format_Click")
+                   Dim s = UV020N75.My.MyProject.Forms.Form3
+                   ' What txt_style_Leave stores when every style's text is erased.
+                   For i = 1 To 256
+                       f.nr_format(i) = ""
+                   Next
+                   Ui.Messages.Clear()
+                   Ui.CallOn(s, "Button_Save_Click")
+                   Assert.Equal({"UV020N75 | Format Data Saved"}, Ui.Messages)
+                   ' Count 0 and the 30 header nulls, no style records.
+                   Assert.Equal(New Byte(31) {}, File.ReadAllBytes(f.nr_pathfile))
+                   Ui.CallOn(s, "Button_Quit_Click")
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Category_with_two_levels_is_added_saved_and_read_back()
         Ui.Run(Sub()
                    Dim f = Start()

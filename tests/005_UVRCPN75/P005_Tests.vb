@@ -66,6 +66,21 @@ Public Class P005_Tests
                    Assert.Equal({968500, 3426200}, CType(Ui.FieldOf(f, "grand_total_value"), Integer()))
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub Quit_while_collecting_saves_no_sorted_recap()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Ui.CallOn(f, "Button_Start_Recap_Click")
+                   Ui.CallOn(UVRCPN75.My.MyProject.Forms.Form2, "Button_Continue_Click")
+                   ' The click reaches Quit at the run's first DoEvents, once "Collecting Data" shows.
+                   f.BeginInvoke(New Action(Sub() Ui.CallOn(f, "Button_Quit_Click")))
+                   Ui.Messages.Clear()
+                   Ui.CallOn(f, "Button_Start_Recap_Click")
+                   Assert.False(File.Exists("UVRECAP.S00"))
+                   Assert.Equal({"UVRCPN75 | Recap Aborted", "UVRCPN75 | Recap Aborted"}, Ui.Messages)
+               End Sub)
+    End Sub
 End Class
 
 End Namespace

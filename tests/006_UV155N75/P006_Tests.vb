@@ -79,6 +79,16 @@ Public Class P006_Tests
                    Assert.Equal(-1, f.ListBox1.FindString(" 007"))
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub Load_without_the_NC_file_closes_and_gives_up_the_index_lock()
+        Ui.Run(Sub()
+                   Dim work = SampleData.NewWorkFolder()
+                   File.Delete(Path.Combine(work, "U020NC70.USR"))
+                   Start()
+                   Assert.Equal(0, CInt(File.ReadAllBytes(Path.Combine(work, "U155NX70.USR"))(0)))
+               End Sub)
+    End Sub
 End Class
 
 End Namespace

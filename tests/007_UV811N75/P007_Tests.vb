@@ -87,6 +87,17 @@ Public Class P007_Tests
         Assert.DoesNotContain("Record 1", report)
         Assert.Contains("/YES /VALGEN=" & work & "\UVBP811.001", IO.File.ReadAllText(Path.Combine(work, "printed.txt")))
     End Sub
+
+    <Fact>
+    Public Sub Load_without_the_NC_file_closes_and_gives_up_the_index_lock()
+        Ui.Run(Sub()
+                   Dim work = SampleData.NewWorkFolder()
+                   IO.File.Delete(Path.Combine(work, "U020NC70.USR"))
+                   My.MyProject.Forms.Form1 = Nothing
+                   My.MyProject.Forms.Form1.Show()
+                   Assert.Equal(0, CInt(IO.File.ReadAllBytes(Path.Combine(work, "U811NX70.USR"))(0)))
+               End Sub)
+    End Sub
 End Class
 
 End Namespace

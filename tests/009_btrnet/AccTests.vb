@@ -68,6 +68,8 @@ Public Class B009_AccTests
         Assert.Equal("EVANS-JONES".PadRight(20), got("CUST.NAME"))
         Assert.Equal(70000, got("CUST.VALUE"))
         Assert.Contains("|A005  EVANS-JONES         \03\00p\11\01\00|", File.ReadAllText(dir & "cust.btr"))
+        ' A key that cannot be built is reported, not taken as updated.
+        Assert.Equal(10000S, db.Update(New Hashtable From {{"CUST.AREA", "x"}, {"CUST.NAME", "EVANS"}}, 1, New Hashtable From {{"CUST.VALUE", 1}}))
 
         ' Delete takes the record just read; the next read goes on after it.
         key = New Hashtable From {{"CODE", "A002"}}
@@ -97,6 +99,9 @@ Public Class B009_AccTests
         ' A new row whose insert fails (AREA is no number) gives 1; a row short of columns gives 2.
         File.WriteAllText(dir & "bad.txt", head & "A007" & vbTab & "FOX" & vbTab & "x" & vbTab & "5" & vbCrLf)
         Assert.Equal(1S, imp.TAB_delimited_ASCII(db, dir & "bad.txt"))
+        ' A later row that updates keeps the failure reported.
+        File.WriteAllText(dir & "mixed.txt", head & "A007" & vbTab & "FOX" & vbTab & "x" & vbTab & "5" & vbCrLf & "A002" & vbTab & "JONES" & vbTab & "1" & vbTab & "998" & vbCrLf)
+        Assert.Equal(1S, imp.TAB_delimited_ASCII(db, dir & "mixed.txt"))
         File.WriteAllText(dir & "short.txt", head & "A008" & vbTab & "FOX" & vbCrLf)
         Assert.Equal(2S, imp.TAB_delimited_ASCII(db, dir & "short.txt"))
         key = New Hashtable From {{"CODE", "A007"}}

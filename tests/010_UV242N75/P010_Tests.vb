@@ -187,6 +187,25 @@ Public Class P010_Tests
                    Assert.Equal(225.0F, CSng(Ui.FieldOf(r, "MKT_ESTIM")))
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub A_comps_empty_picklist_value_gets_a_distance_and_no_adjustment()
+        Ui.Run(Sub()
+                   UV242N75.My.MyProject.Forms.Form3 = Nothing
+                   Dim r = UV242N75.My.MyProject.Forms.Form3
+                   Dim setField = Sub(name As String, value As Object) r.GetType().GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(r, value)
+                   r.PARM(22) = "1"                              ' Minkowski 1
+                   r.C_CARD(1) = "1" : r.C_TYPE(1) = 7           ' a picklist factor
+                   r.SelTyp(1) = 1 : r.SELWGT(1) = "10"
+                   r.AdjTyp(1) = 1 : r.ADJUS(1) = "100"
+                   r.S_FAC(1) = "B"                              ' subject "B", the comp has none
+                   r.FF(1) = "" : r.C_FAC(1, 1) = ""
+                   setField("TDIST", 5.0F)                       ' left from the sale before
+                   r.compdist()
+                   Assert.Equal(660.0F, CSng(Ui.FieldOf(r, "TDIST")))   ' 10 * (66 - 0)
+                   Assert.Equal(0, CInt(r.AdjustCalc(1, 1)))
+               End Sub)
+    End Sub
 End Class
 
 End Namespace

@@ -80,6 +80,17 @@ Public Class P011_Tests
     End Sub
 
     <Fact>
+    Public Sub Sample_rate_11_over_all_parcels_prints_to_the_last_parcel()
+        Ui.Run(Sub()
+                   Dim f = Start(1)
+                   f.u011_find_nr = 0                           ' all twelve parcels
+                   f.u011_sample_rate = 11                      ' parcels 1 and 12
+                   Assert.Equal(2, PrintedPages(f).Count)
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("rtn failed"))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Value_table_line_prints_the_element_of_the_matching_row()
         Ui.Run(Sub()
                    ' The shipped value table 1: a NAME element for each parcel id.

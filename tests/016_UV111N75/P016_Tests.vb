@@ -110,6 +110,30 @@ Public Class P016_Tests
                    Assert.Equal(CByte(0), UV111N75.My.MyProject.Forms.Form2.ud_card_type(1))
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub A_value_refused_by_the_range_check_is_not_saved()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Ui.CallOn(UV111N75.My.MyProject.Forms.Form2, "Button_Quit_Click")
+                   f.ListBox1.SelectedIndex = 0
+                   Ui.CallOn(f, "Button_Run_Click")
+                   Dim r = UV111N75.My.MyProject.Forms.Form3
+                   Ui.CallOn(r, "Button_Next_Click")
+                   Dim acres = Val(r.Panel1_Textbox2.Text)
+                   ' 1000 lies outside 1-100: Cancel puts the old value back, and Save keeps it.
+                   r.Panel1_Textbox2.Text = "1000"
+                   Ui.Answers.Enqueue(DialogResult.Cancel)
+                   Ui.CallOn(r, "Panel1_Textbox2_Leave")
+                   Ui.CallOn(r, "Button_Save_Click")
+                   Ui.CallOn(r, "Button_Quit_Click")
+                   Ui.CallOn(f, "Button_Run_Click")
+                   r = UV111N75.My.MyProject.Forms.Form3
+                   Ui.CallOn(r, "Button_Next_Click")
+                   Assert.Equal("01-001-0001", RTrim(r.Panel1_Textbox1.Text))
+                   Assert.Equal(acres, Val(r.Panel1_Textbox2.Text))
+               End Sub)
+    End Sub
 End Class
 
 End Namespace

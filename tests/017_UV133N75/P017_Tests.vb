@@ -215,6 +215,37 @@ Public Class P017_Tests
     End Function
 
     <Fact>
+    Public Sub Copy_finished_by_leaving_the_description_box_copies_the_table()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Pick(f, "001")
+                   Ui.CallOn(f, "Button_Copy_Click")
+                   f.txt_add_table_nr.Text = "9"
+                   Ui.CallOn(f, "txt_add_table_nr_Leave")
+                   f.txt_add_table_description.Text = "Copy of 1"
+                   Ui.CallOn(f, "txt_add_table_description_Leave")
+                   Assert.Equal(File.ReadAllBytes(f.data_path & "U133N001"), File.ReadAllBytes(f.data_path & "U133N009"))
+                   Assert.Equal("Copy of 1", RTrim(Mid(f.univers_index_line(9), 1, 39)))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub A_bad_index_record_still_lets_the_lock_be_released()
+        Ui.Run(Sub()
+                   Dim index = Path.Combine(SampleData.NewWorkFolder(), "U133NX70.USR")
+                   Dim bytes = File.ReadAllBytes(index)
+                   bytes(1 + 2 + 79 + 1 + 1) = CByte(AscW("X"))   ' table number "001" of the first record made "0X1"
+                   File.WriteAllBytes(index, bytes)
+                   Ui.Messages.Clear()
+                   Dim f = Reload()
+                   Assert.Contains(Ui.Messages, Function(m) m.Contains("Load_Table rtn failed"))
+                   Assert.Equal(CByte(f.lsn), File.ReadAllBytes(index)(0))
+                   f.Unlock_univers_index_Index()
+                   Assert.Equal(0, File.ReadAllBytes(index)(0))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Run_writes_the_table_number_into_the_station_block()
         Ui.Run(Sub()
                    Dim f = Start()

@@ -91,6 +91,28 @@ Public Class P021_Tests
                    Assert.Equal(12, CInt(Ui.FieldOf(f4, "Cases")))
                End Sub)
     End Sub
+
+    ''' <summary>Station sample rate 11 keeps parcels 1 and 12: the last one's step of 11 base
+    ''' reads would carry the progress bar past its maximum (12 records).</summary>
+    <Fact>
+    Public Sub Report_with_a_sample_rate_counts_the_last_parcel()
+        Dim work = SampleData.NewWorkFolder()
+        Dim u = File.ReadAllBytes(Path.Combine(work, "U011NS70.USR"))
+        u(400 + 5) = 11                                  ' station 1's sample rate
+        File.WriteAllBytes(Path.Combine(work, "U011NS70.USR"), u)
+        Ui.Run(Sub()
+                   New_Forms()
+                   Dim f1 = Add_Table_3()
+                   f1.ListBox1.SelectedIndex = 0
+                   Ui.CallOn(f1, "Button_Run_Click")
+                   Dim f4 = My.MyProject.Forms.Form4
+                   f4.PrintDocument1.PrintController = New PreviewPrintController
+                   Ui.Messages.Clear()
+                   Ui.CallOn(f4, "Button_Start_Click")
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("failed"))
+                   Assert.Equal(2, CInt(Ui.FieldOf(f4, "Cases")))
+               End Sub)
+    End Sub
 End Class
 
 End Namespace

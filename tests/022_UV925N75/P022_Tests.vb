@@ -138,6 +138,44 @@ Public Class P022_Tests
         Assert.Equal({"00000301.JPG", "00000302.JPG", "00000601.JPG", "00000701.JPG", "00000801.JPG", "00000802.JPG", "00000901.JPG", "00001001.JPG", "00001101.JPG", "00001201.JPG"}, listed)
     End Sub
 
+    ''' <summary>With the SNAP folder gone the run stops with a message; the check log and the
+    ''' lists already begun are closed, so what they hold reaches the disk.</summary>
+    <Fact>
+    Public Sub Missing_graphics_without_a_graphic_folder_closes_the_log_and_the_lists()
+        Dim work = SampleData.NewWorkFolder()
+        Directory.Delete(Path.Combine(work, "SNAP"), True)
+        Ui.Run(Sub()
+                   Dim f1 = Start()
+                   f1.ListBox1.SelectedIndex = 2
+                   Ui.CallOn(f1, "Button_Select_Click")
+                   Ui.CallOn(My.MyProject.Forms.Form7, "Button_Missing_Click")
+                   Ui.Messages.Clear()
+                   Ui.CallOn(My.MyProject.Forms.Form10, "Button_Start_Click")
+                   Assert.Contains(Ui.Messages, Function(m) m.Contains("Button_Start_Click rtn failed"))
+                   Ui.CallOn(My.MyProject.Forms.Form10, "Button_Quit_Click")
+                   Ui.CallOn(My.MyProject.Forms.Form7, "Button_Quit_Click")
+               End Sub)
+        Assert.Contains("***Start Missing Graphic Files", IO.File.ReadAllLines(Path.Combine(work, "DBCHECK.TXT")))
+        Assert.StartsWith("""GIS FILENAME""", IO.File.ReadAllText(Path.Combine(work, "GIS", "MISSING.TXT")))
+    End Sub
+
+    ''' <summary>A module listed in VERSINFO.TXT but not installed shows no version and is marked
+    ''' different, whatever the module read before it showed.</summary>
+    <Fact>
+    Public Sub Module_versions_mark_a_module_that_is_not_installed()
+        Dim work = SampleData.NewWorkFolder()
+        IO.File.Copy(GetType(UV925N75.Form1).Assembly.Location, Path.Combine(work, "exe", "UV040N75.EXE"))
+        Ui.Run(Sub()
+                   Dim f1 = Start()
+                   f1.ListBox1.SelectedIndex = 1
+                   Ui.CallOn(f1, "Button_Select_Click")
+                   Dim rows = My.MyProject.Forms.Form3.ListBox1.Items.Cast(Of String)().ToArray()
+                   Assert.Contains(rows, Function(r) r.Contains("UV040N75.EXE") AndAlso Not r.EndsWith("Yes"))
+                   Assert.Contains(rows, Function(r) r.Contains("UV050N75.EXE") AndAlso r.EndsWith("Yes"))
+                   Ui.CallOn(My.MyProject.Forms.Form3, "Button_Quit_Click")
+               End Sub)
+    End Sub
+
     ''' <summary>Find Next searches down to the file's last line, and the listing prints it.</summary>
     <Fact>
     Public Sub Fatal_error_file_is_listed_and_Find_reaches_the_last_line()

@@ -66,6 +66,8 @@ Partial Public Class Form4
             Print_Statistical_Summary(e, yPos, count, leftMargin, topMargin, blackPen)
         Catch ex As Exception
             MsgBox("PrintDocument1_PrintPage rtn failed: " & ex.ToString)
+        Finally
+            blackPen.Dispose()
         End Try
     End Sub
 

@@ -565,6 +565,7 @@ Public Class Form1
 
 
         Catch ex As Exception
+            FileClose(1)
             MsgBox("Load_Table rtn failed: " & ex.ToString)
         End Try
     End Sub
@@ -614,6 +615,7 @@ Public Class Form1
             FileClose(1)
 
         Catch ex As Exception
+            FileClose(1)
             MsgBox("error in Process_Factor_Formats rtn " & ex.ToString)
         End Try
     End Sub
@@ -717,6 +719,7 @@ Public Class Form1
             FileClose(1)
             FileClose(2)
         Catch ex As Exception
+            FileClose(1, 2)
             MsgBox("error in Process_Level_Names rtn " & ex.ToString)
         End Try
     End Sub
@@ -806,6 +809,7 @@ Public Class Form1
             FileClose(1)
             FileClose(2)
         Catch ex As Exception
+            FileClose(1, 2)
             MsgBox("error in Process_Factor_Names rtn " & ex.ToString)
         End Try
     End Sub

@@ -291,6 +291,12 @@ Partial Public Class Form3
                 tsl6 = Form1.nf_level_seg(arg_ind(which_arg) - 1, arg_value(which_arg) - 1)
                 ncl = Form1.nf_cat_levels(arg_ind(which_arg) - 1, arg_value(which_arg) - 1)
             End If
+            If arg_resolved_value(which_arg) < 0 Or arg_resolved_value(which_arg) >= ncl Then
+                disp_error_msg_txt = "Level Value outside Item's Level Count"
+                disp_error_msg_variable = arg_resolved_value(which_arg)
+                Display_Error_Msg()
+                Exit Sub
+            End If
             'REM -- get character name
             update_arg_value = Form1.nl_name(tsl6 - 1, arg_resolved_value(which_arg))
             which_arg = 1

@@ -369,6 +369,12 @@ Partial Public Class Form3x
                 temp_level_seg = Form1.nf_level_seg(arg_ind(which_arg) - 1, arg_value(which_arg) - 1)
                 temp_cat_levels = Form1.nf_cat_levels(arg_ind(which_arg) - 1, arg_value(which_arg) - 1)
             End If
+            If arg_resolved_value(which_arg) < 0 Or arg_resolved_value(which_arg) >= temp_cat_levels Then
+                disp_error_msg_txt = "Level Value outside Item's Level Count"
+                disp_error_msg_variable = arg_resolved_value(which_arg)
+                Display_Error_Msg()
+                Exit Sub
+            End If
             ' The level's value is taken from the item's level segment row, at the column given by
             ' argument 2's resolved value. It is then stored into argument 1.
             update_arg_value = Form1.nl_value(temp_level_seg - 1, arg_resolved_value(which_arg))

@@ -165,6 +165,10 @@ Partial Public Class Form2
             End If
 
         Catch ex As Exception
+            If import_file_opened Then
+                FileClose(1)
+                import_file_opened = False
+            End If
             MsgBox("Process_Import_Value_Table rtn failed: " & ex.ToString)
         End Try
     End Sub

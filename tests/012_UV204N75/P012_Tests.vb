@@ -66,6 +66,47 @@ Public Class P012_Tests
     End Sub
 
     <Fact>
+    Public Sub Export_that_fails_does_not_take_the_next_export()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Add_Table(f, 1, 1)
+                   Dim t = UV204N75.My.MyProject.Forms.Form2
+                   t.ud_row_count = 0
+                   t.Unload_Table()
+                   Add_Table(f, 2, 1)
+                   Ui.Messages.Clear()
+                   f.dialog_export_pathfile = Path.Combine(f.data_path, "vt1.txt")
+                   f.ul = 1
+                   t.Process_Export_Value_Table()
+                   Assert.Contains(Ui.Messages, Function(m) m.Contains("Process_Export_Value_Table rtn failed"))
+                   f.dialog_export_pathfile = Path.Combine(f.data_path, "vt2.txt")
+                   f.ul = 2
+                   t.Process_Export_Value_Table()
+                   Assert.Equal("2,1,2,3", File.ReadAllLines(f.dialog_export_pathfile)(0))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Import_that_fails_does_not_take_the_next_import()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Add_Table(f, 1, 1)
+                   Dim t = UV204N75.My.MyProject.Forms.Form2
+                   Dim import = Path.Combine(f.data_path, "vt1.txt")
+                   File.WriteAllText(import, "1,1,2,3" & vbCrLf & "10,x,2,3" & vbCrLf)
+                   f.dialog_import_pathfile = import
+                   f.ul = 1
+                   Ui.Messages.Clear()
+                   t.Process_Import_Value_Table()
+                   Assert.Contains(Ui.Messages, Function(m) m.Contains("Process_Import_Value_Table rtn failed"))
+                   File.WriteAllText(import, "1,1,2,3" & vbCrLf & "10,7,8,9" & vbCrLf & "10,1,1,1" & vbCrLf & "20,4,5,6" & vbCrLf & "20,1,1,1" & vbCrLf)
+                   t.Process_Import_Value_Table()
+                   t.Load_Table()
+                   Assert.Equal(CShort(9), t.ud_element(0, 2, 0))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Sorting_row_headers_moves_the_cells_with_them()
         Ui.Run(Sub()
                    Dim f = Start()

@@ -120,6 +120,17 @@ Public Class P014_Tests
         Assert.Contains(Ui.Messages, Function(m) m.Contains("2-32767"))
         Assert.Equal(before, Block(work))
     End Sub
+
+    <Fact>
+    Public Sub Start_without_the_card_file_frees_the_selfil_lock_it_took()
+        Dim work = SampleData.NewWorkFolder()
+        IO.File.Delete(Path.Combine(work, "U020NC70.USR"))
+        Ui.Run(Sub()
+                   My.MyProject.Forms.Form1 = Nothing
+                   Dim f1 = My.MyProject.Forms.Form1
+               End Sub)
+        Assert.Equal(0, IO.File.ReadAllBytes(Path.Combine(work, "U095NX70.USR"))(0))
+    End Sub
 End Class
 
 End Namespace

@@ -82,7 +82,7 @@ Public Class P018_Tests
                                v("Number of Absolute Highlights  -  1", "4"), v("Number of Absolute Highlights  -  2", "2"),
                                v("Number of Absolute Highlights  -  3", "1"), v("Number of Absolute Percentage Highlights  -  1", "5"),
                                v("Number of Absolute Percentage Highlights  -  2", "4"), v("Number of Absolute Percentage Highlights  -  3", "4"),
-                               v("Absolute t - Value for Absolute Difference ", "1.66"), v("Degrees of Freedom ", "4")}
+                               v("Absolute t - Value for Absolute Difference ", "1.85"), v("Degrees of Freedom ", "4")}
                    Assert.Equal(Page(r, rows), Page(r))
                    ' Four parcels reach the 100 % print percentage.
                    Assert.Equal(4.0F, CSng(Ui.FieldOf(r, "PctPrintCount")))

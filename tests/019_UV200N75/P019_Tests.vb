@@ -98,6 +98,63 @@ Public Class P019_Tests
                    Assert.Equal("BETA", CType(Ui.FieldOf(r, "uit_element"), Object(,,,))(0, 1, 0, 0))
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub Print_of_a_storage_value_by_its_own_width_and_by_a_format_number_goes_on()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   Ui.CallOn(f, "Button_Start_Click")
+                   Dim r = UV200N75.My.MyProject.Forms.Form3
+                   Dim lines = {"s 1 31 ABC", "s 2 30 1234", "P 031 00 256  <", "P 030 00 001  <"}
+                   For i = 0 To lines.Length - 1
+                       r.univers_data(i + 1) = lines(i)
+                   Next
+                   r.current_command_seq_nr = 1
+                   Ui.Messages.Clear()
+                   ' a failure would offer to quit the run: No goes on to the next line
+                   For i = 1 To 4
+                       Ui.Answers.Enqueue(DialogResult.No)
+                   Next
+                   For i = 0 To lines.Length - 1
+                       r.Execute_Commands()
+                   Next
+                   Ui.Answers.Clear()
+                   ' width 00 takes the value's own length; format 1 (###,###,###) takes its 32 characters
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("failed"))
+                   Assert.Equal("ABC" & "1,234".PadLeft(11).PadRight(32), CStr(Ui.FieldOf(r, "print_buffer")))
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub Nearest_row_to_a_key_below_the_first_header_is_the_first_row()
+        Ui.Run(Sub()
+                   Dim f = Start()
+                   ' value table 1: rows 10 and 20 (Short, nearest), one direct column, one Short element
+                   Dim hdr = Function(v As Integer) New Byte() {CByte(v), 0}.Concat(New Byte(21) {})
+                   File.WriteAllBytes(f.data_path & "U202N001.USR", {2, 1, 2, 2}.Select(Function(b) CByte(b)).Concat(System.Text.Encoding.ASCII.GetBytes("ROW".PadRight(8, Chr(0)))) _
+                       .Concat({1, 1, 2, 0}.Select(Function(b) CByte(b))).Concat(New Byte(7) {}).Concat({2, 1, 1, 1}.Select(Function(b) CByte(b))) _
+                       .Concat(New Byte(139) {}).Concat(hdr(10)).Concat(hdr(20)).Concat(hdr(1)).ToArray())
+                   File.WriteAllBytes(f.data_path & "U202N001", {100, 0, 200, 0}.Select(Function(b) CByte(b)).ToArray())
+                   Ui.CallOn(f, "Button_Start_Click")
+                   Dim r = UV200N75.My.MyProject.Forms.Form3
+                   Dim lines = {"s 2 30 0", "( a1", "t a1 030 a2 a1 a1"}
+                   For i = 0 To lines.Length - 1
+                       r.univers_data(i + 1) = lines(i)
+                   Next
+                   r.current_command_seq_nr = 1
+                   Ui.Messages.Clear()
+                   For i = 1 To 2
+                       Ui.Answers.Enqueue(DialogResult.No)
+                   Next
+                   For i = 0 To lines.Length - 1
+                       r.Execute_Commands()
+                   Next
+                   Ui.Answers.Clear()
+                   ' key 2 lies below the first header: its nearest row is row 10
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("failed"))
+                   Assert.Equal(CObj(CShort(100)), r.univers_data_ms(30))
+               End Sub)
+    End Sub
 End Class
 
 End Namespace

@@ -11,6 +11,7 @@ Partial Public Class Form3
     ''' </summary>
     Public Sub printdata2(ByVal sender As Object, ByVal e As Object)
         Dim x, y, Num_comps As Integer
+        Dim rowFormat As New StringFormat()
         Try
 
 100:            If Not Init Then Init = True
@@ -54,7 +55,7 @@ Partial Public Class Form3
             ' is drawn, so row positions stay the same on pages outside the range.
             what_page_to_print()
             If do_i_print_this_page Then
-                e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
             End If
             count += 1
 
@@ -86,7 +87,7 @@ Partial Public Class Form3
             yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
             what_page_to_print()
             If do_i_print_this_page Then
-                e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
             End If
             count += 1
 
@@ -203,7 +204,7 @@ Partial Public Class Form3
                     yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
                     what_page_to_print()
                     If do_i_print_this_page Then
-                        e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                        e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
                     End If
                     count += 1
 
@@ -217,7 +218,7 @@ Partial Public Class Form3
                         yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
                         what_page_to_print()
                         If do_i_print_this_page Then
-                            e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                            e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
                         End If
                         count += 1
                     End If
@@ -246,7 +247,7 @@ Partial Public Class Form3
                 yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
                 If do_i_print_this_page Then
-                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
                 End If
                 count += 1
 
@@ -261,7 +262,7 @@ Partial Public Class Form3
             yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
             what_page_to_print()
             If do_i_print_this_page Then
-                e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
             End If
             count += 1
 
@@ -276,7 +277,7 @@ Partial Public Class Form3
             yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
             what_page_to_print()
             If do_i_print_this_page Then
-                e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
             End If
             count += 1
 
@@ -298,7 +299,7 @@ Partial Public Class Form3
             yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
             what_page_to_print()
             If do_i_print_this_page Then
-                e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
             End If
             count += 1
 
@@ -329,7 +330,7 @@ Partial Public Class Form3
                 yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
                 If do_i_print_this_page Then
-                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
                 End If
                 count += 1
             End If
@@ -347,7 +348,7 @@ Partial Public Class Form3
                 yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
                 If do_i_print_this_page Then
-                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
                 End If
                 count += 1
             End If
@@ -360,7 +361,7 @@ Partial Public Class Form3
                 yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
                 If do_i_print_this_page Then
-                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
                 End If
                 count += 1
             End If
@@ -372,7 +373,7 @@ Partial Public Class Form3
                 yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
                 If do_i_print_this_page Then
-                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
                 End If
                 count += 1
             End If
@@ -381,7 +382,7 @@ Partial Public Class Form3
             yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
             what_page_to_print()
             If do_i_print_this_page Then
-                e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
             End If
             count += 1
 
@@ -407,7 +408,7 @@ Partial Public Class Form3
                 yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
                 If do_i_print_this_page Then
-                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
                 End If
                 count += 1
 
@@ -428,7 +429,7 @@ Partial Public Class Form3
                     yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
                     what_page_to_print()
                     If do_i_print_this_page Then
-                        e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                        e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
                     End If
                     count += 1
                 Else
@@ -436,7 +437,7 @@ Partial Public Class Form3
                     yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
                     what_page_to_print()
                     If do_i_print_this_page Then
-                        e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                        e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
                     End If
                     count += 1
 
@@ -449,7 +450,7 @@ Partial Public Class Form3
                 yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
                 If do_i_print_this_page Then
-                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
                 End If
                 count += 1
 
@@ -457,7 +458,7 @@ Partial Public Class Form3
                 yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
                 If do_i_print_this_page Then
-                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
                 End If
                 count += 1
 
@@ -475,7 +476,7 @@ Partial Public Class Form3
                 yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
                 If do_i_print_this_page Then
-                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
                 End If
 
                 count += 1
@@ -492,7 +493,7 @@ Partial Public Class Form3
                 yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
                 If do_i_print_this_page Then
-                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                    e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
                 End If
                 count += 1
             End If
@@ -515,7 +516,7 @@ Partial Public Class Form3
             yPos = topMargin + (count * printFont.GetHeight(e.Graphics))
             what_page_to_print()
             If do_i_print_this_page Then
-                e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, New StringFormat())
+                e.Graphics.DrawString(line, printFont, Brushes.Black, leftMargin, yPos, rowFormat)
             End If
 
             ' The page counters advance after the footer is drawn, so the footer shows the
@@ -542,6 +543,8 @@ Partial Public Class Form3
             ' Any exception is shown in a message box and the handler returns normally with
             ' HasMorePages as last set.
             MsgBox("printdata2 rtn failed: " & ex.ToString)
+        Finally
+            rowFormat.Dispose()
         End Try
 
     End Sub

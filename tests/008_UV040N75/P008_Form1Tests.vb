@@ -18,7 +18,7 @@ Public Class P008_Form1Tests
         Return CStr(f.ListBox1.Items(item - 1))
     End Function
 
-    ' Issue 4's check as well: the window fills from the sample data.
+    ' The window also fills from the sample data.
     <Fact>
     Public Sub GetEqual_On_A_Parcel_Id_Shows_Its_Base_Card()
         Ui.Run(Sub()

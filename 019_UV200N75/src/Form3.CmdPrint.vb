@@ -46,17 +46,17 @@ Partial Public Class Form3
                 End If
             End If
 
-            Dim Temp2 As Byte
-            Dim Temp1 As Short
+            Dim cat_levels As Byte
+            Dim level_seg As Short
             If arg_ind(which_arg) = "C" Then
-                Temp1 = Form1.nf_level_seg(Mid(arg_resolved_addr(which_arg), 1, 1) - 1, Mid(arg_resolved_addr(which_arg), 2, 4) - 1)
-                Temp2 = Form1.nf_cat_levels(Mid(arg_resolved_addr(which_arg), 1, 1) - 1, Mid(arg_resolved_addr(which_arg), 2, 4) - 1)
+                level_seg = Form1.nf_level_seg(Mid(arg_resolved_addr(which_arg), 1, 1) - 1, Mid(arg_resolved_addr(which_arg), 2, 4) - 1)
+                cat_levels = Form1.nf_cat_levels(Mid(arg_resolved_addr(which_arg), 1, 1) - 1, Mid(arg_resolved_addr(which_arg), 2, 4) - 1)
             Else
-                Temp1 = Form1.nf_level_seg(arg_ind(which_arg) - 1, arg_value(which_arg) - 1)
-                Temp2 = Form1.nf_cat_levels(arg_ind(which_arg) - 1, arg_value(which_arg) - 1)
+                level_seg = Form1.nf_level_seg(arg_ind(which_arg) - 1, arg_value(which_arg) - 1)
+                cat_levels = Form1.nf_cat_levels(arg_ind(which_arg) - 1, arg_value(which_arg) - 1)
             End If
 
-            If arg_resolved_value(which_arg) < 0 Or arg_resolved_value(which_arg) >= Temp2 Then
+            If arg_resolved_value(which_arg) < 0 Or arg_resolved_value(which_arg) >= cat_levels Then
                 disp_error_msg_txt = "Level Value outside Item's Level Count"
                 disp_error_msg_variable = arg_resolved_value(which_arg)
                 Display_Error_Msg()
@@ -65,7 +65,7 @@ Partial Public Class Form3
 
             ' The item's level segment (1-based) selects the row, and argument 2's resolved value
             ' (0-based, below the item's level count) selects the level.
-            update_arg_value = Form1.nl_value(Temp1 - 1, arg_resolved_value(which_arg))
+            update_arg_value = Form1.nl_value(level_seg - 1, arg_resolved_value(which_arg))
 
             ' Update_Storage_Value writes back through which_arg, so it must point at argument 1
             ' again. The store happens last, so any earlier failure leaves argument 1 unchanged.

@@ -251,7 +251,7 @@ Partial Public Class Form3
 
     Public Sub Cmd_LevelName()
         Dim ncl As Byte
-        Dim tsl6 As Short
+        Dim level_seg As Short
         Try
             If File.Exists(Form1.exe_path & Form1.almond_file) Then
                 Form1.debug_string1 = "Cmd_LevelName"
@@ -285,10 +285,10 @@ Partial Public Class Form3
                 End If
             End If
             If arg_ind(which_arg) = "C" Then
-                tsl6 = Form1.nf_level_seg(Mid(arg_resolved_addr(which_arg), 1, 1) - 1, Mid(arg_resolved_addr(which_arg), 2, 4) - 1)
+                level_seg = Form1.nf_level_seg(Mid(arg_resolved_addr(which_arg), 1, 1) - 1, Mid(arg_resolved_addr(which_arg), 2, 4) - 1)
                 ncl = Form1.nf_cat_levels(Mid(arg_resolved_addr(which_arg), 1, 1) - 1, Mid(arg_resolved_addr(which_arg), 2, 4) - 1)
             Else
-                tsl6 = Form1.nf_level_seg(arg_ind(which_arg) - 1, arg_value(which_arg) - 1)
+                level_seg = Form1.nf_level_seg(arg_ind(which_arg) - 1, arg_value(which_arg) - 1)
                 ncl = Form1.nf_cat_levels(arg_ind(which_arg) - 1, arg_value(which_arg) - 1)
             End If
             If arg_resolved_value(which_arg) < 0 Or arg_resolved_value(which_arg) >= ncl Then
@@ -298,7 +298,7 @@ Partial Public Class Form3
                 Exit Sub
             End If
             'REM -- get character name
-            update_arg_value = Form1.nl_name(tsl6 - 1, arg_resolved_value(which_arg))
+            update_arg_value = Form1.nl_name(level_seg - 1, arg_resolved_value(which_arg))
             which_arg = 1
             Update_Storage_Value()
         Catch objException As Exception

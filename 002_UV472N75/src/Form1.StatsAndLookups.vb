@@ -9,23 +9,23 @@ Partial Public Class Form1
 	Sub MannWhitneyTest(ByVal SalesInStudy, ByRef AssessmentDiffTestResult)
 		
 		Dim _AssessmentCount As Integer 'AssessmentCount is number of assessments
-		Dim _vitalityCount As Integer 'VitalityCount is number of vitality scores
+		Dim _UnorderedCount As Integer 'UnorderedCount is number of unordered assessments
 		Dim OrderedAssessment As Byte
-		Dim PrevAssessment As Single
+		Dim NextScore As Single
 		Dim k As Integer
-		Dim _Assessment As Single
+		Dim _PrevScore As Single
 		Dim Rank As Single
 		
 		_AssessmentCount = 0
-		_vitalityCount = 0
+		_UnorderedCount = 0
 		
-		PrevAssessment = 0
+		NextScore = 0
 		
 		' This value never matches a real score, so the first record never counts as a tie with
 		' the one before it.
-		_Assessment = -999999.0#
+		_PrevScore = -999999.0#
 		
-		Dim _VitalityScore As Single
+		Dim _Score As Single
 		Dim n As Single, NS As Integer
 		Dim NL As Integer
 		Dim Ws As Single
@@ -42,13 +42,13 @@ Partial Public Class Form1
 				' Each record is 5 bytes: a 4-byte Single score, then a 1-byte ordered flag.
 				' Positions are 1-based, so record 3 starts at byte 11.
 				Seek(16, ((k - 1) * 5) + 1)
-				FileGet(16, _VitalityScore)
+				FileGet(16, _Score)
 				FileGet(16, OrderedAssessment)
 				
 				' The rank is the record's position, so ranks follow file order.
 				Rank = k
 				
-				If _VitalityScore = _Assessment Then
+				If _Score = _PrevScore Then
 					' The score equals the previous record's score, so the rank moves down half a
 					' step.
 					Rank = Rank - 0.5
@@ -58,8 +58,8 @@ Partial Public Class Form1
 					' This reads the score of record k+1. Equal scores move the rank up half a
 					' step.
 					Seek(16, ((k) * 5) + 1)
-					FileGet(16, PrevAssessment)
-					If _VitalityScore = PrevAssessment Then
+					FileGet(16, NextScore)
+					If _Score = NextScore Then
 						Rank = Rank + 0.5
 					End If 
 				End If 
@@ -75,33 +75,33 @@ Partial Public Class Form1
 					
 					'perform some actions with an UNordered assessment, such as...
 					Wl = Wl + Rank
-					_vitalityCount = _vitalityCount + 1
+					_UnorderedCount = _UnorderedCount + 1
 					
 				End If 
 				
-				_Assessment = _VitalityScore
+				_PrevScore = _Score
 				
 			Next k
 			
-			If _AssessmentCount < _vitalityCount Then
+			If _AssessmentCount < _UnorderedCount Then
 				NS = _AssessmentCount
-				NL = _vitalityCount
+				NL = _UnorderedCount
 			Else
-				NS = _vitalityCount
+				NS = _UnorderedCount
 				NL = _AssessmentCount
 			End If 
 			
 			' U for the ordered group. With 3 ordered, 4 unordered and Ws = 10: 12 + 6 - 10 = 8.
-			U = (_AssessmentCount * _vitalityCount) + (_AssessmentCount * (_AssessmentCount + 1) / 2#) - Ws
+			U = (_AssessmentCount * _UnorderedCount) + (_AssessmentCount * (_AssessmentCount + 1) / 2#) - Ws
 			
 			' Samples above the U table's range use the normal approximation, with mean n1*n2/2
 			' and variance n1*n2*(n1+n2+1)/12.
 			If NS > 8 Or NL > 20 Then
 				'calculate standardized test statistic
-				z = (U - (_AssessmentCount * _vitalityCount) / 2#) / Math.Sqrt( (_AssessmentCount * _vitalityCount * (_AssessmentCount + _vitalityCount + 1)) / 12#)
+				z = (U - (_AssessmentCount * _UnorderedCount) / 2#) / Math.Sqrt( (_AssessmentCount * _UnorderedCount * (_AssessmentCount + _UnorderedCount + 1)) / 12#)
 				zTableLookup(z, AssessmentDiffTestResult)
 			ElseIf NL > 8 Then 
-				UPrime = (_AssessmentCount * _vitalityCount) - U
+				UPrime = (_AssessmentCount * _UnorderedCount) - U
 				' The table is checked against the smaller of U and n1*n2 - U.
 				If U < UPrime Then
 					n = U

@@ -20,7 +20,7 @@ Partial Public Class Form1
             Dim line_nr_sf As Integer = 0
             Dim line_position As Single = 10                            'first line position of text
             Dim starting_point As Single = 50
-            Using selfil_line As Pen = New Pen(Color.Black, 1) '11/22/2015
+            Using blackPen As Pen = New Pen(Color.Black, 1) '11/22/2015
             Dim processed_ctypes As String
             Dim next_field_format As String
 
@@ -30,7 +30,7 @@ Partial Public Class Form1
                 e.HasMorePages = False
 
                 next_line_pos = e.MarginBounds.Height / printFont.GetHeight(e.Graphics)
-                Print_Top_Header_Detail(e, line_y_position, line_nr_sf, line_position, starting_point, selfil_line)
+                Print_Top_Header_Detail(e, line_y_position, line_nr_sf, line_position, starting_point, blackPen)
                 line = Space(1) + "Line Detail"
                 '-----------------------------------------------------
                 line_y_position = starting_point + (line_nr_sf * printFont.GetHeight(e.Graphics))
@@ -46,7 +46,7 @@ Partial Public Class Form1
                 If do_i_print_this_page = True Then
                     ' The rule runs 775 units right from line_position, from 10 to 785. In the
                     ' default page unit for printing that is 7.75 inches.
-                    e.Graphics.DrawLine(selfil_line, line_position, line_y_position, line_position + 775, line_y_position)
+                    e.Graphics.DrawLine(blackPen, line_position, line_y_position, line_position + 775, line_y_position)
                 End If
                 line_nr_sf = line_nr_sf + 1
 
@@ -276,7 +276,7 @@ Partial Public Class Form1
                     line_y_position = starting_point + (line_nr_sf * printFont.GetHeight(e.Graphics))
                     what_page_to_print()
                     If do_i_print_this_page = True Then
-                        e.Graphics.DrawLine(selfil_line, line_position, line_y_position, line_position + 775, line_y_position)
+                        e.Graphics.DrawLine(blackPen, line_position, line_y_position, line_position + 775, line_y_position)
                     End If
                     line_nr_sf = line_nr_sf + 1
                     '-----------------------------------------------------
@@ -444,7 +444,7 @@ Partial Public Class Form1
                 line_y_position = starting_point + (line_nr_sf * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
                 If do_i_print_this_page = True Then
-                    e.Graphics.DrawLine(selfil_line, line_position, line_y_position, line_position + 775, line_y_position)
+                    e.Graphics.DrawLine(blackPen, line_position, line_y_position, line_position + 775, line_y_position)
                 End If
                 line_nr_sf = line_nr_sf + 1
                 '--------------------------------------------------------------------------

@@ -316,7 +316,7 @@ Partial Public Class Form3
                 ' The limits apply only when a low bound is set; the high bound is tested only
                 ' after the low bound passes.
                 ' A numeric item compares as a number: with range 1-100, 20 passes and 1000 fails.
-                Dim numeric As Boolean = Form1.nf_type(which_card - 1, which_item - 1) <> 1 AndAlso IsNumeric(update_live_data_text)
+                Dim numeric As Boolean = Form1.nf_type(which_card - 1, which_item - 1) <> btrnet.Cnst.FT.ALPHA AndAlso IsNumeric(update_live_data_text)
                 If Form2.ud_range_low(which_textbox) <> Nothing Then
                     If If(numeric, Val(update_live_data_text) >= Val(range_low), update_live_data_text >= range_low) Then
                         If If(numeric, Val(update_live_data_text) <= Val(range_high), update_live_data_text <= range_high) Then

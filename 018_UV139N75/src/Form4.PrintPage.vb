@@ -84,12 +84,12 @@ Partial Public Class Form4
     Private Function Factor_Value(ByVal c As Integer, ByVal i As Integer) As Double
         Dim field As String = Mid(Form1.rtn.DBuf(c), Form1.nf_pos(c - 1, i - 1), Form1.nf_size(c - 1, i - 1))
         Select Case Form1.nf_type(c - 1, i - 1)
-            Case 1 : Return Val(Form1.rtn.WipeOut(field))
-            Case 2 : Return Form1.rtn.Convert_String_to_Integer(field)
-            Case 3 : Return Form1.rtn.Convert_String_to_Single(field)
-            Case 4 : Return Form1.rtn.Convert_String_to_Double(field)
-            Case 5, 7 : Return Asc(field)
-            Case 9 : Return Form1.rtn.Convert_String_to_True_Integer(field)
+            Case btrnet.Cnst.FT.ALPHA : Return Val(Form1.rtn.WipeOut(field))
+            Case btrnet.Cnst.FT.INTEGER : Return Form1.rtn.Convert_String_to_Integer(field)
+            Case btrnet.Cnst.FT.SINGLE : Return Form1.rtn.Convert_String_to_Single(field)
+            Case btrnet.Cnst.FT.DOUBLE : Return Form1.rtn.Convert_String_to_Double(field)
+            Case btrnet.Cnst.FT.BYTE, btrnet.Cnst.FT.DTE : Return Asc(field)
+            Case btrnet.Cnst.FT.BI : Return Form1.rtn.Convert_String_to_True_Integer(field)
         End Select
         Return 0
     End Function
@@ -167,10 +167,10 @@ Partial Public Class Form4
         Dim i As Integer = Form2.ud_diff_item_nr
         Dim field As String
         Select Case Form1.nf_type(c - 1, i - 1)
-            Case 2 : field = Form1.rtn.Convert_Integer_to_String(CShort(DIFF))
-            Case 3 : field = Form1.rtn.Convert_Single_to_String(CSng(DIFF))
-            Case 4 : field = Form1.rtn.Convert_Double_to_String(DIFF)
-            Case 9 : field = Form1.rtn.Convert_True_Integer_to_String(CInt(DIFF))
+            Case btrnet.Cnst.FT.INTEGER : field = Form1.rtn.Convert_Integer_to_String(CShort(DIFF))
+            Case btrnet.Cnst.FT.SINGLE : field = Form1.rtn.Convert_Single_to_String(CSng(DIFF))
+            Case btrnet.Cnst.FT.DOUBLE : field = Form1.rtn.Convert_Double_to_String(DIFF)
+            Case btrnet.Cnst.FT.BI : field = Form1.rtn.Convert_True_Integer_to_String(CInt(DIFF))
             Case Else : field = Form1.rtn.Pad_With_Nulls(Format(DIFF, "0.00"), Form1.nf_size(c - 1, i - 1))
         End Select
         Mid(Form1.rtn.DBuf(c), Form1.nf_pos(c - 1, i - 1), Form1.nf_size(c - 1, i - 1)) = field

@@ -97,7 +97,7 @@ Partial Public Class Form2a
         If list.SelectedIndex >= 0 Then list.TopIndex = list.SelectedIndex
     End Sub
 
-    Private Sub lb_srch_card_type12_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
+    Private Sub lb_srch_card_type1_2_SelectedValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) _
         Handles lb_srch_card_type1.SelectedValueChanged, lb_srch_card_type2.SelectedValueChanged
         Dim list As ListBox = CType(sender, ListBox)
         Dim n As Integer = IIf(list Is lb_srch_card_type1, 1, 2)

@@ -170,7 +170,7 @@ Public Class Form2
     ''' Lists the lines; ud and the ud_* items of line ud are kept for the dialog that calls it.
     ''' </summary>
     Public Sub Populate_List_Box()
-        Dim i As Integer = ud
+        Dim saved_ud As Integer = ud
         ListBox1.BeginUpdate()
         ListBox1.Items.Clear()
         For ud = 1 To univers_data_max_tables
@@ -178,7 +178,7 @@ Public Class Form2
             ListBox1.Items.Add(Format(ud, "000") & "  " & Format(ud_start_row, "000") & "  " & Format(ud_start_col, "000") & "  " & ud_item_type & "  " & RTrim(ud_data))
         Next ud
         ListBox1.EndUpdate()
-        ud = i
+        ud = saved_ud
         If ud <= univers_data_max_tables Then Update_UD_Items_From_Table()
     End Sub
 

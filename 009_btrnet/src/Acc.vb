@@ -622,13 +622,13 @@ Public Class Acc
         Dim xfile_rec As Str_XFile
         Dim str_xfield As Str_XField
         Dim var_key As XField_key_4
-        Dim var_key_attr_sum As Short
+        Dim var_op As Short
         Dim pos_block As String
 
         Dim var_bool As Boolean
         Dim var_data_pointer As IntPtr
         Dim var_file_pointer As IntPtr
-        Dim var_key_buffer_lng As Short
+        Dim var_key_nr As Short
 
         return_code = 0
 
@@ -638,14 +638,14 @@ Public Class Acc
         var_data_pointer = Marshal.AllocHGlobal(DBL.XFIELD)
         ' The record length comes from the field with the highest offset. The search starts at key
         ' (file id, offset 32000, dec 0) and walks to lower offsets with GETPREVIOUS.
-        var_key_attr_sum = OC.GETGREATEROREQUAL
+        var_op = OC.GETGREATEROREQUAL
         var_key_lng = OL.KB_LEN
         var_key_value = tbl_name
-        var_key_buffer_lng = KS.k1
+        var_key_nr = KS.k1
         pos_block = PB("XFILE")
 
         Try
-            result_code = BTRCALL(var_key_attr_sum, pos_block, var_file_pointer, XFILE_len, var_key_value, var_key_lng, var_key_buffer_lng)
+            result_code = BTRCALL(var_op, pos_block, var_file_pointer, XFILE_len, var_key_value, var_key_lng, var_key_nr)
 
             If result_code = 0 Then
                 Call XFILE(var_file_pointer, xfile_rec)
@@ -655,20 +655,20 @@ Public Class Acc
                 If UCase(RTrim(xfile_rec.name)) = UCase(RTrim(tbl_name)) Then
 
                     XFIELD_len = DBL.XFIELD
-                    var_key_attr_sum = OC.GETLESSOREQUAL
+                    var_op = OC.GETLESSOREQUAL
                     var_key_lng = OL.KB_LEN
                     var_key.File = xfile_rec.id
                     var_key.Offset = 32000
                     var_key.Dec = 0
-                    var_key_buffer_lng = KS.k4
+                    var_key_nr = KS.k4
                     pos_block = PB("XFIELD")
                     var_bool = True
 
                     Do While var_bool = True
-                        result_code = BTRCALL(var_key_attr_sum, pos_block, var_data_pointer, XFIELD_len, var_key, var_key_lng, var_key_buffer_lng)
+                        result_code = BTRCALL(var_op, pos_block, var_data_pointer, XFIELD_len, var_key, var_key_lng, var_key_nr)
 
                         If result_code = 0 Then
-                            var_key_attr_sum = OC.GETPREVIOUS
+                            var_op = OC.GETPREVIOUS
                             XFIELD(var_data_pointer, str_xfield)
 
                             If str_xfield.File = xfile_rec.id Then
@@ -737,11 +737,11 @@ Public Class Acc
         Dim data_pointer As IntPtr
         Dim index_pointer As IntPtr
         Dim var_key As XIndex_key_2
-        Dim var_key_attr_sum As Short
-        Dim var_key_buffer_lng As Short
-        Dim field_attr_sum As Short
+        Dim var_op As Short
+        Dim var_key_nr As Short
+        Dim field_op As Short
         Dim field_key_lng As Short
-        Dim field_key_buffer_lng As Short
+        Dim field_key_nr As Short
         Dim field_key As Short
         Dim var_bool_1 As Boolean
         Dim var_bool_2 As Boolean
@@ -778,15 +778,15 @@ Public Class Acc
             file_pointer = Marshal.AllocHGlobal(DBL.XFILE)
             index_pointer = Marshal.AllocHGlobal(DBL.XINDEX)
             data_pointer = Marshal.AllocHGlobal(DBL.XFIELD)
-            var_key_attr_sum = OC.GETGREATEROREQUAL
+            var_op = OC.GETGREATEROREQUAL
             pos_block = PB("XFILE")
             XFILE_len = DBL.XFILE
             var_key_lng = OL.KB_LEN
             var_key_value = tbl_name
-            var_key_buffer_lng = KS.k1
+            var_key_nr = KS.k1
 
             Try
-                result_code = BTRCALL(var_key_attr_sum, pos_block, file_pointer, XFILE_len, var_key_value, var_key_lng, var_key_buffer_lng)
+                result_code = BTRCALL(var_op, pos_block, file_pointer, XFILE_len, var_key_value, var_key_lng, var_key_nr)
 
                 If result_code = 0 Then
 
@@ -794,20 +794,20 @@ Public Class Acc
 
                     If InStr(UCase(temp_str_xfile.name), UCase(tbl_name)) > 0 Then
 
-                        var_key_attr_sum = OC.GETGREATEROREQUAL
+                        var_op = OC.GETGREATEROREQUAL
                         XINDEX_len = DBL.XINDEX
                         var_key.File = temp_str_xfile.id
                         var_key.Number = key_number
                         var_key.Part = 0
                         var_key_lng = OL.KB_LEN
-                        var_key_buffer_lng = KS.k2
+                        var_key_nr = KS.k2
 
                         nr_key = 0
                         var_bool_2 = True
 
                         Do While var_bool_2 = True
                             pos_block = PB("XINDEX")
-                            result_code = BTRCALL(var_key_attr_sum, pos_block, index_pointer, XINDEX_len, var_key, var_key_lng, var_key_buffer_lng)
+                            result_code = BTRCALL(var_op, pos_block, index_pointer, XINDEX_len, var_key, var_key_lng, var_key_nr)
 
                             If result_code = 0 Then
 
@@ -815,19 +815,19 @@ Public Class Acc
                                 ' Number differs, the walk has left this key's parts.
                                 If var_key.File = temp_str_xfile.id And var_key.Number = key_number Then
 
-                                    var_key_attr_sum = OC.GETNEXT
+                                    var_op = OC.GETNEXT
                                     Call XINDEX(index_pointer, temp_str_x_index)
-                                    field_attr_sum = OC.GETEQUAL
+                                    field_op = OC.GETEQUAL
                                     pos_block = PB("XFIELD")
                                     XFIELD_len = DBL.XFIELD
                                     field_key_lng = OL.KB_LEN
                                     field_key = temp_str_x_index.Field
-                                    field_key_buffer_lng = KS.k0
+                                    field_key_nr = KS.k0
 
                                     ' An XINDEX row holds only the field id. Each part's name,
                                     ' offset, size and type come from the XFIELD row with that id,
                                     ' read through key 0.
-                                    result_code = BTRCALL(field_attr_sum, pos_block, data_pointer, XFIELD_len, field_key, field_key_lng, field_key_buffer_lng)
+                                    result_code = BTRCALL(field_op, pos_block, data_pointer, XFIELD_len, field_key, field_key_lng, field_key_nr)
                                     If result_code = 0 Then
                                         Call XFIELD(data_pointer, temp_str_xf)
                                         nr = nr_key.ToString
@@ -1650,7 +1650,7 @@ Public Class Acc
 
         Try
             Dim XFILE_len As Short
-            Dim XFILE_opetaion As Short
+            Dim XFILE_operation As Short
             Dim XFILE_key_buff_len As Short
             Dim XFILE_key_nr As Short
             Dim open_code As Short
@@ -1664,11 +1664,11 @@ Public Class Acc
                 XFILE_len = DBL.XFILE
                 ' GETGREATER, first from "" and then from the last name read, walks all XFILE rows
                 ' in name order.
-                XFILE_opetaion = OC.GETGREATER
+                XFILE_operation = OC.GETGREATER
                 XFILE_key_buff_len = OL.KB_LEN
                 XFILE_key_nr = KS.k1
                 db_tmp = PB("XFILE")
-                open_code = BTRCALL(XFILE_opetaion, db_tmp, tmp_pointer, XFILE_len, tbl_key_value, XFILE_key_buff_len, XFILE_key_nr)
+                open_code = BTRCALL(XFILE_operation, db_tmp, tmp_pointer, XFILE_len, tbl_key_value, XFILE_key_buff_len, XFILE_key_nr)
 
                 If open_code = 0 Then
                     Call XFILE(tmp_pointer, tmp_str_xfile)
@@ -1684,13 +1684,13 @@ Public Class Acc
 
                             Call DB_construction(RTrim(tmp_str_xfile.name), RTrim(tmp_str_xfile.name), result_code)
                             If result_code = 0 Then
-                                XFILE_opetaion = OC.OPEN
+                                XFILE_operation = OC.OPEN
                                 XFILE_key_buff_len = OL.KB_LEN
                                 XFILE_len = 0
                                 tbl_key_value = path
                                 XFILE_key_nr = KS.k0
 
-                                open_code = BTRCALL(XFILE_opetaion, db_tmp, IntPtr.Zero, XFILE_len, tbl_key_value, XFILE_key_buff_len, XFILE_key_nr)
+                                open_code = BTRCALL(XFILE_operation, db_tmp, IntPtr.Zero, XFILE_len, tbl_key_value, XFILE_key_buff_len, XFILE_key_nr)
 
                                 If open_code = 0 Then
                                     PB.Add(RTrim(tmp_str_xfile.name), db_tmp)

@@ -114,7 +114,7 @@ Partial Public Class Form1
     ''' next call carries on from where this one stopped.
     ''' </summary>
     Sub Print_Summary(ByRef sender, ByRef e)
-        Dim bobline As System.Drawing.Pen = Nothing
+        Dim blackPen As System.Drawing.Pen = Nothing
         Try
             Dim vertical_lines As Single
             Dim start_this_page As Single
@@ -122,7 +122,7 @@ Partial Public Class Form1
             Dim xposl As Single
             Dim line_count As Integer
             Dim max_vertical_lines As Single
-            bobline = New System.Drawing.Pen(System.Drawing.Color.Black, 1)
+            blackPen = New System.Drawing.Pen(System.Drawing.Color.Black, 1)
             Dim fiscal_start_month As Integer
             Dim this_fiscal_year As Integer
             Dim first_friday_in_this_fiscal_year As Integer
@@ -137,7 +137,7 @@ Partial Public Class Form1
                 ' Reset on every pass, so only the decision made after the entry loop counts.
                 e.HasMorePages = False
                 max_vertical_lines = e.MarginBounds.Height / printFont.GetHeight(e.Graphics)
-                Print_Top_Header(e, ypos, line_count, xposl, start_this_page, bobline)
+                Print_Top_Header(e, ypos, line_count, xposl, start_this_page, blackPen)
                 line = "Table Description                            Creation Date"
                 ypos = start_this_page + (line_count * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
@@ -148,7 +148,7 @@ Partial Public Class Form1
                 ypos = start_this_page + (line_count * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
                 If do_i_print_this_page = True Then
-                    e.Graphics.DrawLine(bobline, xposl, ypos, xposl + 775, ypos)
+                    e.Graphics.DrawLine(blackPen, xposl, ypos, xposl + 775, ypos)
                 End If
                 line_count = line_count + 1
 
@@ -190,7 +190,7 @@ Partial Public Class Form1
                 ypos = start_this_page + (line_count * printFont.GetHeight(e.Graphics))
                 what_page_to_print()
                 If do_i_print_this_page = True Then
-                    e.Graphics.DrawLine(bobline, xposl, ypos, xposl + 775, ypos)
+                    e.Graphics.DrawLine(blackPen, xposl, ypos, xposl + 775, ypos)
                 End If
                 line_count = line_count + 1
                 line = "VALUE TABLE SUMMARY     " + Space(87) + "Page " + Format(print_page_count, "##")
@@ -225,8 +225,8 @@ Partial Public Class Form1
         Catch ex As Exception
             MsgBox("Print_Summary rtn failed: " + ex.ToString)
         Finally
-            If bobline IsNot Nothing Then
-                bobline.Dispose()
+            If blackPen IsNot Nothing Then
+                blackPen.Dispose()
             End If
         End Try
     End Sub

@@ -91,19 +91,19 @@ Partial Public Class Form2
     End Sub
 
     Private Function Item_Type() As Integer
-        If ud_card_type < 1 Or ud_card_type > 9 Or ud_item_nr < 1 Then Return 1
+        If ud_card_type < 1 Or ud_card_type > 9 Or ud_item_nr < 1 Then Return btrnet.Cnst.FT.ALPHA
         Return Form1.nf_type(ud_card_type - 1, ud_item_nr - 1)
     End Function
 
     ''' <summary>The stored limit bytes as a value of the item's type (text stays text).</summary>
     Public Function Decode_Limit(ByVal raw As String) As Object
-        If Item_Type() <> 1 And raw = StrDup(10, Chr(255)) Then Return Double.MaxValue
+        If Item_Type() <> btrnet.Cnst.FT.ALPHA And raw = StrDup(10, Chr(255)) Then Return Double.MaxValue
         Select Case Item_Type()
-            Case 2 : Return Form1.rtn.Convert_String_to_Integer(Mid(raw, 1, 2))
-            Case 3 : Return Form1.rtn.Convert_String_to_Single(Mid(raw, 1, 4))
-            Case 4 : Return Form1.rtn.Convert_String_to_Double(Mid(raw, 1, 8))
-            Case 5, 7 : Return Asc(Mid(raw, 1, 1))
-            Case 9 : Return Form1.rtn.Convert_String_to_True_Integer(Mid(raw, 1, 4))
+            Case btrnet.Cnst.FT.INTEGER : Return Form1.rtn.Convert_String_to_Integer(Mid(raw, 1, 2))
+            Case btrnet.Cnst.FT.SINGLE : Return Form1.rtn.Convert_String_to_Single(Mid(raw, 1, 4))
+            Case btrnet.Cnst.FT.DOUBLE : Return Form1.rtn.Convert_String_to_Double(Mid(raw, 1, 8))
+            Case btrnet.Cnst.FT.BYTE, btrnet.Cnst.FT.DTE : Return Asc(Mid(raw, 1, 1))
+            Case btrnet.Cnst.FT.BI : Return Form1.rtn.Convert_String_to_True_Integer(Mid(raw, 1, 4))
             Case Else : Return raw
         End Select
     End Function
@@ -112,11 +112,11 @@ Partial Public Class Form2
     Public Function Encode_Limit(ByVal text As String, ByVal empty_value As String) As String
         If text = "" Then Return StrDup(10, empty_value)
         Select Case Item_Type()
-            Case 2 : Return Form1.rtn.Convert_Integer_to_String(CShort(text))
-            Case 3 : Return Form1.rtn.Convert_Single_to_String(CSng(text))
-            Case 4 : Return Form1.rtn.Convert_Double_to_String(CDbl(text))
-            Case 5, 7 : Return Chr(CByte(text))
-            Case 9 : Return Form1.rtn.Convert_True_Integer_to_String(CInt(text))
+            Case btrnet.Cnst.FT.INTEGER : Return Form1.rtn.Convert_Integer_to_String(CShort(text))
+            Case btrnet.Cnst.FT.SINGLE : Return Form1.rtn.Convert_Single_to_String(CSng(text))
+            Case btrnet.Cnst.FT.DOUBLE : Return Form1.rtn.Convert_Double_to_String(CDbl(text))
+            Case btrnet.Cnst.FT.BYTE, btrnet.Cnst.FT.DTE : Return Chr(CByte(text))
+            Case btrnet.Cnst.FT.BI : Return Form1.rtn.Convert_True_Integer_to_String(CInt(text))
             Case Else : Return Strings.Left(text & Space(10), 10)
         End Select
     End Function

@@ -257,7 +257,7 @@ Partial Public Class Form3
         Else
             text = ""
         End If
-        If Form1.nf_type(Form2.ud_card_type - 1, Form2.ud_item_nr - 1) = 1 Then Return Trim(text)
+        If Form1.nf_type(Form2.ud_card_type - 1, Form2.ud_item_nr - 1) = btrnet.Cnst.FT.ALPHA Then Return Trim(text)
         Dim decimals As Integer = Form2.ud_data_format Mod 128
         Dim value As Double
         If Form2.ud_data_format > 127 Then

@@ -218,7 +218,7 @@ Partial Public Class Form1
             ' read in all the existing selfils from the disk file
             '  and store all the existing selfil lines into a temp array
             '  array slot 0 is unused, it is to match the selfil nr
-            Do Until (EOF(1) Or j >= selfil_max_tables)
+            Do Until (EOF(1) Or j > selfil_max_tables)
 
                 FileGet(1, selfil_lock)
                 selfil_nr = Space(3)

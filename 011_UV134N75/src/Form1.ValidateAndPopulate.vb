@@ -88,9 +88,9 @@ Partial Public Class Form1
             selfil_first_buffer = Space(306)
             FileGet(1, selfil_first_buffer)
             selfil_line(0) = Space(305)
-            ' Stops at end of file or after selfil_max_tables records.
+            ' Stops at end of file or after selfil_max_tables + 1 records, since ix starts at 0.
             ' Each record is a lock, a 3-character number and a 305-byte line.
-            Do Until EOF(1) Or ix >= selfil_max_tables
+            Do Until EOF(1) Or ix > selfil_max_tables
                 FileGet(1, selfil_lock)
                 selfil_nr = Space(3)
                 FileGet(1, selfil_nr)

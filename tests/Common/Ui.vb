@@ -82,6 +82,13 @@ Public Module Ui
     Private Sub watcher_Tick(sender As Object, e As EventArgs) Handles watcher.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If Not f.Modal Then Continue For
+            ' a preview makes its pages when painted, which a busy X server may not have asked for yet,
+            ' and a paint after its last closing may have left that showing's pages: they are made here
+            Dim preview = TryCast(f, PrintPreviewDialog)?.PrintPreviewControl
+            If preview IsNot Nothing Then
+                preview.InvalidatePreview()
+                preview.DrawToBitmap(New Bitmap(preview.Width, preview.Height), preview.ClientRectangle)
+            End If
             Dim text = f.Text
             Dim msgField = f.GetType().GetField("msgbox_text", BindingFlags.Instance Or BindingFlags.NonPublic)
             If msgField IsNot Nothing Then text &= " | " & CStr(msgField.GetValue(f))

@@ -133,9 +133,8 @@ Partial Public Class Form1c
 			End If
 			line_count = line_count + 2
 			
-			' nf_name is indexed from zero (card - 1, item - 1), while nc_card_name takes the card
-			' number unchanged.
-			line = LSet("8.  Card, Item and Lines for Sketch Vector", 55) & "Card " & Form4.ud_opt_sketch_card.ToString & " (" & nc_card_name(Form4.ud_opt_sketch_card) & "), Item " & Form4.ud_opt_sketch_item.ToString & " (" & RTrim(nf_name(Form4.ud_opt_sketch_card - 1, Form4.ud_opt_sketch_item - 1)) & "), # of Lines " & _
+			' nc_card_name and nf_name are indexed from zero (card - 1, item - 1).
+			line = LSet("8.  Card, Item and Lines for Sketch Vector", 55) & "Card " & Form4.ud_opt_sketch_card.ToString & " (" & nc_card_name(Form4.ud_opt_sketch_card - 1) & "), Item " & Form4.ud_opt_sketch_item.ToString & " (" & RTrim(nf_name(Form4.ud_opt_sketch_card - 1, Form4.ud_opt_sketch_item - 1)) & "), # of Lines " & _
 			Form4.ud_opt_sketch_lines.ToString
 			
 			y_loc = x_height + (line_count * printFont.GetHeight(e.Graphics))
@@ -146,7 +145,7 @@ Partial Public Class Form1c
 			End If
 			line_count = line_count + 2
 			
-			line = LSet("9.  Card, Item and Lines for Additions", 55) & "Card " & Form4.ud_opt_addition_card.ToString & " (" & nc_card_name(Form4.ud_opt_addition_card) & "), Item " & Form4.ud_opt_addition_item.ToString & " (" & RTrim(nf_name(Form4.ud_opt_addition_card - 1, Form4.ud_opt_addition_item - 1)) & "), # of Lines " & _
+			line = LSet("9.  Card, Item and Lines for Additions", 55) & "Card " & Form4.ud_opt_addition_card.ToString & " (" & nc_card_name(Form4.ud_opt_addition_card - 1) & "), Item " & Form4.ud_opt_addition_item.ToString & " (" & RTrim(nf_name(Form4.ud_opt_addition_card - 1, Form4.ud_opt_addition_item - 1)) & "), # of Lines " & _
 			Form4.ud_opt_addition_lines.ToString
 			
 			y_loc = x_height + (line_count * printFont.GetHeight(e.Graphics))

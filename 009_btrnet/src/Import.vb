@@ -135,6 +135,8 @@ Public Class Import
         Catch ex As System.Exception
 
             status = 2
+            ' A row that fails part way takes back what it wrote in the other tables.
+            If file_struct_order.Count > 1 Then db.Abort_trans()
 
         Finally
 

@@ -106,6 +106,12 @@ Public Class B009_AccTests
         Assert.Equal(2S, imp.TAB_delimited_ASCII(db, dir & "short.txt"))
         key = New Hashtable From {{"CODE", "A007"}}
         Assert.Equal(4S, db.Get_equal("CUST", key, 0, got))
+        ' A short row under headings of two tables writes nothing and leaves no transaction open.
+        File.WriteAllText(dir & "two.txt", "CUST.CODE*0" & vbTab & "CUST.NAME" & vbTab & "BASE.NAME*1" & vbCrLf & "A009" & vbTab & "LEE" & vbCrLf)
+        Assert.Equal(2S, imp.TAB_delimited_ASCII(db, dir & "two.txt"))
+        Assert.DoesNotContain("A009", File.ReadAllText(dir & "cust.btr"))
+        Assert.Equal(0S, db.Begin_trans())
+        Assert.Equal(0S, db.Abort_trans())
     End Sub
 
     ''' <summary>The README's library example, as written there.</summary>

@@ -1683,7 +1683,10 @@ Public Class Acc
                         If path <> "" Then
 
                             Call DB_construction(RTrim(tmp_str_xfile.name), RTrim(tmp_str_xfile.name), result_code)
-                            If result_code = 0 Then
+                            ' A table already open gets 10000, as a second Open of it does, and the walk goes on.
+                            If result_code = 0 And PB.ContainsKey(RTrim(tmp_str_xfile.name)) Then
+                                result_table.Add(RTrim(tmp_str_xfile.name), 10000)
+                            ElseIf result_code = 0 Then
                                 XFILE_operation = OC.OPEN
                                 XFILE_key_buff_len = OL.KB_LEN
                                 XFILE_len = 0

@@ -114,6 +114,20 @@ Public Class B009_AccTests
         Assert.Equal(0S, db.Abort_trans())
     End Sub
 
+    <Fact>
+    Public Sub Open_all_reports_a_table_already_open_and_opens_the_rest()
+        Dim db As New btrnet.Acc
+        db.Path = BtrTestData.NewFolder()
+        Assert.Equal(0S, db.Start())
+        Assert.Equal(0S, db.Open("BASE"))
+        Dim failed As New Hashtable
+        Assert.Equal(0S, db.Open_All(failed))
+        Assert.Equal(10000, CInt(failed("BASE")))
+        Dim key As New Hashtable, rec As New Hashtable
+        Assert.Equal(0S, db.Get_first("CUST", key, 0, rec))
+        Assert.Equal("A001  ", rec("CUST.CODE"))
+    End Sub
+
     ''' <summary>The README's library example, as written there.</summary>
     <Fact>
     Public Sub Readme_example_runs()

@@ -419,10 +419,11 @@ Partial Public Class Form1
                 univers_index_date_yr = CInt(Mid(DateString, 7, 4))
                 univers_index_date_mo = CInt(Mid(DateString, 1, 2))
                 univers_index_date_da = CInt(Mid(DateString, 4, 2))
-                ' The creation date is packed into two bytes: date1 = (year - 1900) * 2 + (month \
-                ' 8), and date2 = (month Mod 8) * 32 + day. For 10/15/2024, date1 = 124 * 2 + 1 =
-                ' 249 and date2 = 2 * 32 + 15 = 79.
-                univers_index_date1 = CByte((univers_index_date_yr - 1900) * 2 + Int(univers_index_date_mo / 8))
+                ' The creation date is packed into two bytes: date1 = ((year - 1900) Mod 128) * 2 +
+                ' (month \ 8), and date2 = (month Mod 8) * 32 + day. For 10/15/2024, date1 = 124 *
+                ' 2 + 1 = 249 and date2 = 2 * 32 + 15 = 79. The year has 7 bits, so 2028 stores 0
+                ' again and the list adds the 128 years back.
+                univers_index_date1 = CByte(((univers_index_date_yr - 1900) Mod 128) * 2 + Int(univers_index_date_mo / 8))
                 univers_index_date2 = CByte((univers_index_date_mo - Int(univers_index_date_mo / 8) * 8) * 32 + univers_index_date_da)
 
                 ' Assigning through the Mid statement never grows the target, so the description

@@ -430,8 +430,11 @@ Partial Public Class Form1
                     second_chr = Asc(Mid(univers_index_line(ul), 42, 1))
                     ' Chars 41 and 42 hold a packed date: the first byte is twice the years since
                     ' 1900 and the low five bits of the second are the day. With a first byte of
-                    ' 190 and a second of 98 this gives 1995 and day 2.
+                    ' 190 and a second of 98 this gives 1995 and day 2. A year 128 or more before
+                    ' this one was stored from 2028 on, when the 7 bits of the year started again
+                    ' at 0.
                     univers_index_date_yr = CInt(1900 + (Int(first_chr / 2)))
+                    If univers_index_date_yr + 128 <= CInt(Mid(DateString, 7, 4)) Then univers_index_date_yr = univers_index_date_yr + 128
                     univers_index_date_mo = (first_chr Mod 2) * 8 + (Int(second_chr / 32))
                     univers_index_date_da = second_chr Mod 32
 

@@ -97,9 +97,11 @@ Partial Public Class Form1
                         ' hexadecimal by hand, then this might make sense to you.
                         ' ****************************************************
                         univers_index_date_yr = 1900 + Int(n1_hi / 2)
-                        ' The two bytes hold 7 bits of year offset from 1900, 4 bits of month and
-                        ' 5 bits of day. For example, hi 201 and lo 70 give year 1900+100, month
-                        ' 8+2=10 and day 6.
+                        If univers_index_date_yr + 128 <= CInt(Mid(DateString, 7, 4)) Then univers_index_date_yr = univers_index_date_yr + 128
+                        ' The two bytes hold 7 bits of year offset from 1900, 4 bits of month and 5
+                        ' bits of day. For example, hi 201 and lo 70 give year 1900+100, month
+                        ' 8+2=10 and day 6. The 7 bits start again at 0 in 2028, so a year 128 or
+                        ' more before this one gets the 128 years back.
                         univers_index_date_mo = (n1_hi Mod 2) * 8 + Int(n1_lo / 32)
                         univers_index_date_da = (n1_lo Mod 32)
                         ' Three digits always fit because ul stays below 1000. The description is

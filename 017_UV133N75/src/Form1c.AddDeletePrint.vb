@@ -354,11 +354,12 @@ Partial Public Class Form1c
                 univers_index_date_yr = CInt(Mid$(DateString, 7, 4))
                 univers_index_date_mo = CInt(Mid$(DateString, 1, 2))
                 univers_index_date_da = CInt(Mid$(DateString, 4, 2))
-                ' Packs the date into two bytes: date1 = (year - 1900) * 2 + month \ 8, and date2
-                ' = (month Mod 8) * 32 + day. The day uses the low 5 bits of date2, and bit 3 of
-                ' the month goes into date1. Example: month 10, day 5 gives date2 = 2 * 32 + 5 =
-                ' 69.
-                univers_index_date1 = (univers_index_date_yr - 1900) * 2 + Int(univers_index_date_mo / 8)
+                ' Packs the date into two bytes: date1 = ((year - 1900) Mod 128) * 2 + month \ 8,
+                ' and date2 = (month Mod 8) * 32 + day. The day uses the low 5 bits of date2, and
+                ' bit 3 of the month goes into date1. Example: month 10, day 5 gives date2 = 2 * 32
+                ' + 5 = 69. The year has 7 bits, so 2028 stores 0 again and the list adds the 128
+                ' years back.
+                univers_index_date1 = ((univers_index_date_yr - 1900) Mod 128) * 2 + Int(univers_index_date_mo / 8)
                 univers_index_date2 = ((univers_index_date_mo - Int(univers_index_date_mo / 8) * 8) * 32) + univers_index_date_da
 
                 ' Mid$ assignment never changes the target's length, so the description comes out

@@ -369,11 +369,14 @@ Partial Public Class Form1c
                 If univers_index_line(ul) = Nothing Then
                 Else
                     ' The date is packed into characters 41 and 42. Year is 1900 plus low\2. Month
-                    ' is the low bit of low times 8, plus high\32. Day is high mod 32. Example:
-                    ' low 101 and high 70 give year 1950, month 8 + 2 = 10, day 6.
+                    ' is the low bit of low times 8, plus high\32. Day is high mod 32. Example: low
+                    ' 101 and high 70 give year 1950, month 8 + 2 = 10, day 6. A year 128 or more
+                    ' before this one was stored from 2028 on, when the 7 bits of the year started
+                    ' again.
                     day_low = Asc(Mid(univers_index_line(ul), 41, 1))
                     day_high = Asc(Mid(univers_index_line(ul), 42, 1))
                     univers_index_date_yr = (1900 + Int(day_low / 2))
+                    If univers_index_date_yr + 128 <= CInt(Mid$(DateString, 7, 4)) Then univers_index_date_yr = univers_index_date_yr + 128
                     univers_index_date_mo = ((day_low Mod 2) * 8) + Int(day_high / 32)
                     univers_index_date_da = day_high Mod 32
 

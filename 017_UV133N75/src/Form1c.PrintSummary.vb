@@ -68,10 +68,12 @@ Partial Public Class Form1c
                     If univers_index_line(ul) <> Nothing Then
                         ' Characters 41 and 42 hold a packed date. For example, codes 248 and 101
                         ' give year 1900+124=2024, month 0*8+3=3 and day 101 mod 32=5, printed as
-                        ' 03/05/2024.
+                        ' 03/05/2024. A year 128 or more before this one was stored from 2028 on,
+                        ' when the 7 bits of the year started again, and gets the 128 years back.
                         prefix_code = Asc(Mid(univers_index_line(ul), 41, 1))
                         suffix_code = Asc(Mid(univers_index_line(ul), 42, 1))
                         univers_index_date_yr = 1900 + Int(prefix_code / 2)
+                        If univers_index_date_yr + 128 <= CInt(Mid(DateString, 7, 4)) Then univers_index_date_yr = univers_index_date_yr + 128
                         univers_index_date_mo = (prefix_code Mod 2) * 8 + Int(suffix_code / 32)
                         univers_index_date_da = suffix_code Mod 32
 

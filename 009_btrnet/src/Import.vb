@@ -4,8 +4,8 @@ Imports btrnet.Cnst
 Public Class Import
 
     ''' <summary>
-    ''' Status is 1 after a failed insert and 2 after any exception, such as a short row or a key
-    ''' number that is not numeric.
+    ''' Status is 1 after a failed insert or update and 2 after any exception, such as a short row or
+    ''' a key number that is not numeric.
     ''' </summary>
     Public Function TAB_delimited_ASCII(ByVal db As btrnet.Acc, ByVal file_name As String) As Int16
 
@@ -108,8 +108,8 @@ Public Class Import
 
                         Next
 
-                        ' A result of 4 inserts the same fields. Other nonzero results leave
-                        ' status unchanged.
+                        ' A result of 4 inserts the same fields. Other nonzero results are failed
+                        ' updates.
                         Select Case db.Update(table_caches, field_num, htns)
                             Case 0
                                 ' A successful update keeps any earlier status.
@@ -118,6 +118,8 @@ Public Class Import
                                 If istat <> 0 Then
                                     status = 1
                                 End If
+                            Case Else
+                                status = 1
 
                         End Select
 

@@ -102,6 +102,9 @@ Public Class B009_AccTests
         ' A later row that updates keeps the failure reported.
         File.WriteAllText(dir & "mixed.txt", head & "A007" & vbTab & "FOX" & vbTab & "x" & vbTab & "5" & vbCrLf & "A002" & vbTab & "JONES" & vbTab & "1" & vbTab & "998" & vbCrLf)
         Assert.Equal(1S, imp.TAB_delimited_ASCII(db, dir & "mixed.txt"))
+        ' So does a known row whose update fails for the same reason.
+        File.WriteAllText(dir & "upd.txt", head & "A002" & vbTab & "JONES" & vbTab & "x" & vbTab & "5" & vbCrLf)
+        Assert.Equal(1S, imp.TAB_delimited_ASCII(db, dir & "upd.txt"))
         File.WriteAllText(dir & "short.txt", head & "A008" & vbTab & "FOX" & vbCrLf)
         Assert.Equal(2S, imp.TAB_delimited_ASCII(db, dir & "short.txt"))
         key = New Hashtable From {{"CODE", "A007"}}

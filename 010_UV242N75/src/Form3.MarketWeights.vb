@@ -51,15 +51,15 @@ Partial Public Class Form3
                 End If
             End If
 
-            ' C is the next free MARKET slot. The enabled estimates take the first one or two
-            ' slots and the adjusted sales follow them.
+            ' C is the next free MARKET slot. The enabled nonzero estimates take the first one
+            ' or two slots and the adjusted sales follow them, as MKT_TOT counts them.
             C = 1
-            If Val(PARM(3)) > 0 And Val(PARM(10)) > 0 Then
+            If Val(PARM(3)) > 0 And Val(PARM(10)) > 0 And PARMV(0, 2) <> 0 Then
                 MARKET(1) = PARMV(0, 2)
                 C = C + 1
             End If
 
-            If Val(PARM(6)) > 0 And Val(PARM(13)) > 0 Then
+            If Val(PARM(6)) > 0 And Val(PARM(13)) > 0 And WGT_ESTIM <> 0 Then
                 MARKET(C) = WGT_ESTIM
                 C = C + 1
             End If

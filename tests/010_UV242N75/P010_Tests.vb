@@ -189,6 +189,25 @@ Public Class P010_Tests
     End Sub
 
     <Fact>
+    Public Sub Market_estimate_with_a_zero_MRA_value_takes_the_median_of_the_sales()
+        Ui.Run(Sub()
+                   UV242N75.My.MyProject.Forms.Form3 = Nothing
+                   Dim r = UV242N75.My.MyProject.Forms.Form3
+                   Dim setField = Sub(name As String, value As Object) r.GetType().GetField(name, Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).SetValue(r, value)
+                   r.PARM(3) = " 1" : r.PARM(10) = "  8"         ' MRA value on, the subject's is 0
+                   r.PARMV(0, 2) = 0
+                   setField("MaxDist", 999.0F)
+                   For a = 1 To 5
+                       r.ADJ_SALE(a) = If(a <= 3, a * 100, 0)
+                       r.S_DIST(a) = 10
+                   Next
+                   r.compmkt()
+                   ' 100, 200 and 300: the middle one
+                   Assert.Equal(200.0F, CSng(Ui.FieldOf(r, "MKT_ESTIM")))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub A_comps_empty_picklist_value_gets_a_distance_and_no_adjustment()
         Ui.Run(Sub()
                    UV242N75.My.MyProject.Forms.Form3 = Nothing

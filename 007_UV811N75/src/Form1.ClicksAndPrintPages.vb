@@ -168,7 +168,7 @@ Partial Public Class Form1
         y_cordinate = rect.Top
         line = Nothing
         pen = New Pen(Color.Black, 1)
-        total_line_count = 1
+        total_line_count = brk_line_count + 1
         Try
             ' Each call draws a single page only.
             e.HasMorePages = False
@@ -202,8 +202,8 @@ Partial Public Class Form1
             yPos = y_cordinate + (row * printFont.GetHeight(e.Graphics))
             e.Graphics.DrawLine(pen, x_coordinate, yPos, x_coordinate + 500, yPos)
             row = row + 1
-            ' On later pages the detail and column headings are left out, and only the header and
-            ' footer are drawn.
+            ' With doing_multi_pages_2 set, the detail and column headings are left out, and only
+            ' the header and footer are drawn.
             If doing_multi_pages_2 = True Then
                 GoTo multi_pages
             End If      'on multi pages, do not print (dont see segments)
@@ -234,8 +234,10 @@ Partial Public Class Form1
             ' bytes: two single bytes, 20 and 21 characters, two Int16 values and one more byte.
             x_field = Space(48)
             FileGet(1, x_field)
-            ' Every record prints on this one page, because HasMorePages stays False.
-            Do While Not EOF(1)
+            ' A later page starts at the first record the page before had no room for.
+            Seek(1, total_line_count * 48 + 1)
+            ' Detail lines stop 3 rows short of linesPerPage, where the footer goes.
+            Do While Not EOF(1) And row < linesPerPage - 3
 
                 FileGet(1, card_nr)
                 FileGet(1, decimal_positions)
@@ -260,12 +262,20 @@ Partial Public Class Form1
                 row = row + 2
                 total_line_count = total_line_count + 1
             Loop
+            If EOF(1) Then
+                brk_line_count = 0
+            Else
+                ' The records left when the page is full go on the next page.
+                brk_line_count = total_line_count - 1
+                e.HasMorePages = True
+            End If
 
             FileClose(1)
             reverse = False
 multi_pages:
-            ' The footer always goes on row 80, however many detail lines were drawn above it.
-            row = 80
+            ' The footer goes on the first row past the detail rows, which stop 3 short of
+            ' linesPerPage.
+            row = CInt(Math.Ceiling(linesPerPage - 3))
             yPos = y_cordinate + (row * printFont.GetHeight(e.Graphics))
             e.Graphics.DrawLine(pen, x_coordinate, yPos, x_coordinate + 500, yPos)
             row = row + 1

@@ -98,6 +98,23 @@ Public Class P007_Tests
                    Assert.Equal(0, CInt(IO.File.ReadAllBytes(Path.Combine(work, "U811NX70.USR"))(0)))
                End Sub)
     End Sub
+
+    <Fact>
+    Public Sub Line_detail_print_of_fifty_records_goes_on_to_a_second_page()
+        Ui.Run(Sub()
+                   Dim work = SampleData.NewWorkFolder()
+                   Dim rec = ChrW(1) & ChrW(3) & "NAME".PadRight(20) & "TEXT".PadRight(21) & ChrW(10) & ChrW(0) & ChrW(1) & ChrW(0) & ChrW(0)
+                   IO.File.WriteAllText(Path.Combine(work, "U811N009"), Space(48) & String.Concat(Enumerable.Repeat(rec, 50)), Text.Encoding.GetEncoding(28591))
+                   My.MyProject.Forms.Form1 = Nothing
+                   Dim f1 = My.MyProject.Forms.Form1
+                   f1.Show()
+                   f1.ul = 9
+                   GetType(Form1).GetField("printFont", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f1, New Font("Courier New", 7))
+                   f1.PrintDocument2.PrintController = New PreviewPrintController
+                   f1.PrintDocument2.Print()
+                   Assert.Equal(2, CType(f1.PrintDocument2.PrintController, PreviewPrintController).GetPreviewPageInfo().Length)
+               End Sub)
+    End Sub
 End Class
 
 End Namespace

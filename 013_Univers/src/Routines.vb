@@ -1089,8 +1089,8 @@ Handle_Series_Cards:
                 ' The first read positions on the first key at or after u011_low_value.
                 BOper = btrnet.Cnst.OC.GETGREATEROREQUAL
                 b_opened = True
-                process_series_card = False
-                next_series_card = 0    'start with next card (2 or 0)
+                process_series_card = True
+                next_series_card = 2    'start with next card (2 or 0)
             Else
                 'make sure that any series cards are processed before 
                 'doing a read/next or read/previous on the base card

@@ -13,17 +13,25 @@ Public Class U013_BtrieveRoutinesTests
         Return rtn
     End Function
 
-    ''' <summary>Runs SelFil to its end and returns the names of the records it hands back.</summary>
-    Private Shared Function Run_Selfil(ByVal rtn As Univers.Routines, ByVal low As String, ByVal high As String, ByRef max_rcds As Object, Optional ByVal update_class_of As String = Nothing) As String()
+    ''' <summary>
+    ''' Runs SelFil to its end and returns the names of the records it hands back, each followed by
+    ''' the series of its card 2 record when one is loaded.
+    ''' </summary>
+    Private Shared Function Run_Selfil(ByVal rtn As Univers.Routines, ByVal low As String, ByVal high As String, ByRef max_rcds As Object, Optional ByVal update_class_of As String = Nothing, Optional ByVal criterion As String = Nothing, Optional ByVal with_card_2 As Boolean = False) As String()
         ' The line: card 1 only (byte 105), no related cards (byte 123), one criterion at byte 136:
-        ' table 1, field 1, "=" (code 1), flags 0, value "R".
+        ' table 1, field 1, "=" (code 1), flags 0, value "R". With card 2, byte 106 names it and
+        ' byte 123 is zero.
         Dim line As Object = StrDup(320, Chr(0))
         Mid(line, 105, 1) = Chr(1)
         Mid(line, 123, 1) = Chr(1)
-        Mid(line, 136, 5) = Chr(1) & Chr(1) & Chr(1) & Chr(0) & "R"
+        If with_card_2 Then Mid(line, 106, 1) = Chr(2) : Mid(line, 123, 1) = Chr(0)
+        If criterion Is Nothing Then criterion = Chr(1) & Chr(1) & Chr(1) & Chr(0) & "R"
+        Mid(line, 136, Len(criterion)) = criterion
         Dim chain As Object = StrDup(320, Chr(0))
+        ' Field 1 is CLASS (text); field 2 is the last byte of the number, a one-byte field.
         Dim nf_type(8, 254) As Integer, nf_pos(8, 254) As Integer, nf_size(8, 254) As Integer
         nf_type(0, 0) = 1 : nf_pos(0, 0) = 14 : nf_size(0, 0) = 1
+        nf_type(0, 1) = 5 : nf_pos(0, 1) = 3 : nf_size(0, 1) = 1
         Dim t As Object = nf_type, p As Object = nf_pos, z As Object = nf_size
         Dim abort As Object = 0, er As Object = 0, msg As Object = "", eof As Object = 0, eoc As Object = 0
         Dim key_nr As Object = 2, lo As Object = low, hi As Object = high, find As Object = 0, rate As Object = 1, processed As Object = 0
@@ -31,7 +39,7 @@ Public Class U013_BtrieveRoutinesTests
         Do
             rtn.SelFil(abort, er, msg, eof, eoc, line, chain, key_nr, lo, hi, find, rate, max_rcds, processed, z, p, t)
             If eof = -1 OrElse abort = -1 OrElse names.Count > 9 Then Exit Do
-            names.Add(Trim(Mid(rtn.DBuf(1), 4, 10)))
+            names.Add(Trim(Mid(rtn.DBuf(1), 4, 10)) & If(rtn.DBuf(2) Is Nothing, "", CStr(Asc(Mid(rtn.DBuf(2), 5, 1)))))
             If names.Last() = update_class_of Then
                 Mid(rtn.DBuf(1), 14, 1) = "X"
                 rtn.Btrieve_Update(abort, eof, key_nr, lo, line, 1, False)
@@ -55,6 +63,20 @@ Public Class U013_BtrieveRoutinesTests
                    ' A range past the last record ends at the end of the file; BAKER no longer passes.
                    Assert.Equal({"COOK", "DAY"}, Run_Selfil(rtn, "B", "~", max_rcds))
                    Assert.Equal(shown, Ui.Messages.Count)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SelFil_returns_every_series_of_the_related_cards_the_first_record_included()
+        Ui.Run(Sub()
+                   Dim dir = BtrTestData.NewFolder()
+                   ' Card 2 holds series 1 and 2 for ALLEN (number 1) and for BELL (number 3).
+                   For Each k In {"\01\00\00\01\01\02", "\01\00\00\01\02\02", "\01\00\00\03\01\02", "\01\00\00\03\02\02"}
+                       File.AppendAllText(dir & "card.btr", "|" & k & Replace(Space(26), " ", "\00") & "|" & vbLf)
+                   Next
+                   Dim max_rcds As Object = 0
+                   ' No criteria (Chr(0) at byte 136): every record from ALLEN to BELL.
+                   Assert.Equal({"ALLEN1", "ALLEN2", "BAKER", "BELL1", "BELL2"}, Run_Selfil(NewRoutines(dir), "A", "BZ", max_rcds, Nothing, Chr(0), True))
                End Sub)
     End Sub
 

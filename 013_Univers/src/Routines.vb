@@ -2178,7 +2178,7 @@ normal_scan_exit:
 
 
                 ' This is bit 8 of the flags character. With it clear, the block passes when any
-                ' one of its values matched.
+                ' one of its values matched; with it set, only when every value matched.
                 supCod = CByte(Asc(Mid(temp_string, 4, 1)) And 8)
                 If supCod = 0 Then  '0 don't suppress
                     If delimiter_count > 0 Then
@@ -2187,7 +2187,7 @@ normal_scan_exit:
                         passes_selfil_criteria = False
                     End If
                 End If
-                If supCod = 1 Then ' 1 means suppress line
+                If supCod = 8 Then ' 8 means suppress line
                     If delimiter_count > number_of_parameters Then
                         passes_selfil_criteria = True
                     Else

@@ -81,6 +81,16 @@ Public Class U013_BtrieveRoutinesTests
     End Sub
 
     <Fact>
+    Public Sub A_criterion_with_its_and_flag_passes_only_when_every_value_matches()
+        Ui.Run(Sub()
+                   Dim max_rcds As Object = 0
+                   ' CLASS <> R and <> X (flags 8): only BELL, whose class is C.
+                   Dim crit = Chr(1) & Chr(1) & Chr(2) & Chr(8) & "R,X"
+                   Assert.Equal({"BELL"}, Run_Selfil(NewRoutines(BtrTestData.NewFolder()), "A", "~", max_rcds, Nothing, crit))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Btrieve_Stat_gives_each_tables_record_count()
         Ui.Run(Sub()
                    Dim rtn = NewRoutines(BtrTestData.NewFolder())

@@ -2140,7 +2140,7 @@ normal_scan_exit:
                             res_byte = CByte(temp_str)
                             temp_str = Mid(DBuf(Asc(Mid(temp_string, 1, 1))), nf_pos(Asc(Mid(temp_string, 1, 1)) - 1, Asc(Mid(temp_string, 2, 1)) - 1), nf_size(Asc(Mid(temp_string, 1, 1)) - 1, Asc(Mid(temp_string, 2, 1)) - 1))
                             ' A one-byte field is compared by its character code.
-                            temp_byte = CByte(AscW(temp_str))
+                            temp_byte = CByte(Asc(temp_str))
                             If temp_byte = res_byte Then
                                 eqCode = True
                                 gtCode = False

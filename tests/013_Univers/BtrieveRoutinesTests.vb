@@ -91,6 +91,21 @@ Public Class U013_BtrieveRoutinesTests
     End Sub
 
     <Fact>
+    Public Sub A_one_byte_field_from_128_to_159_compares_by_its_byte()
+        Ui.Run(Sub()
+                   Dim dir = BtrTestData.NewFolder()
+                   ' BELL's number becomes 131.
+                   File.WriteAllText(dir & "base.btr", File.ReadAllText(dir & "base.btr").Replace("\00\00\03BELL", "\00\00\83BELL"))
+                   Dim shown = Ui.Messages.Count
+                   Dim max_rcds As Object = 0
+                   ' Last byte of the number < 100.
+                   Dim crit = Chr(1) & Chr(2) & Chr(4) & Chr(0) & "100"
+                   Assert.Equal({"ALLEN", "COOK", "DAY"}, Run_Selfil(NewRoutines(dir), "A", "~", max_rcds, Nothing, crit))
+                   Assert.Equal(shown, Ui.Messages.Count)
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Btrieve_Stat_gives_each_tables_record_count()
         Ui.Run(Sub()
                    Dim rtn = NewRoutines(BtrTestData.NewFolder())

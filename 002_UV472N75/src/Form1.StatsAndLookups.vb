@@ -15,6 +15,7 @@ Partial Public Class Form1
 		Dim k As Integer
 		Dim _PrevScore As Single
 		Dim Rank As Single
+		Dim TieEnd As Integer
 		
 		_AssessmentCount = 0
 		_UnorderedCount = 0
@@ -45,23 +46,21 @@ Partial Public Class Form1
 				FileGet(16, _Score)
 				FileGet(16, OrderedAssessment)
 				
-				' The rank is the record's position, so ranks follow file order.
-				Rank = k
-				
-				If _Score = _PrevScore Then
-					' The score equals the previous record's score, so the rank moves down half a
-					' step.
-					Rank = Rank - 0.5
-				End If 
-				
-				If k < SalesInStudy Then
-					' This reads the score of record k+1. Equal scores move the rank up half a
-					' step.
-					Seek(16, ((k) * 5) + 1)
-					FileGet(16, NextScore)
-					If _Score = NextScore Then
+				' The rank is the record's position, so ranks follow file order. A run of equal
+				' scores shares the average of its positions: a record with the previous record's
+				' score keeps that record's rank.
+				If _Score <> _PrevScore Then
+					Rank = k
+					TieEnd = k
+					Do While TieEnd < SalesInStudy
+						' This reads the score of the record after the run. Each equal score moves
+						' the run's rank up half a step.
+						Seek(16, ((TieEnd) * 5) + 1)
+						FileGet(16, NextScore)
+						If _Score <> NextScore Then Exit Do
 						Rank = Rank + 0.5
-					End If 
+						TieEnd = TieEnd + 1
+					Loop 
 				End If 
 				
 				If OrderedAssessment = 1 Then

@@ -7,7 +7,7 @@ Public Class P002_Tests
     ''' item 5) chosen, and the report run into a print preview with no error box. Without breaks
     ''' the break table is left empty.
     ''' </summary>
-    Private Shared Function Run_Report(breaks As Boolean, Optional sampleRate As Short = 1) As Form1
+    Private Shared Function Run_Report(breaks As Boolean, Optional sampleRate As Short = 1, Optional atEnd As PrintEventHandler = Nothing) As Form1
         Dim dir = SampleData.NewWorkFolder()
         Dim u011 = Path.Combine(dir, "U011NS70.USR")
         Dim block = File.ReadAllBytes(u011)
@@ -23,6 +23,7 @@ Public Class P002_Tests
         f.lb_srch_item_nr1.SelectedIndex = 6
         f.lb_srch_item_nr2.SelectedIndex = 4
         f.PrintDocument1.PrintController = New PreviewPrintController
+        If atEnd IsNot Nothing Then AddHandler f.PrintDocument1.EndPrint, atEnd
         f.Process_Start_Button()
         Assert.Equal({"Print | 0"}, Ui.Messages.ToArray())    ' the print dialog alone, no error box
         Return f
@@ -82,6 +83,38 @@ Public Class P002_Tests
                    Assert.Equal(8.45, Math.Round(Ui.FieldOf(f, "CODM") * 100, 2))
                End Sub)
     End Sub
+
+    ''' <summary>
+    ''' Runs the report and, at the print's end, while Form1's rank-test work file (channel 16) is
+    ''' still open, writes the given ratios (in ratio order) and groups into it through SaveRatio and
+    ''' runs Form1's Mann-Whitney (two groups) or Kruskal-Wallis (more) test on them; returns the
+    ''' verdict.
+    ''' </summary>
+    Private Shared Function Rank_Test_Verdict(ratios As Single(), groups As Byte()) As String
+        Dim result As Object = " "
+        Run_Report(False, atEnd:=Sub(sender As Object, e As PrintEventArgs)
+                                     Dim f = UV472N75.My.MyProject.Forms.Form1
+                                     Dim n As Object = 0
+                                     For i = 0 To ratios.Length - 1
+                                         GetType(Form1).GetField("RTO", BindingFlags.Instance Or BindingFlags.NonPublic).SetValue(f, ratios(i))
+                                         f.SaveRatio(n, CInt(groups(i)))
+                                     Next
+                                     If groups.Max() = 2 Then f.MannWhitneyTest(n, result) Else f.KruskalWallisTest(n, CInt(groups.Max()), result)
+                                 End Sub)
+        Return CStr(result)
+    End Function
+
+    <Fact>
+    Public Sub Rank_tests_give_a_run_of_equal_ratios_its_average_rank()
+        Ui.Run(Sub()
+                   ' Mann-Whitney, 3 sales in group 1 and 9 in group 2: ratios .90 .90 .90 share rank 2,
+                   ' so group 1 (.90 .90 .95) has Ws = 2 + 2 + 4 = 8, U = 27 + 6 - 8 = 25 and
+                   ' 27 - 25 = 2, at the table's critical U of 2 for 3 and 9
+                   Assert.Equal("Failed", Rank_Test_Verdict({0.9F, 0.9F, 0.9F, 0.95F, 1.0F, 1.01F, 1.02F, 1.03F, 1.04F, 1.05F, 1.06F, 1.07F},
+                                                            {2, 1, 1, 1, 2, 2, 2, 2, 2, 2, 2, 2}))
+               End Sub)
+    End Sub
+
     <Fact>
     Public Sub Load_shows_the_report_name_and_quit_writes_the_common_block_and_unlocks_the_index()
         Ui.Run(Sub()

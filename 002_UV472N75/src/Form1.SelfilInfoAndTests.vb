@@ -427,7 +427,7 @@ Partial Public Class Form1
 
 	''' <summary>
 	''' Each ratio's rank is its record position, so the file must already be in ascending ratio
-	''' order. Ties are detected only between neighbouring records.
+	''' order. A run of equal ratios, which the sort leaves side by side, shares its average rank.
 	''' </summary>
 	Public Sub KruskalWallisTest(ByVal SalesInStudy, ByVal GroupsInStudy, ByRef AssessmentDiffTestResult)
 
@@ -440,6 +440,7 @@ Partial Public Class Form1
 		Dim NextLoadedRatio As Single
 		Dim CardInputCode As Byte
 		Dim AdjRank As Single
+		Dim TieEnd As Int32
 		Dim SmallestFra As Int32
 		Dim RankTotal(GroupsInStudy) As Single
 		Dim KruskalTestValue, TotalAdjRank As Single
@@ -494,21 +495,20 @@ Partial Public Class Form1
 				' outside RankTotal, and the error is reported by the handler below.
 				FileGet(16, CardInputCode)
 				'Adjacent Record Tie Averaging
-				AdjRank = SalesRecord
 				' A pair of equal neighbours at positions 4 and 5 both get 4.5. A run of three at
-				' positions 1-3 gets 1.5, 2 and 2.5, which keeps the rank sum at 6.
-				If LoadedRatio = PreviousLoadedRatio Then
-					AdjRank = AdjRank - 0.5
-				End If
-
-				If SalesRecord < SalesInStudy Then
-					' This peek moves the file position, but the Seek at the top of the next pass
-					' restores it.
-					Seek(16, ((SalesRecord) * 5) + 1)
-					FileGet(16, NextLoadedRatio)
-					If LoadedRatio = NextLoadedRatio Then
+				' positions 1-3 gets 2 each: a ratio equal to the previous one keeps its rank.
+				If LoadedRatio <> PreviousLoadedRatio Then
+					AdjRank = SalesRecord
+					TieEnd = SalesRecord
+					Do While TieEnd < SalesInStudy
+						' This peek moves the file position, but the Seek at the top of the next
+						' pass restores it.
+						Seek(16, ((TieEnd) * 5) + 1)
+						FileGet(16, NextLoadedRatio)
+						If LoadedRatio <> NextLoadedRatio Then Exit Do
 						AdjRank = AdjRank + 0.5
-					End If
+						TieEnd = TieEnd + 1
+					Loop
 				End If
 
 				'Accumulate Adjusted Ranks by Individual Fra

@@ -112,6 +112,11 @@ Public Class P002_Tests
                    ' 27 - 25 = 2, at the table's critical U of 2 for 3 and 9
                    Assert.Equal("Failed", Rank_Test_Verdict({0.9F, 0.9F, 0.9F, 0.95F, 1.0F, 1.01F, 1.02F, 1.03F, 1.04F, 1.05F, 1.06F, 1.07F},
                                                             {2, 1, 1, 1, 2, 2, 2, 2, 2, 2, 2, 2}))
+                   ' Kruskal-Wallis, three groups of 6: ratios 1-3 equal (rank 2), groups in ratio order
+                   ' 1 3 3 3 3 3 2 2 2 2 2 2 1 1 3 1 1 1; rank sums 80, 57 and 34,
+                   ' H = 12 / (18 * 19) * (80^2 + 57^2 + 34^2) / 6 - 57 = 6.19, above 5.99 for 2 degrees
+                   Assert.Equal("Failed", Rank_Test_Verdict({0.9F, 0.9F, 0.9F, 0.91F, 0.92F, 0.93F, 0.94F, 0.95F, 0.96F, 0.97F, 0.98F, 0.99F, 1.0F, 1.01F, 1.02F, 1.03F, 1.04F, 1.05F},
+                                                            {1, 3, 3, 3, 3, 3, 2, 2, 2, 2, 2, 2, 1, 1, 3, 1, 1, 1}))
                End Sub)
     End Sub
 

@@ -2196,14 +2196,17 @@ normal_scan_exit:
                 End If
 
                 ' A failing block ends the check unless its connector (the low three bits of the
-                ' flags) is 2; in that case the next block decides. A passing block never ends the
-                ' check early, so the last block evaluated sets the result: a failing block with
-                ' connector 2 followed by a passing block gives a pass.
+                ' flags) is 2 (Or); in that case the next block decides. A passing block with
+                ' connector 2 ends the check with a pass; any other passing block leaves the result
+                ' to the next block, so a failing block with connector 2 followed by a passing block
+                ' gives a pass.
                 If Not passes_selfil_criteria Then
                     cop_code = CByte(Asc(Mid(temp_string, 4, 1)) And 7)
                     If cop_code <> 2 Then
                         Exit For
                     End If
+                ElseIf CByte(Asc(Mid(temp_string, 4, 1)) And 7) = 2 Then
+                    Exit For
                 End If
 
             Next

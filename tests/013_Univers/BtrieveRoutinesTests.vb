@@ -91,6 +91,16 @@ Public Class U013_BtrieveRoutinesTests
     End Sub
 
     <Fact>
+    Public Sub A_block_joined_by_or_passes_the_record_when_it_matches()
+        Ui.Run(Sub()
+                   Dim max_rcds As Object = 0
+                   ' Number < 2 Or (connector 2), then CLASS = C: ALLEN and BELL.
+                   Dim crit = Left(Chr(1) & Chr(2) & Chr(4) & Chr(2) & "2" & StrDup(33, Chr(0)), 33) & Chr(1) & Chr(1) & Chr(1) & Chr(0) & "C"
+                   Assert.Equal({"ALLEN", "BELL"}, Run_Selfil(NewRoutines(BtrTestData.NewFolder()), "A", "~", max_rcds, Nothing, crit))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub A_one_byte_field_from_128_to_159_compares_by_its_byte()
         Ui.Run(Sub()
                    Dim dir = BtrTestData.NewFolder()

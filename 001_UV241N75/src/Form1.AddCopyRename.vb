@@ -139,13 +139,14 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' Packs today's date into the two bytes after a 40-character description, as the index keeps
-    ''' them: (year - 1900) * 2 + month \ 8, then (month Mod 8) * 32 + day.
+    ''' them: ((year - 1900) Mod 128) * 2 + month \ 8, then (month Mod 8) * 32 + day. The year
+    ''' has 7 bits, so 2028 stores 0 again and the list adds the 128 years back.
     ''' </summary>
     Function New_Index_Line(ByVal description As String) As String
         univers_index_date_yr = Mid(DateString, 7, 4)
         univers_index_date_mo = Mid(DateString, 1, 2)
         univers_index_date_da = Mid(DateString, 4, 2)
-        univers_index_date1 = (univers_index_date_yr - 1900) * 2 + Int(univers_index_date_mo / 8)
+        univers_index_date1 = ((univers_index_date_yr - 1900) Mod 128) * 2 + Int(univers_index_date_mo / 8)
         univers_index_date2 = (univers_index_date_mo - Int(univers_index_date_mo / 8) * 8) * 32 + univers_index_date_da
         Return rtn.Pad_With_Nulls(RTrim(description), 40) & Chr(univers_index_date1) & Chr(univers_index_date2)
     End Function

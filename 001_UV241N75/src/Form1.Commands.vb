@@ -34,11 +34,14 @@ Partial Public Class Form1
                     ' The entry's date is packed into the two characters at positions 41 and 42.
                     ' The first holds (year - 1900) * 2 plus the top bit of the month. The second
                     ' holds the low three month bits * 32 plus the day. For example, 201 and 79
-                    ' give year 1900 + 100 = 2000, month 1 * 8 + 2 = 10 and day 79 Mod 32 = 15.
+                    ' give year 1900 + 100 = 2000, month 1 * 8 + 2 = 10 and day 79 Mod 32 = 15. A
+                    ' year 128 or more before this one was stored from 2028 on, when the 7 bits of
+                    ' the year started again at 0.
                     date_high = Asc(Mid(univers_index_line(ul), 41, 1))
                     date_low = Asc(Mid(univers_index_line(ul), 42, 1))
                     '
                     univers_index_date_yr = CInt(1900.0# + Int(date_high / 2.0#))
+                    If univers_index_date_yr + 128 <= CInt(Mid(DateString, 7, 4)) Then univers_index_date_yr = univers_index_date_yr + 128
                     univers_index_date_mo = CInt((date_high Mod 2) * 8 + Int(date_low / 32.0#))
                     univers_index_date_da = date_low Mod 32
                     '

@@ -65,8 +65,10 @@ Partial Public Class Form1
             j_month = Asc(Mid(univers_index_line(ul), 42, 1))
 
             ' Take year code 190 and day code 133: the year is 1900+95=1995, the month is 0*8+4=4
-            ' and the day is 133 mod 32=5, so 04/05/1995.
+            ' and the day is 133 mod 32=5, so 04/05/1995. A year 128 or more before this one was
+            ' stored from 2028 on, when the 7 bits of the year started again, and gets them back.
             univers_index_date_yr = 1900 + Int(j_year / 2)
+            If univers_index_date_yr + 128 <= CInt(Mid(DateString, 7, 4)) Then univers_index_date_yr = univers_index_date_yr + 128
             univers_index_date_mo = ((j_year Mod 2) * 8) + Int(j_month / 32)
             univers_index_date_da = (j_month Mod 32)
             line = " " & Format(ul, "000").ToString & "  " & rtn.WipeOut(Mid(univers_index_line(ul), 1, 39)) & "  " & Format(univers_index_date_mo, "00") & "/" & Format(univers_index_date_da, "00") & "/" & univers_index_date_yr

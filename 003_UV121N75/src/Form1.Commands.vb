@@ -62,7 +62,7 @@ Partial Public Class Form1
             univers_index_date_yr = CInt(Mid(DateString, 7, 4))
             univers_index_date_mo = CInt(Mid(DateString, 1, 2))
             univers_index_date_da = CInt(Mid(DateString, 4, 2))
-            univers_index_date1 = CByte((univers_index_date_yr - 1900) * 2 + (univers_index_date_mo \ 8))
+            univers_index_date1 = CByte(((univers_index_date_yr - 1900) Mod 128) * 2 + (univers_index_date_mo \ 8))
             univers_index_date2 = CByte((univers_index_date_mo Mod 8) * 32 + univers_index_date_da)
             univers_index_line(add_table_nr) = StrDup(42, Chr(0))
             Mid(univers_index_line(add_table_nr), 1, 40) = LSet(txt_add_table_description.Text, 40)

@@ -433,10 +433,13 @@ Public Class Form1
             For ul = 1 To 999
                 If univers_index_line(ul) <> Nothing Then
                     ' chars 41-42: first byte twice the years since 1900 plus the month's high bit,
-                    ' second byte the month's low three bits times 32 plus the day.
+                    ' second byte the month's low three bits times 32 plus the day. A year 128 or
+                    ' more before this one was stored from 2028 on, when the 7 bits of the year
+                    ' started again at 0.
                     first_chr = Asc(Mid(univers_index_line(ul), 41, 1))
                     second_chr = Asc(Mid(univers_index_line(ul), 42, 1))
                     univers_index_date_yr = 1900 + (first_chr \ 2)
+                    If univers_index_date_yr + 128 <= CInt(Mid(DateString, 7, 4)) Then univers_index_date_yr = univers_index_date_yr + 128
                     univers_index_date_mo = (first_chr Mod 2) * 8 + (second_chr \ 32)
                     univers_index_date_da = second_chr Mod 32
                     ListBox1.Items.Add(" " & Format(ul, "000") & "      " & LSet(rtn.WipeOut(Mid(univers_index_line(ul), 1, 40)), 40) & _

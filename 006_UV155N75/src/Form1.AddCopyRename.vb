@@ -93,13 +93,14 @@ Partial Public Class Form1
 
     ''' <summary>
     ''' A new index line: the description in characters 1-39, today's date packed into 41-42 as
-    ''' Populate_List_Box reads it, and nulls up to the line's 416 characters.
+    ''' Populate_List_Box reads it (the year's 7 bits: 2028 stores 0 again and the list adds the
+    ''' 128 years back), and nulls up to the line's 416 characters.
     ''' </summary>
     Function New_Index_Line(ByVal description As String) As String
         univers_index_date_yr = CInt(Mid(DateString, 7, 4))
         univers_index_date_mo = CInt(Mid(DateString, 1, 2))
         univers_index_date_da = CInt(Mid(DateString, 4, 2))
-        univers_index_date1 = (univers_index_date_yr - 1900) * 2 + Int(univers_index_date_mo / 8)
+        univers_index_date1 = ((univers_index_date_yr - 1900) Mod 128) * 2 + Int(univers_index_date_mo / 8)
         univers_index_date2 = (univers_index_date_mo Mod 8) * 32 + univers_index_date_da
         Return rtn.Pad_With_Nulls(RTrim(description), 40) & Chr(univers_index_date1) & Chr(univers_index_date2) & StrDup(374, Chr(0))
     End Function

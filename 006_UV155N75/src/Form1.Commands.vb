@@ -22,10 +22,12 @@ Partial Public Class Form1
                 ' Bytes 41 and 42 of each line hold the change date packed in 16 bits: year offset
                 ' from 1900 in the top 7 bits, month split across both bytes, and day in the low 5
                 ' bits. For example, ix1 = 248 and ix2 = 172 give year 1900 + 124 = 2024, month 0
-                ' * 8 + 5 = 5 and day 172 Mod 32 = 12.
+                ' * 8 + 5 = 5 and day 172 Mod 32 = 12. A year 128 or more before this one was
+                ' stored from 2028 on, when the 7 bits of the year started again at 0.
                 ix1 = Asc(Mid(univers_index_line(ul), 41, 1))
                 ix2 = Asc(Mid(univers_index_line(ul), 42, 1))
                 univers_index_date_yr = 1900 + Int(ix1 / 2)
+                If univers_index_date_yr + 128 <= CInt(Mid(DateString, 7, 4)) Then univers_index_date_yr = univers_index_date_yr + 128
                 univers_index_date_mo = (ix1 Mod 2) * 8 + Int(ix2 / 32)
                 univers_index_date_da = ix2 Mod 32
                 ' The table number must stay at characters 2 to 4 of the item text, because

@@ -51,8 +51,11 @@ BEGIN_PRINT_SUMMARY:
                     en2 = Asc(Mid(univers_index_line(ul), 42, 1))
                     ' Bit-packed date: en1 holds the year offset times two plus the high month
                     ' bit, and en2 holds the low three month bits times 32 plus the day. For
-                    ' example, en1 = 3 and en2 = 45 give year 1901, month 9 and day 13.
+                    ' example, en1 = 3 and en2 = 45 give year 1901, month 9 and day 13. A year
+                    ' 128 or more before this one was stored from 2028 on, when the 7 bits of the
+                    ' year started again, and gets the 128 years back.
                     univers_index_date_yr = CInt(1900 + Int(en1 / 2))
+                    If univers_index_date_yr + 128 <= CInt(Mid(DateString, 7, 4)) Then univers_index_date_yr = univers_index_date_yr + 128
                     univers_index_date_mo = CInt((en1 Mod 2) * 8 + Int(en2 / 32))
                     univers_index_date_da = en2 Mod 32
 

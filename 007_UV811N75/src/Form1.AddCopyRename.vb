@@ -322,8 +322,9 @@ Partial Public Class Form1
                     ' Packs the date into two bytes: date1 holds the years since 1900 times two
                     ' plus the high bit of the month, and date2 holds the low three bits of the
                     ' month times 32 plus the day. For 12/15/2024, date1 = 124*2 + 1 = 249 and
-                    ' date2 = 4*32 + 15 = 143. A Byte holds date1 only for years 1900 to 2027.
-                    univers_index_date1 = (univers_index_date_yr - 1900) * 2 + Int(univers_index_date_mo / 8)
+                    ' date2 = 4*32 + 15 = 143. The year keeps its 7 bits, so 2028 stores 0
+                    ' again and the list adds the 128 years back.
+                    univers_index_date1 = ((univers_index_date_yr - 1900) Mod 128) * 2 + Int(univers_index_date_mo / 8)
                     univers_index_date2 = (univers_index_date_mo - Int(univers_index_date_mo / 8) * 8) * 32 + univers_index_date_da
 
                     ' Pads or cuts the description to exactly 40 characters. For example, "Sales"
@@ -461,7 +462,7 @@ Partial Public Class Form1
                     univers_index_date_yr = Mid(DateString, 7, 4)
                     univers_index_date_mo = Mid(DateString, 1, 2)
                     univers_index_date_da = Mid(DateString, 4, 2)
-                    univers_index_date1 = (univers_index_date_yr - 1900) * 2 + Int(univers_index_date_mo / 8)
+                    univers_index_date1 = ((univers_index_date_yr - 1900) Mod 128) * 2 + Int(univers_index_date_mo / 8)
                     univers_index_date2 = (univers_index_date_mo - Int(univers_index_date_mo / 8) * 8) * 32 + univers_index_date_da
 
                     bypass_buffer = StrDup(40, " ")

@@ -342,8 +342,10 @@ Partial Public Class Form1
                     date_byte_2 = Asc(Mid(univers_index_line(ul), 42, 1))
                     ' Date is packed in chars 41-42. Year is 1900 + byte1\2, month is the low bit
                     ' of byte1 times 8 plus byte2\32, and day is byte2 mod 32. For byte1=200 and
-                    ' byte2=111 this gives 03/15/2000.
+                    ' byte2=111 this gives 03/15/2000. A year 128 or more before this one was
+                    ' stored from 2028 on, when the 7 bits of the year started again at 0.
                     univers_index_date_yr = 1900 + Int(date_byte_1 / 2)
+                    If univers_index_date_yr + 128 <= CInt(Mid(DateString, 7, 4)) Then univers_index_date_yr = univers_index_date_yr + 128
                     univers_index_date_mo = (date_byte_1 Mod 2) * 8 + Int(date_byte_2 / 32)
                     univers_index_date_da = date_byte_2 Mod 32
                     ' Item text is " " plus the 3-digit table number plus the name and date.

@@ -52,7 +52,10 @@ Partial Public Class Form1
                         ' first byte, month split across its low bit and the second byte's top 3
                         ' bits, day in the low 5 bits. Example: bytes 201 and 100 give year
                         ' 1900+100=2000, month 1*8+3=11, day 100 Mod 32=4, printed as 11/04/2000.
+                        ' A year 128 or more before this one was stored from 2028 on, when the 7
+                        ' bits of the year started again, and gets the 128 years back.
                         univers_index_date_yr = 1900 + Int(date_byte_1 / 2)   'strip off the low order bit to get the year
+                        If univers_index_date_yr + 128 <= CInt(Mid(DateString, 7, 4)) Then univers_index_date_yr = univers_index_date_yr + 128
                         univers_index_date_mo = ((date_byte_1 Mod 2) * 8) + Int(date_byte_2 / 32)   'get the month from 1st byte low order bit and 2nd byte high order 3 bits
                         univers_index_date_da = date_byte_2 Mod 32  'keep the five low order day bits
 

@@ -32,11 +32,11 @@ Partial Public Class Form1
                     univers_index_date_yr = Mid(DateString, 7, 4)
                     univers_index_date_mo = Mid(DateString, 1, 2)
                     univers_index_date_da = Mid(DateString, 4, 2)
-                    ' Packs the date into two bytes: date1 = (year - 1900) * 2 + month \ 8 and
-                    ' date2 = (month Mod 8) * 32 + day. For 11/05/2024, date1 = 124 * 2 + 1 = 249
-                    ' and date2 = 3 * 32 + 5 = 101. The year must stay between 1900 and 2027 for
-                    ' date1 to fit a Byte.
-                    univers_index_date1 = (univers_index_date_yr - 1900) * 2 + Int(univers_index_date_mo / 8)
+                    ' Packs the date into two bytes: date1 = ((year - 1900) Mod 128) * 2 + month \ 8
+                    ' and date2 = (month Mod 8) * 32 + day. For 11/05/2024, date1 = 124 * 2 + 1 =
+                    ' 249 and date2 = 3 * 32 + 5 = 101. The year has 7 bits, so 2028 stores 0 again
+                    ' and the list adds the 128 years back.
+                    univers_index_date1 = ((univers_index_date_yr - 1900) Mod 128) * 2 + Int(univers_index_date_mo / 8)
                     univers_index_date2 = (univers_index_date_mo - Int(univers_index_date_mo / 8) * 8) * 32 + univers_index_date_da
                     ' The Mid statement writes at most 40 characters into the 40-space buffer.
                     ' Longer descriptions are cut and shorter ones are padded with spaces.

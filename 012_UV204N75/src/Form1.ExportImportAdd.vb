@@ -537,10 +537,11 @@ Partial Public Class Form1
                 univers_index_date_mo = CInt(Mid(DateString, 1, 2))
                 univers_index_date_da = CInt(Mid(DateString, 4, 2))
 
-                ' The date is packed into two bytes. date1 = (year - 1900) * 2 + month \ 8, and
-                ' date2 = (month Mod 8) * 32 + day. For example, year offset 110, month 10, day 5
-                ' gives date1 = 221 and date2 = 69. CByte overflows once date1 would pass 255.
-                univers_index_date1 = CByte((univers_index_date_yr - 1900) * 2 + Int(univers_index_date_mo / 8))
+                ' The date is packed into two bytes. date1 = ((year - 1900) Mod 128) * 2 + month \
+                ' 8, and date2 = (month Mod 8) * 32 + day. For example, year offset 110, month 10,
+                ' day 5 gives date1 = 221 and date2 = 69. The year has 7 bits, so 2028 stores 0
+                ' again and the list adds the 128 years back.
+                univers_index_date1 = CByte(((univers_index_date_yr - 1900) Mod 128) * 2 + Int(univers_index_date_mo / 8))
                 univers_index_date2 = CByte((univers_index_date_mo - Int(univers_index_date_mo / 8) * 8) * 32 + univers_index_date_da)
 
                 ' The Mid statement never changes the length of the buffer. The description is

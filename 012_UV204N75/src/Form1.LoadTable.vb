@@ -203,8 +203,10 @@ Partial Public Class Form1
 
                     b = Asc(Mid(univers_index_line(ul), 42, 1))
                     ' For a = 200 and b = 100: year 1900 + 100 = 2000, month 0 * 8 + 3 = 3, day
-                    ' 100 Mod 32 = 4.
+                    ' 100 Mod 32 = 4. A year 128 or more before this one was stored from 2028 on,
+                    ' when the 7 bits of the year started again at 0.
                     univers_index_date_yr = CInt(1900 + Int(a / 2))
+                    If univers_index_date_yr + 128 <= CInt(Mid(DateString, 7, 4)) Then univers_index_date_yr = univers_index_date_yr + 128
                     univers_index_date_mo = CInt((a Mod 2) * 8 + Int(b / 32))
                     univers_index_date_da = CInt(b Mod 32)
                     ' Each item begins with one space and the 3-digit table number, which Delete,

@@ -161,8 +161,10 @@ Partial Public Class Form1
                         ' Two character codes pack the date. Char 41 holds (year - 1900) * 2 plus
                         ' the top month bit. Char 42 holds the low three month bits * 32 plus the
                         ' day. Codes 247 and 101 give 2023, month 8 + 3 = 11 and day 5, printed as
-                        ' 11/05/2023.
+                        ' 11/05/2023. A year 128 or more before this one was stored from 2028 on,
+                        ' when the 7 bits of the year started again, and gets the 128 years back.
                         univers_index_date_yr = 1900 + Int(fiscal_start_month / 2) ' =year
+                        If univers_index_date_yr + 128 <= CInt(Mid(DateString, 7, 4)) Then univers_index_date_yr = univers_index_date_yr + 128
                         univers_index_date_mo = (fiscal_start_month Mod 2) * 8 + Int(first_friday_in_this_fiscal_year / 32) ' =month
                         univers_index_date_da = first_friday_in_this_fiscal_year Mod 32
                         line = " " & Format(ul, "000").ToString & "  " & rtn.WipeOut((Mid(univers_index_line(ul), 1, 40))) & " " & Format(univers_index_date_mo, "00") & "/" & Format(univers_index_date_da, "00") & "/" & univers_index_date_yr

@@ -160,10 +160,13 @@ Public Class Form1
         Else
           ' The creation date is packed in bytes 41 and 42. The first byte holds year-1900 times 2
           ' plus the high bit of the month; the second holds the low three month bits times 32
-          ' plus the day. Bytes 249 and 79 give year 2024, month 8+2 = 10, day 15.
+          ' plus the day. Bytes 249 and 79 give year 2024, month 8+2 = 10, day 15. A year 128 or
+          ' more before this one was stored from 2028 on, when the 7 bits of the year started
+          ' again at 0.
           date1 = Asc(Mid(selfil_line(sl), 41, 1))
           date2 = Asc(Mid(selfil_line(sl), 42, 1))
           selfil_date_yr = 1900 + (Int(date1 / 2))
+          If selfil_date_yr + 128 <= CInt(Mid(DateString, 7, 4)) Then selfil_date_yr = selfil_date_yr + 128
           selfil_date_mo = (date1 Mod 2) * 8 + (Int(date2 / 32))
           selfil_date_da = date2 Mod 32
 
@@ -210,6 +213,7 @@ Public Class Form1
         FileGet(1, selfil_date1)
         FileGet(1, selfil_date2)
         selfil_date_yr = 1900 + (Int(selfil_date1 / 2))
+        If selfil_date_yr + 128 <= CInt(Mid(DateString, 7, 4)) Then selfil_date_yr = selfil_date_yr + 128
         selfil_date_mo = (selfil_date1 Mod 2) * 8 + (Int(selfil_date2 / 32))
         selfil_date_da = selfil_date2 Mod 32
         FileGet(1, selfil_access_key)
@@ -963,6 +967,7 @@ Public Class Form1
           date1 = Asc(Mid(selfil_line(sl), 41, 1))
           date2 = Asc(Mid(selfil_line(sl), 42, 1))
           selfil_date_yr = 1900 + (Int(date1 / 2))
+          If selfil_date_yr + 128 <= CInt(Mid(DateString, 7, 4)) Then selfil_date_yr = selfil_date_yr + 128
           selfil_date_mo = (date1 Mod 2) * 8 + (Int(date2 / 32))
           selfil_date_da = date2 Mod 32
 
@@ -1123,9 +1128,9 @@ Public Class Form1
           selfil_date_mo = CInt(Mid(DateString, 1, 2))
           selfil_date_da = CInt(Mid(DateString, 4, 2))
           ' This is the inverse of the unpacking in Populate_List_Box. 15 October 2024 gives
-          ' 124*2+1 = 249 and 2*32+15 = 79. Year 2028 would need 256, which CByte rejects with an
-          ' overflow, so only years up to 2027 can be stored.
-          selfil_date1 = CByte((selfil_date_yr - 1900) * 2 + Int(selfil_date_mo / 8))
+          ' 124*2+1 = 249 and 2*32+15 = 79. The year keeps its 7 bits, so 2028 stores 0 again and
+          ' the list adds the 128 years back.
+          selfil_date1 = CByte(((selfil_date_yr - 1900) Mod 128) * 2 + Int(selfil_date_mo / 8))
           selfil_date2 = CByte(((selfil_date_mo - Int(selfil_date_mo / 8) * 8) * 32) + selfil_date_da)
 
           ' Pads or cuts the description to exactly 40 characters so the list columns line up with

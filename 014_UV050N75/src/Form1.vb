@@ -335,10 +335,12 @@ Public Class Form1
                     Dim ascii_date2 As Integer
                     ' Bytes 41-42 hold (year - 1900) * 512 + month * 32 + day, high byte first.
                     ' For example, bytes 246 and 177 give year offset 123, month 0 * 8 + 5 = 5 and
-                    ' day 177 Mod 32 = 17.
+                    ' day 177 Mod 32 = 17. A year 128 or more before this one was stored from
+                    ' 2028 on, when the 7 bits of the year started again at 0.
                     ascii_date1 = Asc(Mid(selfil_line(sl), 41, 1))
                     ascii_date2 = Asc(Mid(selfil_line(sl), 42, 1))
                     selfil_date_yr = 1900 + Int(ascii_date1 / 2)
+                    If selfil_date_yr + 128 <= CInt(Mid(DateString, 7, 4)) Then selfil_date_yr = selfil_date_yr + 128
                     selfil_date_mo = (ascii_date1 Mod 2) * 8 + Int(ascii_date2 / 32)
                     selfil_date_da = ascii_date2 Mod 32
 

@@ -218,6 +218,9 @@ Partial Public Class Form1
                 If univers_index_line(ul) <> Nothing Then
                     a = Asc(Mid(univers_index_line(ul), 41, 1))
                     b = Asc(Mid(univers_index_line(ul), 42, 1))
+                    ' The year keeps 7 bits: one 128 or more before this one was stored from 2028 on
+                    ' and gets the 128 years (a's 256) back.
+                    If 1900 + a \ 2 + 128 <= Now.Year Then a = a + 256
                     ListBox1.Items.Add(" " & Format(ul, "000") & "      " & rtn.WipeOut(Mid(univers_index_line(ul), 1, 40)) & " " & _
                                        Format((a Mod 2) * 8 + b \ 32, "00") & "/" & Format(b Mod 32, "00") & "/" & CStr(1900 + a \ 2))
                 End If
@@ -290,7 +293,7 @@ Partial Public Class Form1
                 Exit Sub
             End If
             univers_index_line(nr) = rtn.Pad_With_Nulls(Mid(txt_add_table_description.Text, 1, 40), 40) & _
-                Chr((Now.Year - 1900) * 2 + Now.Month \ 8) & Chr((Now.Month Mod 8) * 32 + Now.Day) & StrDup(32, Chr(0))
+                Chr(((Now.Year - 1900) Mod 128) * 2 + Now.Month \ 8) & Chr((Now.Month Mod 8) * 32 + Now.Day) & StrDup(32, Chr(0))
             univers_index_max_tables = CShort(univers_index_max_tables + 1)
             Unload_Table()
             Add_Canceled()

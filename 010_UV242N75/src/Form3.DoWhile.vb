@@ -382,8 +382,10 @@ Partial Public Class Form3
 
     Public Sub Process_Update()
         Try
-            Abort = 0
-            EOFile = 0
+            ' The update reports into its own flags, so an abort or end of file from the last fetch
+            ' still ends the run at Do_While's check after this.
+            Dim update_abort As Integer = 0
+            Dim update_eofile As Integer = 0
 
 
             ' The update buffer is 305 NUL characters. Only byte 123 carries the card-1 flag. It is
@@ -396,14 +398,14 @@ Partial Public Class Form3
             ' special for multicard update
             b_series_card_present = False
 
-            Form1.rtn.Btrieve_Update(Abort, EOFile, Form1.u011_key_nr, Form1.u011_low_value, update_line, 1, b_series_card_present)
+            Form1.rtn.Btrieve_Update(update_abort, update_eofile, Form1.u011_key_nr, Form1.u011_low_value, update_line, 1, b_series_card_present)
 
             ' An abort is reported. End of file returns silently.
-            If Abort <> 0 Then
+            If update_abort <> 0 Then
                 MsgBox("Btrieve Abort")
                 Exit Sub
             End If
-            If EOFile <> 0 Then
+            If update_eofile <> 0 Then
                 Exit Sub
             End If
 

@@ -167,6 +167,32 @@ Public Class P010_Tests
     End Sub
 
     <Fact>
+    Public Sub Read_write_run_stops_when_the_selfil_aborts()
+        Ui.Run(Sub()
+                   Dim work = SampleData.NewWorkFolder()
+                   Dim u = File.ReadAllBytes(Path.Combine(work, "U011NS70.USR"))
+                   u(400 + 20) = 2                              ' current selfil 2: read/write, cards 1 and 3
+                   File.WriteAllBytes(Path.Combine(work, "U011NS70.USR"), u)
+                   ' its criterion becomes card 3 item 6 (year built) > 0, and 01-002-0001 has no card 3
+                   Dim sel = File.ReadAllBytes(Path.Combine(work, "U095NX70.USR"))
+                   Array.Copy(New Byte() {3, 6, 3, 0, AscW("0"c), 0, 0, 0, 0, 0}, 0, sel, &H26E + 135, 10)
+                   File.WriteAllBytes(Path.Combine(work, "U095NX70.USR"), sel)
+                   Dim before = BaseRecord(work, "01-002-0003")
+                   Dim f = Start("01-001-0001", "01-002-0003", work)
+                   Ui.CallOn(f, "Button_Start_Click")
+                   Dim r = UV242N75.My.MyProject.Forms.Form3
+                   Ui.Answers.Enqueue(DialogResult.OK)
+                   Ui.Answers.Enqueue(DialogResult.Yes)
+                   Ui.CallOn(r, "Button_Pause_Click")
+                   Assert.Single(Ui.Messages, Function(m) m.Contains("no data for that card"))
+                   ' the run ends at the parcel the selfil stopped on, and 01-002-0003 after it is left as it was
+                   Assert.Equal(before, BaseRecord(work, "01-002-0003"))
+                   Ui.CallOn(r, "Button_Quit_Click")
+                   f.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub Market_estimate_with_MRA_off_ignores_the_last_parcels_first_slot()
         Ui.Run(Sub()
                    UV242N75.My.MyProject.Forms.Form3 = Nothing

@@ -282,17 +282,17 @@ Partial Public Class Form3
 
 103:
             CRTLine = 5
-            MaxItems = 7
+            MaxItems = 5
 
             ' When the LVD Frame line takes row 5, factor rows start one row lower and one fewer
-            ' is shown, so they still end on row 11.
+            ' is shown, so they still end on row 9, above the distance row at 10.
             If Val(PARM(7)) > 0 And Val(PARM(14)) > 0 Then
                 row_value = CRTLine
                 col_value = 1
                 display_string = "LVD Frame:"
                 Cmd_Display()
                 CRTLine = 6
-                MaxItems = 6
+                MaxItems = 4
             End If
 
 104:

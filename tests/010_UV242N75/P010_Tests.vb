@@ -234,6 +234,28 @@ Public Class P010_Tests
     End Sub
 
     <Fact>
+    Public Sub Screen_format_2_keeps_its_factor_rows_above_the_distance_row()
+        Ui.Run(Sub()
+                   UV242N75.My.MyProject.Forms.Form3 = Nothing
+                   Dim r = UV242N75.My.MyProject.Forms.Form3
+                   For a = 1 To 7                                ' seven text factors, all shown
+                       r.C_CARD(a) = "1" : r.C_TYPE(a) = 1 : r.ScrnFac(a) = -1
+                       r.C_FNAM(a) = "Factor " & a : r.S_FAC(a) = "S" & a
+                   Next
+                   For b = 1 To 10
+                       r.S_DIST(b) = 10000000000.0F
+                   Next
+                   Dim row10 As New List(Of String)
+                   AddHandler r.txt_line_10.TextChanged, Sub() row10.Add(r.txt_line_10.Text)
+                   r.dispdata2()
+                   Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("failed"))
+                   Assert.DoesNotContain(row10, Function(t) t.StartsWith("Factor"))
+                   Assert.StartsWith("Factor 5", r.disp_line(9))
+                   Assert.StartsWith("Comp. Distance:", r.disp_line(10))
+               End Sub)
+    End Sub
+
+    <Fact>
     Public Sub A_comps_empty_picklist_value_gets_a_distance_and_no_adjustment()
         Ui.Run(Sub()
                    UV242N75.My.MyProject.Forms.Form3 = Nothing

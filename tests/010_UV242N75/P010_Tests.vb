@@ -137,22 +137,28 @@ Public Class P010_Tests
         Return bytes.ToArray()
     End Function
 
+    ''' <summary>Runs selfil 2 (read/write, cards 1 and 3) from low to high in continuous mode.</summary>
+    Private Shared Function RunReadWriteSelfil(low As String, high As String, work As String) As Form1
+        Dim u = File.ReadAllBytes(Path.Combine(work, "U011NS70.USR"))
+        u(400 + 20) = 2                   ' current selfil 2: read/write, cards 1 and 3
+        File.WriteAllBytes(Path.Combine(work, "U011NS70.USR"), u)
+        Dim f = Start(low, high, work)
+        Ui.CallOn(f, "Button_Start_Click")
+        Ui.Answers.Enqueue(DialogResult.OK)
+        Ui.Answers.Enqueue(DialogResult.Yes)
+        Ui.CallOn(UV242N75.My.MyProject.Forms.Form3, "Button_Pause_Click")
+        Return f
+    End Function
+
     <Fact>
     Public Sub Read_write_selfil_writes_the_estimates_back_to_the_parcels()
         Ui.Run(Sub()
                    Dim work = SampleData.NewWorkFolder()
-                   Dim u = File.ReadAllBytes(Path.Combine(work, "U011NS70.USR"))
-                   u(400 + 20) = 2                              ' current selfil 2: read/write, cards 1 and 3
-                   File.WriteAllBytes(Path.Combine(work, "U011NS70.USR"), u)
                    ' 01-003-0010 and 01-003-0012 are in the range, but assessed under the selfil's 200,000
                    Dim excluded = Function() {"01-003-0010", "01-003-0012"}.Select(Function(id) BaseRecord(work, id)).ToArray()
                    Dim before = excluded()
-                   Dim f = Start("01-002-0001", "01-003-0012", work)
-                   Ui.CallOn(f, "Button_Start_Click")
+                   Dim f = RunReadWriteSelfil("01-002-0001", "01-003-0012", work)
                    Dim r = UV242N75.My.MyProject.Forms.Form3
-                   Ui.Answers.Enqueue(DialogResult.OK)
-                   Ui.Answers.Enqueue(DialogResult.Yes)
-                   Ui.CallOn(r, "Button_Pause_Click")
                    Assert.DoesNotContain(Ui.Messages, Function(m) m.Contains("failed"))
                    Assert.Equal(before, excluded())
                    ' market estimate into land value (1-8), weighted estimate into building value (1-9)
@@ -170,20 +176,13 @@ Public Class P010_Tests
     Public Sub Read_write_run_stops_when_the_selfil_aborts()
         Ui.Run(Sub()
                    Dim work = SampleData.NewWorkFolder()
-                   Dim u = File.ReadAllBytes(Path.Combine(work, "U011NS70.USR"))
-                   u(400 + 20) = 2                              ' current selfil 2: read/write, cards 1 and 3
-                   File.WriteAllBytes(Path.Combine(work, "U011NS70.USR"), u)
                    ' its criterion becomes card 3 item 6 (year built) > 0, and 01-002-0001 has no card 3
                    Dim sel = File.ReadAllBytes(Path.Combine(work, "U095NX70.USR"))
                    Array.Copy(New Byte() {3, 6, 3, 0, AscW("0"c), 0, 0, 0, 0, 0}, 0, sel, &H26E + 135, 10)
                    File.WriteAllBytes(Path.Combine(work, "U095NX70.USR"), sel)
                    Dim before = BaseRecord(work, "01-002-0003")
-                   Dim f = Start("01-001-0001", "01-002-0003", work)
-                   Ui.CallOn(f, "Button_Start_Click")
+                   Dim f = RunReadWriteSelfil("01-001-0001", "01-002-0003", work)
                    Dim r = UV242N75.My.MyProject.Forms.Form3
-                   Ui.Answers.Enqueue(DialogResult.OK)
-                   Ui.Answers.Enqueue(DialogResult.Yes)
-                   Ui.CallOn(r, "Button_Pause_Click")
                    Assert.Single(Ui.Messages, Function(m) m.Contains("no data for that card"))
                    ' the run ends at the parcel the selfil stopped on, and 01-002-0003 after it is left as it was
                    Assert.Equal(before, BaseRecord(work, "01-002-0003"))
